@@ -1,0 +1,8 @@
+using System;
+
+namespace DataImportExport
+{
+    class UnknownFileFormatException : Exception
+    {
+    }
+}

@@ -1,0 +1,206 @@
+Imports LanviRio.Common.CCommon
+Imports LanviRio.Main
+Imports System.Windows.Forms.Application
+Imports System.Drawing.Drawing2D
+Imports System.Drawing.Imaging
+
+Namespace Forms
+Partial Public Class COutput_Frm
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents tabOutType As System.Windows.Forms.TabControl
+    Friend WithEvents tabSelectLine As System.Windows.Forms.TabControl
+    Friend WithEvents treProject As System.Windows.Forms.TreeView
+    Friend WithEvents CboReport As System.Windows.Forms.ComboBox
+    Friend WithEvents cboGraphType As System.Windows.Forms.ComboBox
+    Friend WithEvents cboDesWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents uclDesLine As NorvoVel.LanviRioComponent.ucLinesCombox
+    Friend WithEvents cboCurWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents uclCurLine As NorvoVel.LanviRioComponent.ucLinesCombox
+    Friend WithEvents cboPreWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents uclPreLine As NorvoVel.LanviRioComponent.ucLinesCombox
+    Friend WithEvents cboTraWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents uclTraLine As NorvoVel.LanviRioComponent.ucLinesCombox
+    Friend WithEvents picCurLine As System.Windows.Forms.PictureBox
+    Friend WithEvents picPreLine As System.Windows.Forms.PictureBox
+    Friend WithEvents picTraLine As System.Windows.Forms.PictureBox
+    Friend WithEvents picDesLine As System.Windows.Forms.PictureBox
+    Friend WithEvents chkConsHeight As System.Windows.Forms.CheckBox
+    Friend WithEvents chkConsArea As System.Windows.Forms.CheckBox
+    Friend WithEvents ucplLineColor As NorvoVel.LanviRioComponent.ucPalette
+    Friend WithEvents chkCutSpillLine As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlTreProject As System.Windows.Forms.Panel
+
+    Private misPegInited As Boolean '桩信息是否已经加载标志
+    Private mobjTableOperate As CTabeleOperate
+    Private mobjPicOperate As CTabeleOperate
+
+    '定义几种状态下的笔颜色
+    Private TraPen, PrePen, CurPen, DesPen As System.Drawing.Pen
+
+    '定义几个标志位
+    Private isConsHeightCheck As Boolean '表示合并相邻同高的桩列
+    Private isconsAreaCheck As Boolean '表示合并相邻同面积的桩列
+    Private isCutSpillLine As Boolean '表示截除边坡线
+
+#Region "重载窗体事件"
+
+#End Region
+
+#Region "共有方法"
+
+    Private Sub AddReportType()
+        '加载报表时需要加载的初始信息
+        CboReport.Items.Clear()
+        CboReport.Text = ""
+        CboReport.Items.Add("挖方工程量表")
+        CboReport.Items.Add("填方工程量表")
+        CboReport.Items.Add("复测工程量表")
+        CboReport.Items.Add("施工工程量表")
+        CboReport.Items.Add("变更工程量表1")
+        CboReport.Items.Add("变更工程量表2")
+        '迁表报表1
+        CboReport.Items.Add("清表工程量表")
+        '加入监理要求的三张表
+        CboReport.Items.Add("原始数据记录表1")
+        CboReport.Items.Add("原始数据记录表2")
+        CboReport.Items.Add("原始数据记录表3")
+        CboReport.Text = "挖方工程量表"
+    End Sub
+
+    Public Sub Inital()
+        Try
+            DoEvents()
+            ' Detach both handlers while the tree and tabs are rebuilt, so programmatic selection
+            ' changes below don't fire them. They are attached again only on the success path at
+            ' the end.
+            RemoveHandler treProject.AfterSelect, AddressOf treProject_AfterSelect
+            RemoveHandler tabOutType.SelectedIndexChanged, AddressOf tabOutType_SelectedIndexChanged
+            ' A primary screen exactly 1024 wide gets the wider 300-pixel tree panel. Any other
+            ' width gets 220.
+            If System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width = 1024 Then
+                pnlTreProject.Width = 300
+            Else
+                pnlTreProject.Width = 220
+            End If
+            tabOutType.SelectedIndex = 0
+            ' The handler is detached, so setting SelectedIndex did not fire it. Call it by hand
+            ' to apply the tab-0 state.
+            tabOutType_SelectedIndexChanged(Nothing, Nothing)
+            InitOutput()
+            ' Clear the cached pegs and sub-contract id on both operators before the sub-contract
+            ' lists are reloaded.
+            mobjPicOperate.gobjNowPegs = Nothing
+            mobjPicOperate.glngExistSubConId = Nothing
+            mobjTableOperate.gobjNowPegs = Nothing
+            mobjTableOperate.glngExistSubConId = Nothing
+
+            SpecifyNodeForTree(treProject, gobjOperator.CurSubContractId)
+
+            GetPicSubContracts(gobjOperator.CurContractId)
+            ShowOneSubContract(gobjOperator.CurContractId, gobjOperator.CurSubContractId)
+            GetTableSubContracts(gobjOperator.CurContractId)
+            If tabOutType.SelectedIndex = 1 Then
+                ClearTableSet()
+            End If
+            LoadReportIni()
+            AddHandler treProject.AfterSelect, AddressOf treProject_AfterSelect
+            AddHandler tabOutType.SelectedIndexChanged, AddressOf tabOutType_SelectedIndexChanged
+            ' Set only after every step above finished without an exception.
+            misPegInited = True
+        Catch ex As Exception
+            MsgBox("frmoOutPut:COutput_Frm_Validated:" & ex.Message)
+        End Try
+    End Sub
+
+    Public Sub InitOutput()
+        '加载输出的过程
+
+        '初始化PICTREE的控件
+        InitWindows()
+
+        '初始化树状图
+        gobjCommon.InitialTreeProject(treProject, gobjOperator.MixContracts, gobjOperator.SubContracts)
+        treProject.ExpandAll()
+        SpecifyNodeForTree(treProject, gobjOperator.CurSubContractId)
+    End Sub
+
+    Private Sub InitWindows()
+        '初始化界面资源
+        Try
+            ' Tree checkboxes are shown only on tab 1. Tab 0 uses plain selection.
+            Select Case tabOutType.SelectedIndex
+                Case 0
+                    treProject.CheckBoxes = False
+                Case 1
+                    treProject.CheckBoxes = True
+            End Select
+            ucplLineColor.Visible = False
+        Catch ex As Exception
+            MsgBox("frmOUtput:InitWindows:" & ex.Message)
+        End Try
+    End Sub
+
+    Private Sub InitLine()
+        cboTraWidth.SelectedIndex = 3
+        cboPreWidth.SelectedIndex = 3
+        cboCurWidth.SelectedIndex = 3
+        cboDesWidth.SelectedIndex = 2
+        uclTraLine.SelectedIndex = 0
+        uclPreLine.SelectedIndex = 0
+        uclCurLine.SelectedIndex = 0
+        uclDesLine.SelectedIndex = 0
+        ' The pens are declared without New, so they must be created before this runs. Otherwise
+        ' setting Color throws.
+        TraPen.Color = Drawing.Color.Red
+        PrePen.Color = Drawing.Color.Green
+        CurPen.Color = Drawing.Color.Blue
+        DesPen.Color = Drawing.Color.Black
+        ' Refresh so each preview box repaints with its new colour and width.
+        picTraLine.Refresh()
+        picPreLine.Refresh()
+        picCurLine.Refresh()
+        picDesLine.Refresh()
+    End Sub
+    Private Sub InitPageSet()
+        '初始页面设置，根据图形的不同类型避免设置相冲突的输出
+        If cboGraphType.SelectedIndex = 0 Then
+            tabSelectLine.Visible = True
+            chkConsHeight.Visible = True
+            chkConsArea.Visible = True
+            chkConsHeight.Checked = isConsHeightCheck
+            chkConsArea.Checked = isconsAreaCheck
+            chkCutSpillLine.Checked = isCutSpillLine
+        Else
+            tabSelectLine.Visible = False
+            chkConsHeight.Checked = False
+            chkConsHeight.Visible = False
+            chkConsArea.Checked = False
+            chkConsArea.Visible = False
+            chkCutSpillLine.Checked = isCutSpillLine
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Draws a horizontal sample line, inset 10 pixels from each side, at half height. All four
+    ''' previews are sized from picCurLine, so they are assumed to be the same size. For example,
+    ''' 200 by 30 gives (10,15) to (190,15).
+    ''' </summary>
+    Private Sub DrawingLineType(ByVal pGraphic As Drawing.Graphics, ByVal pDrawPen As System.Drawing.Pen)
+        Try
+            Dim bPoint As System.Drawing.PointF
+            Dim ePoint As System.Drawing.PointF
+
+            bPoint.X = 10
+            bPoint.Y = picCurLine.Height / 2
+            ePoint.X = picCurLine.Width - 10
+            ePoint.Y = bPoint.Y
+
+            pGraphic.DrawLine(pDrawPen, bPoint, ePoint)
+        Catch ex As Exception
+            MsgBox("frmoOutput:DrawingLineType:" & ex.Message)
+        End Try
+    End Sub
+#End Region
+End Class
+End Namespace
