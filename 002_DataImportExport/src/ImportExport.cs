@@ -17,5 +17,4 @@ namespace DataImportExport {
         event ImportExportEventHandler ImportExportEvent;
     }
 
-    public delegate void ImportExportEventHandler( object sender, ImportExportEventArgs args );
 }
