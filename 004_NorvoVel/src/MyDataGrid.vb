@@ -1,6 +1,7 @@
 Option Strict On
 Imports System.Windows.Forms.DataGrid
 
+Namespace LanviRioComponent
 ''' <summary>
 ''' A DataGrid that can paint 1-based row numbers in the row header, block row and column resizing,
 ''' and pass navigation keys to its owner through EnterPress.
@@ -234,3 +235,4 @@ Public Class MyDataGrid
       End Try
    End Sub
 End Class
+End Namespace

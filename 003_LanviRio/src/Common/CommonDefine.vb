@@ -69,10 +69,18 @@ Public Enum TDesParaType
     DES_CATCHWATER = 5
     DES_SIDECHIMB = 6
     DES_KEEPOUTDUSTWALL = 7
+    '设计界面使用的别名
+    DES_ROADCROWN = DES_SURFACE
+    DES_SLOPE = DES_SIDESLOPE
+    DES_STRUCTURE = DES_STRUCTURELAYER
+    DES_WATERCATCH = DES_CATCHWATER
+    DES_DITCH = DES_SIDECHIMB
+    DES_RETAININGWALL = DES_KEEPOUTDUSTWALL
 End Enum
 Public Enum TLeftRightType
     LEFT = 1
     RIGHT = 2
+    BOTH = 3
 End Enum
 Public Enum THalfNum
     FULL_SURFACE = 1
@@ -108,5 +116,33 @@ Public Enum TSurfaceType
     TWO_SURFACE = 2
     THREE_SURFACE = 3
     FOUR_SURFACE = 4
+End Enum
+''' <summary>
+''' 合同类型(市政即道路, 同 TProjectType.ROAD)
+''' </summary>
+Public Enum TContractType
+    CIVIL = TProjectType.ROAD
+End Enum
+''' <summary>
+''' 设计计算中各线的线号, 取值同 CLineNo
+''' </summary>
+Public Enum TLineType
+    None = CLineNo.LINE_TRA
+    ZBX = CLineNo.LINE_LEFTWALL
+    YBX = CLineNo.LINE_RIGHTWALL
+    ZPG = CLineNo.LINE_LEFTDRAIN
+    YPG = CLineNo.LINE_RIGHTDRAIN
+    ZHS = CLineNo.LINE_LEFTCATCHWATER
+    YHS = CLineNo.LINE_RIGHTCATCHWATER
+    YMX = CLineNo.LINE_SURFACE
+    ZXX = CLineNo.LINE_DES
+    XJX = CLineNo.LINE_DES_SHOULDER
+End Enum
+''' <summary>
+''' 设计线、路肩设计线的线号, 取值同 CLineNo
+''' </summary>
+Public Enum LanviRioLinePointType
+    DESIGN = CLineNo.LINE_DES
+    SHOULDER = CLineNo.LINE_DES_SHOULDER
 End Enum
 End Namespace

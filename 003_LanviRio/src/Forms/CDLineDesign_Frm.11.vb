@@ -150,7 +150,7 @@ Namespace Forms
 #End Region
 
 #Region "工具条单击事件"
-        Private Sub tbrDesPara_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+        Private Sub tbrDesPara_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbrDesPara.ButtonClick
             Try
                 Me.Cursor = Cursors.WaitCursor
                 If e.Button Is tbbSymmetry Then
@@ -209,7 +209,7 @@ Namespace Forms
         ''' rows, then written back. Levels that still exist keep their values when the count
         ''' changes.
         ''' </summary>
-        Private Sub nudLeftFill_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub nudLeftFill_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudLeftFill.TextChanged
             If HaveSideSlope(nudLeftFill.Text) Then
                 If CInt(nudLeftFill.Text) <= SLOPE_MAXLEVEL Then
                     Dim strSlope As String
@@ -230,7 +230,7 @@ Namespace Forms
             End If
         End Sub
 
-        Private Sub nudRightFill_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub nudRightFill_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudRightFill.TextChanged
             If HaveSideSlope(nudRightFill.Text) Then
                 If CInt(nudRightFill.Text) <= SLOPE_MAXLEVEL Then
                     Dim strSlope As String
@@ -249,7 +249,7 @@ Namespace Forms
             End If
         End Sub
 
-        Private Sub nudLeftDig_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub nudLeftDig_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudLeftDig.TextChanged
             If HaveSideSlope(nudLeftDig.Text) Then
                 If CInt(nudLeftDig.Text) <= SLOPE_MAXLEVEL Then
                     Dim strSlope As String
@@ -268,7 +268,7 @@ Namespace Forms
             End If
         End Sub
 
-        Private Sub nudRightDig_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub nudRightDig_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudRightDig.TextChanged
             If HaveSideSlope(nudRightDig.Text) Then
                 If CInt(nudRightDig.Text) <= SLOPE_MAXLEVEL Then
                     Dim strSlope As String
@@ -483,7 +483,7 @@ Namespace Forms
             End Try
         End Sub
 
-        Private Sub lstPegs_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Private Sub lstPegs_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstPegs.MouseUp
             InitialTraPeg()
             SetDesParaCheckBox()
         End Sub
@@ -494,7 +494,7 @@ Namespace Forms
         ''' Records which button opened the shared menu. The current and all items then know whether
         ''' to save or delete. Symmetry and clear have no menu.
         ''' </summary>
-        Private Sub tbrDesPara_ButtonDropDown(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+        Private Sub tbrDesPara_ButtonDropDown(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbrDesPara.ButtonDropDown
             If e.Button Is tbbSymmetry Then
             ElseIf e.Button Is tbbDelete Then
                 intClickButton = ClickButton.DeleteButton

@@ -5,11 +5,10 @@ Namespace Forms
 Partial Public Class CDLineDesign_Frm
     Inherits System.Windows.Forms.UserControl
 
-    Private WithEvents dtbDes As DataTable
 
 #Region "载入事件"
     '点击页标签时，设置当前设定类型
-    Private Sub tabDParaItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabDParaItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDParaItem.Click
         ' Any exception while switching pages is swallowed, and the selected type keeps whatever
         ' value it had reached.
         Try
@@ -58,7 +57,7 @@ Partial Public Class CDLineDesign_Frm
         End Try
     End Sub
 
-    Private Sub tabSurface_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub tabSurface_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles tabSurface.Paint
         ' This matches the displayed tab caption, so renaming the tab turns off this input. Paint
         ' fires on every repaint, so SetRoadSurfaceInput runs again each time.
         If tabDParaItem.SelectedTab.Text.Trim.Equals("路拱") Then

@@ -248,7 +248,7 @@ Partial Public Class CDLineDesign_Frm
 
 #Region " 地面线工具条事件 "
 
-    Private Sub tbrPointButtons_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+    Private Sub tbrPointButtons_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbrPointButtons.ButtonClick
         If e.Button Is tbbAbHeight Then
             cmnuHeightMode.Show(tbrPointButtons, New Point(e.Button.Rectangle.Left, e.Button.Rectangle.Top + e.Button.Rectangle.Height))
 
@@ -722,7 +722,7 @@ Partial Public Class CDLineDesign_Frm
     End Sub
 
 
-    Private Sub dgGLinePoints_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgGLinePoints_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgGLinePoints.CurrentCellChanged
 
         Try
             If dtbTra.Rows.Count = 0 Then

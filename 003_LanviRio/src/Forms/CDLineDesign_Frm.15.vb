@@ -31,7 +31,7 @@ Partial Public Class CDLineDesign_Frm
    ''' committed first so that UpdatePoint reads the typed value, and then the row index is
    ''' restored.
    ''' </summary>
-   Private Sub dgGLinePoints_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+   Private Sub dgGLinePoints_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgGLinePoints.Leave
       Dim clmTemp As DataGridColumnStyle
       Try
          If ClickDgdType = TClickDgdType.DPOINTS_DGD Or dtbTra.Rows.Count = 0 Then Exit Sub
@@ -155,9 +155,9 @@ Partial Public Class CDLineDesign_Frm
       Catch
       End Try
    End Sub
-   Private Sub CDLineDesign_Frm_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+   Private Sub CDLineDesign_Frm_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Validated
    End Sub
-   Private Sub ucPaint_PointSelected(ByVal Point As NorvoVel.LanviRioComponent.CDataType.TTransectPoint)
+   Private Sub ucPaint_PointSelected(ByVal Point As NorvoVel.LanviRioComponent.CDataType.TTransectPoint) Handles ucPaint.PointSelected
       Try
          Select Case Point.OfLineID
             Case 0
@@ -189,7 +189,7 @@ Partial Public Class CDLineDesign_Frm
    ''' Writes a point dragged in the drawing back to its line. Ids 207, 201 and 202 only update and
    ''' save that line, with no area recalculation. Ids 0 and 220 also regenerate the design line.
    ''' </summary>
-   Private Sub ucPaint_PointMoved(ByVal Point As NorvoVel.LanviRioComponent.CDataType.TTransectPoint)
+   Private Sub ucPaint_PointMoved(ByVal Point As NorvoVel.LanviRioComponent.CDataType.TTransectPoint) Handles ucPaint.PointMoved
 
       Dim objPegCal As New CPegCalControl
       Dim blnHasRaise As Boolean
@@ -366,7 +366,7 @@ Partial Public Class CDLineDesign_Frm
    ''' is committed. A cell past the last row, such as index 5 in a 5-row table, is pulled back to
    ''' row 4.
    ''' </summary>
-   Private Sub dgDLinePoints_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+   Private Sub dgDLinePoints_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgDLinePoints.CurrentCellChanged
       Try
          If dtbDes.Rows.Count = 0 Then Exit Sub
          Dim rowNum As Integer
@@ -388,7 +388,7 @@ Partial Public Class CDLineDesign_Frm
    ''' Acts only when the design grid is the active one and has rows. The edit is committed before
    ''' UpdatePoint reads the row.
    ''' </summary>
-   Private Sub dgDLinePoints_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+   Private Sub dgDLinePoints_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgDLinePoints.Leave
       Dim clmTemp As DataGridColumnStyle
       Try
          If ClickDgdType = TClickDgdType.GPOINTS_DGD Or dtbDes.Rows.Count = 0 Then Exit Sub
@@ -494,20 +494,20 @@ Partial Public Class CDLineDesign_Frm
       pDataGrid.CurrentRowIndex = pDataGrid.CurrentCell.RowNumber
       Call UnSelectAll(pDataGrid)
    End Sub
-   Private Sub dgGLinePoints_EnterPress(ByVal keyData As System.Windows.Forms.Keys)
+   Private Sub dgGLinePoints_EnterPress(ByVal keyData As System.Windows.Forms.Keys) Handles dgGLinePoints.EnterPress
       Call DgdEnterPress(Me.dgGLinePoints, intGRowNum, keyData)
    End Sub
-   Private Sub dgDLinePoints_EnterPress(ByVal keyData As System.Windows.Forms.Keys)
+   Private Sub dgDLinePoints_EnterPress(ByVal keyData As System.Windows.Forms.Keys) Handles dgDLinePoints.EnterPress
       Call DgdEnterPress(Me.dgDLinePoints, intDRowNum, keyData)
    End Sub
-   Private Sub dgGLinePoints_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+   Private Sub dgGLinePoints_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgGLinePoints.MouseDown
       Call UnSelectAll(Me.dgDLinePoints)
       ' The active grid is set before SetButtonState so that the buttons reflect the newly clicked
       ' grid.
       Call SetGLineDgdBK()
       Call SetButtonState(objCurrPeg, ClickDgdType)
    End Sub
-   Private Sub dgDLinePoints_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+   Private Sub dgDLinePoints_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgDLinePoints.MouseDown
       Call UnSelectAll(Me.dgGLinePoints)
       Call SetDLineDgdBK()
       Call SetButtonState(objCurrPeg, ClickDgdType)

@@ -18,7 +18,7 @@ Partial Public Class CDLineDesign_Frm
     ''' <summary>
     ''' The peg is reinitialised on every tab click, before checking which tab is selected.
     ''' </summary>
-    Private Sub tabDesign_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabDesign_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDesign.Click
         InitialTraPeg()
         Select Case tabDesign.SelectedTab.Name
             Case "tabDesignCalc"
@@ -29,7 +29,7 @@ Partial Public Class CDLineDesign_Frm
         End Select
     End Sub
 
-    Private Sub ucPaint_UserPointsDrawed(ByVal Point As NorvoVel.LanviRioComponent.CDataType.TTransectPoint)
+    Private Sub ucPaint_UserPointsDrawed(ByVal Point As NorvoVel.LanviRioComponent.CDataType.TTransectPoint) Handles ucPaint.UserPointsDrawed
         Try
             ' After a drawn point, later button states follow the ground point grid.
             ClickDgdType = TClickDgdType.GPOINTS_DGD
@@ -44,7 +44,7 @@ Partial Public Class CDLineDesign_Frm
         End Try
     End Sub
 
-    Private Sub lstPegs_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lstPegs_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstPegs.MouseDown
         Try
             '注意：此项是Mouse_Down的时候触发，而在SelectedIndexChanged
             'Mouse_Down中，lstPegs.SelectedValue 存在，而且 lstPegs.SelectedValue.pegID=lstPegs.Items(lstPegs.SelectedIndex OBJ
@@ -243,7 +243,7 @@ Partial Public Class CDLineDesign_Frm
         End If
     End Sub
 
-    Private Sub btnLWall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnLWall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLWall.Click
         Dim lWallSection As New CKeepOutDustWall
         Dim myDesPoint As New CDesPoint
         Try
@@ -290,7 +290,7 @@ Partial Public Class CDLineDesign_Frm
         End Try
     End Sub
 
-    Private Sub btnRWall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRWall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRWall.Click
         Dim rWallSection As New CKeepOutDustWall
         Dim myDesPoint As New CDesPoint
         Try
@@ -334,7 +334,7 @@ Partial Public Class CDLineDesign_Frm
     ''' For a railroad project, the structure-layer tab and its four buttons are disabled. Any
     ''' project type other than railroad or road leaves them as they were.
     ''' </summary>
-    Private Sub tabDesignPara_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabDesignPara_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDesignPara.Validated
         If tabDParaItem.SelectedTab.Name = "tabStructureLayer" Then
             Select Case intCurrContractType
                 Case TProjectType.RAILROAD
@@ -432,7 +432,7 @@ Partial Public Class CDLineDesign_Frm
         End If
     End Sub
 
-    Private Sub cmnuiSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmnuiSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuiSelectAll.Click
         Call SelectLstAllItems()
     End Sub
 
@@ -541,24 +541,24 @@ Partial Public Class CDLineDesign_Frm
     ''' All four fill and dig grids share DoEnterPress, so navigation rules change for all of them
     ''' together.
     ''' </summary>
-    Private Sub dgdLeftFill_EnterPress(ByVal keyData As System.Windows.Forms.Keys)
+    Private Sub dgdLeftFill_EnterPress(ByVal keyData As System.Windows.Forms.Keys) Handles dgdLeftFill.EnterPress
         Call DoEnterPress(dgdLeftFill, keyData)
     End Sub
 
-    Private Sub dgdLeftDig_EnterPress(ByVal keyData As System.Windows.Forms.Keys)
+    Private Sub dgdLeftDig_EnterPress(ByVal keyData As System.Windows.Forms.Keys) Handles dgdLeftDig.EnterPress
         Call DoEnterPress(dgdLeftDig, keyData)
     End Sub
 
-    Private Sub dgdRightFill_EnterPress(ByVal keyData As System.Windows.Forms.Keys)
+    Private Sub dgdRightFill_EnterPress(ByVal keyData As System.Windows.Forms.Keys) Handles dgdRightFill.EnterPress
         Call DoEnterPress(dgdRightFill, keyData)
     End Sub
 
-    Private Sub dgdRightDig_EnterPress(ByVal keyData As System.Windows.Forms.Keys)
+    Private Sub dgdRightDig_EnterPress(ByVal keyData As System.Windows.Forms.Keys) Handles dgdRightDig.EnterPress
         Call DoEnterPress(dgdRightDig, keyData)
     End Sub
 #End Region
 
-    Private Sub ucPaint_MouseOnLine(ByVal SelectLines() As NorvoVel.LanviRioComponent.CDataType.TTransectLine)
+    Private Sub ucPaint_MouseOnLine(ByVal SelectLines() As NorvoVel.LanviRioComponent.CDataType.TTransectLine) Handles ucPaint.MouseOnLine
         Dim i As Integer, myStr As String
         Try
             If SelectLines Is Nothing Then
@@ -577,7 +577,7 @@ Partial Public Class CDLineDesign_Frm
 
 #Region "原始地面线的鼠标处理相关函数"
 
-    Private Sub EndUserDrawing_MouseMove(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EndUserDrawing_MouseMove(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDesignCalc.MouseMove, pnlPoints.MouseMove
         ' The drawing is ended only while user drawing is active. Otherwise mouse moves do nothing
         ' here.
         If ucPaint.UserDrawAble = True Then

@@ -35,7 +35,7 @@ Partial Public Class CDLineDesign_Frm
         COPY_ALLLINE = 3
     End Enum
 
-    Private Sub chkDesParaVaild_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkDesParaVaild_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDesParaVaild.Click
         SetDesParaCheckBox()
     End Sub
 
@@ -52,12 +52,12 @@ Partial Public Class CDLineDesign_Frm
         End If
     End Sub
 
-    Private Sub txtDLInnerPointHeight_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDLInnerPointHeight_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDLInnerPointHeight.TextChanged
 
     End Sub
 
 
-    Private Sub chkAutoCalcInnerFootPoint_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAutoCalcInnerFootPoint_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAutoCalcLInnerFootPoint.CheckedChanged
 
         ' Manual foot-point height is editable only while automatic calculation is off. Focus
         ' moves to the box so the user can type at once.
@@ -66,7 +66,7 @@ Partial Public Class CDLineDesign_Frm
 
     End Sub
 
-    Private Sub chkAutoCalcRFootPoint_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAutoCalcRFootPoint_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAutoCalcRInnerFootPoint.CheckedChanged
         ' This is the same rule for the right-hand foot point.
         txtDRInnerPointHeight.Enabled = Not chkAutoCalcRInnerFootPoint.Checked
         txtDRInnerPointHeight.Focus()
@@ -79,7 +79,7 @@ Partial Public Class CDLineDesign_Frm
     ''' line and dblAbHeight is the clicked absolute height. An offset of exactly 0 adds no point,
     ''' but the grids are still reloaded.
     ''' </summary>
-    Private Sub ucPaint_MouseDoubleClick(ByVal dblWidthToZero As Double, ByVal dblAbHeight As Double)
+    Private Sub ucPaint_MouseDoubleClick(ByVal dblWidthToZero As Double, ByVal dblAbHeight As Double) Handles ucPaint.MouseDoubleClick
         Dim rowNum As Integer
         Dim newTraPoint As New Entity.CTraPoint
         Dim newDesPoint As New Entity.CDesPoint

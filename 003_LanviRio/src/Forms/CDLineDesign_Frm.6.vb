@@ -410,7 +410,7 @@ Partial Public Class CDLineDesign_Frm
         End Select
     End Sub
 
-    Private Sub frmDesign_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmDesign_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' The tab control takes whatever width the peg list leaves.
         tabDesign.Width = Me.Width - lstPegs.Width
     End Sub

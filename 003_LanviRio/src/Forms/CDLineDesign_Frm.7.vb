@@ -318,7 +318,7 @@ Partial Public Class CDLineDesign_Frm
         End Try
     End Sub
 
-    Private Sub frmDLineDesign_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmDLineDesign_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any exception ends the load silently, leaving the later steps undone; for example,
         ' isSingleSelect stays False.
         Try
@@ -346,7 +346,7 @@ Partial Public Class CDLineDesign_Frm
     End Sub
 
 #Region "路面选择单元"
-    Private Sub rdoR2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdoR2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoR2.CheckedChanged
         If Me.rdoR2.Checked = True Then
             BindRoadTemplate()
             ' The type is set before SetOnlyPlus and SetLastText so that both see the new surface
@@ -362,7 +362,7 @@ Partial Public Class CDLineDesign_Frm
         End If
     End Sub
 
-    Private Sub rdoR3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdoR3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoR3.CheckedChanged
         If Me.rdoR3.Checked = True Then
             BindRoadTemplate()
             intCurrSurfaceType = TSurfaceType.THREE_SURFACE
@@ -374,7 +374,7 @@ Partial Public Class CDLineDesign_Frm
         End If
     End Sub
 
-    Private Sub rdoR4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdoR4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoR4.CheckedChanged
         If Me.rdoR4.Checked = True Then
             BindRoadTemplate()
             intCurrSurfaceType = TSurfaceType.FOUR_SURFACE
@@ -385,7 +385,7 @@ Partial Public Class CDLineDesign_Frm
             GetLastText(intCurrContractType, intCurrSurfaceType, intInputType)
         End If
     End Sub
-    Private Sub rdoXY_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdoXY_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoXY.CheckedChanged
         If Me.rdoXY.Checked Then
             intInputType = TInputType.XANDY
             ' If no surface radio is checked, only the input type changes and no layout is
@@ -405,7 +405,7 @@ Partial Public Class CDLineDesign_Frm
             GetLastText(intCurrContractType, intCurrSurfaceType, intInputType)
         End If
     End Sub
-    Private Sub rdoWH_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdoWH_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoWH.CheckedChanged
         If Me.rdoWH.Checked Then
             intInputType = TInputType.WIDTHANDGRADE
             If Me.rdoR2.Checked Then
@@ -426,7 +426,7 @@ Partial Public Class CDLineDesign_Frm
 #End Region
 
 #Region "铁路设置单元"
-    Private Sub rdoRailWH_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdoRailWH_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoRailWH.CheckedChanged
         If Me.rdoRailWH.Checked Then
             ' The labels read width and grade in this mode, and horizontal distance and elevation
             ' in the XY mode.
@@ -441,7 +441,7 @@ Partial Public Class CDLineDesign_Frm
         End If
     End Sub
 
-    Private Sub rdoRailXY_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdoRailXY_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoRailXY.CheckedChanged
         If Me.rdoRailXY.Checked Then
             Me.lblLRailwayWidth.Text = "平距"
             Me.lblLRailwayGrade.Text = "高程"

@@ -13,7 +13,7 @@ Partial Public Class CDLineDesign_Frm
 
     ''' <summary>
     ''' Writes the checked cross-section inputs of every listed design type to each peg in
-    ''' objCurrPegs and saves them. pDesParaType is a comma-separated list of enuDesMenu values. For
+    ''' objCurrPegs and saves them. pDesParaType is a comma-separated list of TDesParaType values. For
     ''' example, "1,4" gives two entries, handled in that order for every peg. Each entry must
     ''' convert through CInt, so a blank or non-numeric entry throws. A type listed twice is
     ''' validated, written and saved twice per peg.
@@ -47,32 +47,32 @@ Partial Public Class CDLineDesign_Frm
             ' all pegs unchanged. Settlement does nothing here. The retaining wall is never
             ' refused; only its empty type is taken.
             Select Case CInt(strDesParaTypes(i))
-                Case enuDesMenu.DESSURFACE
+                Case TDesParaType.DES_SURFACE
                     ' Exit Sub here returns before the progress bar is set and before
                     ' InitialDesPara runs.
                     If IsSaveSurface() = False Then Exit Sub
 
-                Case enuDesMenu.DESSIDESLOPE
+                Case TDesParaType.DES_SIDESLOPE
                     If IsSaveSideSlope() = False Then Exit Sub
 
-                Case enuDesMenu.DESSETTLE
+                Case TDesParaType.DES_STRUCTURELAYER
 
-                Case enuDesMenu.DESDRAIN
+                Case TDesParaType.DES_DRAIN
                     If IsSaveDrain() = False Then Exit Sub
                     ' Each empty type is read once from the form and then reused for every peg.
                     ' All selected stations get the same left, right or full emptiness, however
                     ' they differed before.
                     eDrainEmptyType = GetDrainEmptyType()
 
-                Case enuDesMenu.DESCATCHWATER
+                Case TDesParaType.DES_CATCHWATER
                     If IsSaveCatchWater() = False Then Exit Sub
                     eCatchWaterEmptyType = GetCatchWaterEmptyType()
 
-                Case enuDesMenu.DESSIDECHIMB
+                Case TDesParaType.DES_SIDECHIMB
                     If IsSaveSideChimb() = False Then Exit Sub
                     eSideChimbEmptyType = GetSideChimbEmptyType()
 
-                Case enuDesMenu.DESKEEPOUTWALL
+                Case TDesParaType.DES_KEEPOUTDUSTWALL
                     ' The wall's empty type is taken without any save check. Wall text that is not
                     ' a number only throws later, inside the write loop, after earlier pegs may
                     ' already be saved.
@@ -96,7 +96,7 @@ Partial Public Class CDLineDesign_Frm
                 ' peg. CType throws InvalidCastException if a peg's DesPara is the other kind, so
                 ' every peg must match the current contract type.
                 Select Case CInt(strDesParaTypes(j))
-                    Case enuDesMenu.DESSURFACE
+                    Case TDesParaType.DES_SURFACE
                         Select Case intCurrContractType
                             Case TProjectType.RAILROAD
                                 objRailSurface = CType(objTraPeg.DesPara, CRailDesignPara).RailSurface
@@ -328,7 +328,7 @@ Partial Public Class CDLineDesign_Frm
 
                                 End Select
                         End Select
-                    Case enuDesMenu.DESSIDESLOPE
+                    Case TDesParaType.DES_SIDESLOPE
                         Select Case intCurrContractType
                             Case TProjectType.RAILROAD
                                 objSideSlope = CType(objTraPeg.DesPara, CRailDesignPara).SideSlope
@@ -364,7 +364,7 @@ Partial Public Class CDLineDesign_Frm
                             End If
                         End With
 
-                    Case enuDesMenu.DESSETTLE
+                    Case TDesParaType.DES_STRUCTURELAYER
                         ' This branch tests the peg's own ContractType. A rail peg writes no
                         ' structure layer here but is still passed to SaveDesignPara below with
                         ' this type.
@@ -402,7 +402,7 @@ Partial Public Class CDLineDesign_Frm
                             objStructureLayer.IfCalDustShoulder = Me.chkCalcShoulder.Checked
                             objStructureLayer = Nothing
                         End If
-                    Case enuDesMenu.DESDRAIN
+                    Case TDesParaType.DES_DRAIN
                         Select Case intCurrContractType
                             Case TProjectType.RAILROAD
                                 objDrain = CType(objTraPeg.DesPara, CRailDesignPara).Drain
@@ -508,7 +508,7 @@ Partial Public Class CDLineDesign_Frm
                                 .LeftDtnGrade = CDbl(GetNotEmptyStr(Me.txtLeftDtnGrade.Text))
                             End If
                         End With
-                    Case enuDesMenu.DESCATCHWATER
+                    Case TDesParaType.DES_CATCHWATER
                         Select Case intCurrContractType
                             Case TProjectType.RAILROAD
                                 objCatchWater = CType(objTraPeg.DesPara, CRailDesignPara).CatchWater
@@ -572,7 +572,7 @@ Partial Public Class CDLineDesign_Frm
                                 .RSlopeGradeTopToCatch = CDbl(GetNotEmptyStr(Me.txtRGradeTopToCatch.Text))
                             End If
                         End With
-                    Case enuDesMenu.DESSIDECHIMB
+                    Case TDesParaType.DES_SIDECHIMB
                         Select Case intCurrContractType
                             Case TProjectType.RAILROAD
                                 objSideChimb = CType(objTraPeg.DesPara, CRailDesignPara).SideChimb
@@ -628,7 +628,7 @@ Partial Public Class CDLineDesign_Frm
                                 .ROuterHeight = CDbl(GetNotEmptyStr(txtSROuterHeight.Text))
                             End If
                         End With
-                    Case enuDesMenu.DESKEEPOUTWALL
+                    Case TDesParaType.DES_KEEPOUTDUSTWALL
                         Select Case intCurrContractType
                             Case TProjectType.RAILROAD
                                 objKeepOutWall = CType(objTraPeg.DesPara, CRailDesignPara).KeepOutDustWall

@@ -40,10 +40,10 @@ Partial Public Class CDLineDesign_Frm
     Private CopyStyle As TCopyStyle
 
     Private intClickButton As ClickButton
-    Private intCurrSurfaceType As LanviRio.Common.TSurfaceType
-    Private intCurrDesParaType As LanviRio.Common.TDesParaType
-    Private intCurrContractType As LanviRio.Common.TProjectType
-    Private intInputType As LanviRio.Common.TInputType
+    Private intCurrSurfaceType As Global.LanviRio.Common.TSurfaceType
+    Private intCurrDesParaType As Global.LanviRio.Common.TDesParaType
+    Private intCurrContractType As Global.LanviRio.Common.TProjectType
+    Private intInputType As Global.LanviRio.Common.TInputType
     ''' <summary>
     ''' An ArrayList holds its elements as Object, so every peg read from this list needs a cast
     ''' back to its entity type. A wrong element type fails only at run time, at the cast.
@@ -72,10 +72,10 @@ Partial Public Class CDLineDesign_Frm
     Private ClickDgdColor As Color
     '20091229 Add End
     '高度计算模式
-    Private HeightMode As LanviRio.Common.THeightMode
+    Private HeightMode As Global.LanviRio.Common.THeightMode
 
     '对中桩的高度进行操作
-    Private objCurrPeg As LanviRio.Entity.CTraPeg
+    Private objCurrPeg As Global.LanviRio.Entity.CTraPeg
     Private strRowNo As String
     'データ編集中(クリックされたか否か)の判断
     Private isValueChanged As Boolean
@@ -93,10 +93,10 @@ Partial Public Class CDLineDesign_Frm
 
     '导入导出文件格式
     '在窗体的入力验证中使用
-    Private FileFormat As LanviRio.Common.TFileFormat
+    Private FileFormat As Global.LanviRio.Common.TFileFormat
 
     '横断图形作成の移動/\の判断
-    Private ExtendType As LanviRio.Common.TDesCrossTraType
+    Private ExtendType As Global.LanviRio.Common.TDesCrossTraType
 
 #End Region
 
@@ -152,6 +152,20 @@ Partial Public Class CDLineDesign_Frm
 #Region "デザイナーサポートの変数"
     ' I.Windows フォーム デザイナーでの変更を要求します。
     Private components As System.ComponentModel.IContainer
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        '计算、文件处理对象与辅助对话框
+        CDesCalc = New ControlCls.CDesLineCalControl
+        CTraControl = New CTraDataFileControl
+        objCurrPegs = New ArrayList
+        objCopyTraPeg = New Entity.CTraPeg
+        dtbArea = New DataTable
+        frmGLineRange = New CGLineRange_Frm
+        frmiListBox = New CListBox_Frm
+        frmExtendType = New CExtendType_Frm
+    End Sub
 #End Region
 
 #Region "Windows フォーム デザイナーで生成されたコード "

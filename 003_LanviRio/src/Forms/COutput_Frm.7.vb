@@ -399,6 +399,8 @@ Partial Public Class COutput_Frm
         Me.cboGraphTheme.SelectedIndex = 0
         '初始化图形坡底坡顶线号
         Call InitLine()
+        '装载上次保存的图形设置
+        Call LoadPicIni()
     End Sub
 
     Private Sub COutput_Frm_Validated(sender As Object, e As System.EventArgs)

@@ -218,6 +218,15 @@ Namespace Forms
         End Class
 
         ''' <summary>
+        ''' 图形设置、报表表头表尾的缺省项；各缺省值写在读取 LanviRio.ini 的调用处。
+        ''' </summary>
+        Private Class CPicDefaultOption
+        End Class
+
+        Private Class CReportDefaultOption
+        End Class
+
+        ''' <summary>
         ''' Each name here has a matching constant of the same member name in CReportId.
         ''' CHANGE1/CHANGE2 and OLD1 to OLD3 differ only by their trailing digit, so renaming one
         ''' should keep the others distinct.

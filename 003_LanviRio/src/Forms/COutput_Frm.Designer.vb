@@ -1503,5 +1503,66 @@ Partial Class COutput_Frm
 
   End Sub
 
+    'InitializeComponent 创建、其它部分未声明的控件
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents tabpOutDrawing As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents tabpByLine As System.Windows.Forms.TabPage
+    Friend WithEvents lblEndCLine As System.Windows.Forms.Label
+    Friend WithEvents lblBeginCLine As System.Windows.Forms.Label
+    Friend WithEvents tabpByDate As System.Windows.Forms.TabPage
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents lblDrawScale As System.Windows.Forms.Label
+    Friend WithEvents lblDrawing As System.Windows.Forms.Label
+    Friend WithEvents tabpOutReport As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents tabTableSelectLine As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents tabpPageSet As System.Windows.Forms.TabPage
+    Friend WithEvents tabPageSet As System.Windows.Forms.TabControl
+    Friend WithEvents tabGraphPageSet As System.Windows.Forms.TabPage
+    Friend WithEvents gbGraph As System.Windows.Forms.GroupBox
+    Friend WithEvents lblGraphName As System.Windows.Forms.Label
+    Friend WithEvents lblunitHead As System.Windows.Forms.Label
+    Friend WithEvents lblChecker As System.Windows.Forms.Label
+    Friend WithEvents lblDrawer As System.Windows.Forms.Label
+    Friend WithEvents lblReview As System.Windows.Forms.Label
+    Friend WithEvents btnGraphDefault As System.Windows.Forms.Button
+    Friend WithEvents lblProName As System.Windows.Forms.Label
+    Friend WithEvents btnDesColor As System.Windows.Forms.Button
+    Friend WithEvents btnCurColor As System.Windows.Forms.Button
+    Friend WithEvents btnPreColor As System.Windows.Forms.Button
+    Friend WithEvents lblDesLine As System.Windows.Forms.Label
+    Friend WithEvents lblCurLine As System.Windows.Forms.Label
+    Friend WithEvents lblPreLine As System.Windows.Forms.Label
+    Friend WithEvents lblTraLine As System.Windows.Forms.Label
+    Friend WithEvents btnTraColor As System.Windows.Forms.Button
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents tabReprotPagSet As System.Windows.Forms.TabPage
+    Friend WithEvents gbReport As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPageFoot As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPageBrow As System.Windows.Forms.GroupBox
+    Friend WithEvents picLineColor As System.Windows.Forms.PictureBox
+    Friend WithEvents pnlPegRange As System.Windows.Forms.Panel
+    Friend WithEvents gbPegRange As System.Windows.Forms.GroupBox
+    Friend WithEvents lblEndPeg As System.Windows.Forms.Label
+    Friend WithEvents lblBeginPeg As System.Windows.Forms.Label
+    Friend WithEvents gbOutputDataType As System.Windows.Forms.GroupBox
+
 End Class
 End Namespace

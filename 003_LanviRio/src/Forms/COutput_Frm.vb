@@ -45,6 +45,139 @@ Partial Public Class COutput_Frm
 
 #Region "重载窗体事件"
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+
+        '四种线的钢笔和图形、报表两个操作器
+        TraPen = New System.Drawing.Pen(Drawing.Color.Red)
+        PrePen = New System.Drawing.Pen(Drawing.Color.Green)
+        CurPen = New System.Drawing.Pen(Drawing.Color.Blue)
+        DesPen = New System.Drawing.Pen(Drawing.Color.Black)
+        mobjPicOperate = New CTabeleOperate
+        mobjTableOperate = New CTabeleOperate
+        misUpdateTree = True
+
+        AddHandler Me.Load, AddressOf COutput_Frm_Load
+        AddHandler Me.Validated, AddressOf COutput_Frm_Validated
+        AddHandler btnOutOk.Click, AddressOf btnOutOk_Click
+        AddHandler tabOutType.SelectedIndexChanged, AddressOf tabOutType_SelectedIndexChanged
+        AddHandler treProject.AfterSelect, AddressOf treProject_AfterSelect
+        AddHandler treProject.AfterCheck, AddressOf treProject_AfterCheck
+        AddHandler treProject.DoubleClick, AddressOf treProject_DoubleClick
+        AddHandler cboBeginPeg.SelectedIndexChanged, AddressOf cboBeginPeg_SelectedIndexChanged
+        AddHandler cboEndPeg.SelectedIndexChanged, AddressOf cboBeginPeg_SelectedIndexChanged
+        AddHandler CboTableBeginLine.SelectedIndexChanged, AddressOf CboTableBeginLine_SelectedIndexChanged
+        AddHandler CboTableEndLine.SelectedIndexChanged, AddressOf CboTableBeginLine_SelectedIndexChanged
+        AddHandler CboReport.SelectedIndexChanged, AddressOf CboReport_SelectedIndexChanged
+        AddHandler tabTableSelectLine.SelectedIndexChanged, AddressOf TableLineDate_Changed
+        AddHandler dtpTableBeginDate.ValueChanged, AddressOf TableLineDate_Changed
+        AddHandler dtpTableEndDate.ValueChanged, AddressOf TableLineDate_Changed
+        AddHandler cboTraWidth.SelectedIndexChanged, AddressOf cboLineWidth_SelectedIndexChanged
+        AddHandler cboPreWidth.SelectedIndexChanged, AddressOf cboLineWidth_SelectedIndexChanged
+        AddHandler cboCurWidth.SelectedIndexChanged, AddressOf cboLineWidth_SelectedIndexChanged
+        AddHandler cboDesWidth.SelectedIndexChanged, AddressOf cboLineWidth_SelectedIndexChanged
+        AddHandler picTraLine.Paint, AddressOf picLine_Paint
+        AddHandler picPreLine.Paint, AddressOf picLine_Paint
+        AddHandler picCurLine.Paint, AddressOf picLine_Paint
+        AddHandler picDesLine.Paint, AddressOf picLine_Paint
+    End Sub
+
+    ''' <summary>
+    ''' 0 图形输出，1 报表输出，2 页面设置；确定按钮按 CurTabIndex 输出。
+    ''' </summary>
+    Private Sub tabOutType_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+        Try
+            CurTabIndex = tabOutType.SelectedIndex
+            InitWindows()
+            Select Case CurTabIndex
+                Case 0
+                    '图形输出：桩号取自选中的分项工程
+                    If treProject.SelectedNode IsNot Nothing AndAlso treProject.SelectedNode.Parent IsNot Nothing Then
+                        ShowOneSubContract(treProject.SelectedNode.Parent.Tag, treProject.SelectedNode.Tag)
+                    Else
+                        ClearPicSet()
+                    End If
+                Case 1
+                    '报表输出：桩号取自勾选的分项工程
+                    Dim lobjChecked As TreeNode = Nothing
+                    For Each lobjContract As TreeNode In treProject.Nodes
+                        For Each lobjSub As TreeNode In lobjContract.Nodes
+                            If lobjChecked Is Nothing AndAlso lobjSub.Checked Then lobjChecked = lobjSub
+                        Next
+                    Next
+                    If lobjChecked Is Nothing Then
+                        ClearTableSet()
+                    Else
+                        treProject_AfterCheck(treProject, New TreeViewEventArgs(lobjChecked))
+                    End If
+            End Select
+        Catch ex As Exception
+            MsgBox("frmOutput:tabOutType_SelectedIndexChanged" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
+        End Try
+    End Sub
+
+    Private Sub CboReport_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+        '装载所选报表的表头表尾
+        LoadReportIni()
+        LoadReportCaption()
+    End Sub
+
+    ''' <summary>
+    ''' 报表按施工线日期（第二页）或按线号取施工线。
+    ''' </summary>
+    Private Sub TableLineDate_Changed(sender As Object, e As System.EventArgs)
+        mobjTableOperate.SortLineByDate = (tabTableSelectLine.SelectedIndex = 1)
+        If dtpTableBeginDate.Value > dtpTableEndDate.Value Then
+            mobjTableOperate.LineBeginDate = dtpTableEndDate.Value.Date
+            mobjTableOperate.LineEndDate = dtpTableBeginDate.Value.Date
+        Else
+            mobjTableOperate.LineBeginDate = dtpTableBeginDate.Value.Date
+            mobjTableOperate.LineEndDate = dtpTableEndDate.Value.Date
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 线宽下拉框（加粗、粗、中粗、细）：打印线宽与预览笔宽。
+    ''' </summary>
+    Private Sub cboLineWidth_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+        Dim lsngPrint As Single
+        Dim lsngShow As Single
+        Select Case CType(sender, ComboBox).SelectedIndex
+            Case 0
+                lsngPrint = CPrintLineWidth.Very_Bold : lsngShow = TDisplayLineWidth.Very_Bold
+            Case 1
+                lsngPrint = CPrintLineWidth.Bold : lsngShow = TDisplayLineWidth.Bold
+            Case 2
+                lsngPrint = CPrintLineWidth.Mid_Bold : lsngShow = TDisplayLineWidth.Mid_Bold
+            Case 3
+                lsngPrint = CPrintLineWidth.Fine : lsngShow = TDisplayLineWidth.Fine
+            Case Else
+                Exit Sub
+        End Select
+        If sender Is cboTraWidth Then
+            PrintTraLineWidth = lsngPrint : TraPen.Width = lsngShow : picTraLine.Refresh()
+        ElseIf sender Is cboPreWidth Then
+            PrintPreLineWidth = lsngPrint : PrePen.Width = lsngShow : picPreLine.Refresh()
+        ElseIf sender Is cboCurWidth Then
+            PrintCurLineWidth = lsngPrint : CurPen.Width = lsngShow : picCurLine.Refresh()
+        ElseIf sender Is cboDesWidth Then
+            PrintDesLineWidth = lsngPrint : DesPen.Width = lsngShow : picDesLine.Refresh()
+        End If
+    End Sub
+
+    Private Sub picLine_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs)
+        If sender Is picTraLine Then
+            DrawingLineType(e.Graphics, TraPen)
+        ElseIf sender Is picPreLine Then
+            DrawingLineType(e.Graphics, PrePen)
+        ElseIf sender Is picCurLine Then
+            DrawingLineType(e.Graphics, CurPen)
+        ElseIf sender Is picDesLine Then
+            DrawingLineType(e.Graphics, DesPen)
+        End If
+    End Sub
+
 #End Region
 
 #Region "共有方法"

@@ -152,9 +152,9 @@ Module modMain
             With frmImage
                 ' Image.FromFile throws if the splash image is missing, and startup then ends
                 ' through the Catch.
-                .Width = Drawing.Image.FromFile(Application.StartupPath & "\PICTURE\StartLogo.JPG").Width
-                .Height = Drawing.Image.FromFile(Application.StartupPath & "\PICTURE\StartLogo.JPG").Height
-                .BackgroundImage = Drawing.Image.FromFile(Application.StartupPath & "\PICTURE\StartLogo.JPG")
+                .Width = Drawing.Image.FromFile(Application.StartupPath & "/PICTURE/StartLogo.JPG").Width
+                .Height = Drawing.Image.FromFile(Application.StartupPath & "/PICTURE/StartLogo.JPG").Height
+                .BackgroundImage = Drawing.Image.FromFile(Application.StartupPath & "/PICTURE/StartLogo.JPG")
                 .ShowInTaskbar = False
                 .FormBorderStyle = FormBorderStyle.None
                 .StartPosition = FormStartPosition.CenterScreen

@@ -23,6 +23,8 @@ Namespace LanviRioComponent
          缇 = 1          '缇：用于Twips
          象素 = 2          '像素（96DPI/72=0.9524毫米）
          英寸 = 3         '1英寸=2.54厘米
+         m = 米
+         dM = 米
       End Enum
 
       ''' <summary>
@@ -40,6 +42,13 @@ Namespace LanviRioComponent
          PriTraDataReport1 = 8     '施工便道横断面土方量计算表
          PriTraDataReport2 = 9     '施工便桥横断面土方量计算表
          PriTraDataReport3 = 10    '施工通道横断面土方量计算表
+         DigitalReport = DigAmountReport
+         FillReport = FillAmountReport
+         ProChangReportA = ProChangeReport1
+         ProChangReportB = ProChangeReport2
+         PriTraReport1 = PriTraDataReport1
+         PriTraReport2 = PriTraDataReport2
+         PriTraReport3 = PriTraDataReport3
       End Enum
 
       ''' <summary>

@@ -8,11 +8,16 @@ End Enum
 Public Enum TShape
     SQUARE = 0
     CIRCLE = 1
+    tsquare = SQUARE
+    Ellipse = CIRCLE
 End Enum
 
 Public Enum THMode
     AbHeight = 0
     HeightToZero = 1
+    TH_ABH = AbHeight
+    hmAbH = AbHeight
+    HMAutoFit = HeightToZero
 End Enum
 
 Public Class UDNumTextBox

@@ -474,7 +474,7 @@ Partial Public Class ucDataReport
     ''' Enlarges the preview by a tenth of the current scale, rounded to a whole percent: 100%
     ''' becomes 110%, and 110% becomes 121%. The box text and the zoom applied use the same value.
     ''' </summary>
-    Private Sub mnuZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuZoomOut.Click
         Try
             Dim Ratio As Single
             Ratio = GetZoomScale(Me.cboZoom.Text) * 100
@@ -490,7 +490,7 @@ Partial Public Class ucDataReport
     ''' Shrinks by a tenth, rounded to a whole percent, and never below 10%. For example, 100%
     ''' becomes 90%, and 11% becomes 10%.
     ''' </summary>
-    Private Sub mnuZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuZoomIn.Click
         Try
             Dim Ratio As Single
             Ratio = GetZoomScale(Me.cboZoom.Text) * 100
@@ -508,7 +508,7 @@ Partial Public Class ucDataReport
     ''' <summary>
     ''' The fit mode is named by the same text in Zoom and in cboZoom.
     ''' </summary>
-    Private Sub mnuZoomFit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuZoomFit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuZoomFit.Click
         Try
             Zoom("整页")
             Me.cboZoom.Text = "整页"
@@ -517,7 +517,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub mnuFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFirstPage.Click
         Try
             GoPage(1)
             Me.mnuPrePage.Enabled = False
@@ -527,7 +527,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub mnuLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLastPage.Click
         Try
             ' The last page is PageTotal_A, as set by InitialPagesAndCombox.
             GoPage(PageTotal_A)
@@ -538,7 +538,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub mnuPrePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPrePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrePage.Click
         Try
             ' Previous is disabled in advance when the move lands on page 1. Moving back always
             ' leaves a next page, so Next is re-enabled.

@@ -4,7 +4,6 @@ Namespace LanviRioComponent
 Partial Public Class ucDataReport
     Inherits System.Windows.Forms.UserControl
 
-    Public Property CurZoomScale As Single
 
 #Region " Windows 窗体设计器生成的代码 "
 
@@ -18,7 +17,7 @@ Partial Public Class ucDataReport
     Private ClickPaintPos As Point
     Private PrintCount, PrintAmountCount As Integer
 
-    Private Sub mnuNextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNextPage.Click
         Try
             If PageCurNo_A + 1 = PageTotal_A Then
                 mnuNextPage.Enabled = False
@@ -33,7 +32,7 @@ Partial Public Class ucDataReport
     End Sub
 
   
-    Private Sub mnuPrintCurPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPrintCurPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrintCurPage.Click
         ' The -1 markers select current-page mode in PrintPage, with one copy.
         BeginPageNo = -1
         EndPageNo = -1
@@ -41,7 +40,7 @@ Partial Public Class ucDataReport
         pdocDrawOutput.Print()
     End Sub
 
-    Private Sub ucDrawingOutput_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ucDrawingOutput_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             picPaper.Parent = pnlPaper
             ' Fit-page zoom is applied only when the report was initialised before the control
@@ -58,13 +57,13 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub ucDataReport_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ucDataReport_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' This puts the button's right edge at the centre of the control.
         btnClose.Left = Me.Width / 2 - btnClose.Width
     End Sub
 
 
-    Private Sub picPaper_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub picPaper_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picPaper.Paint
         If Initialed = True Then
             e.Graphics.PageUnit = GraphicsUnit.Millimeter
             GraphicPaper = e.Graphics
@@ -75,7 +74,7 @@ Partial Public Class ucDataReport
         End If
     End Sub
 
-    Private Sub picPaper_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picPaper_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picPaper.MouseMove
         Try
             If e.Button = MouseButtons.Right Then
                 ' The context menu is attached on MouseDown and removed once the mouse moves. A
@@ -99,7 +98,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub picPaper_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picPaper_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picPaper.MouseDown
         If e.Button = MouseButtons.Right Then
             picPaper.ContextMenu = cmnuRightClick
             pnlPaper.ContextMenu = cmnuRightClick
@@ -110,11 +109,11 @@ Partial Public Class ucDataReport
         End If
     End Sub
 
-    Private Sub picPaper_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picPaper_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picPaper.MouseUp
         picPaper.Cursor = Cursors.Arrow
     End Sub
 
-    Private Sub btnPrinter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPrinter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrinter.Click
         Try
             Me.frmPrintDialog.ucpdlgPrinter.PrinterSet = Common.PrintingSet_A
             Me.frmPrintDialog.ucpdlgPrinter.isReportForTextSet = True
@@ -140,7 +139,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub cboZoom_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboZoom_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboZoom.SelectedIndexChanged
         ' Before initialisation the page bounds and zoom are not ready, so a zoom change is
         ' ignored.
         If Initialed = True Then 'picPaper_Paint事件需要用到CurZoomScale 变量
@@ -148,7 +147,7 @@ Partial Public Class ucDataReport
         End If
     End Sub
 
-    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
         Try
             Me.frmPrintSet.MaxPage = PageTotal_A
             Me.frmPrintSet.Text = "选择打印页面"
@@ -181,7 +180,7 @@ Partial Public Class ucDataReport
     ''' GoPage only sets SelectedIndex, so this handler is the single place that updates PageCurNo_A
     ''' and the label. The index is 0-based and pages are 1-based.
     ''' </summary>
-    Private Sub cboPage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboPage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPage.SelectedIndexChanged
         Try
             PageCurNo_A = cboPage.SelectedIndex + 1
             If PageCurNo_A = PageTotal_A Then '到了末尾
@@ -204,14 +203,14 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         RaiseEvent ClosePreview()
 
     End Sub
-    Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
         RaiseEvent SaveAsExcel()
     End Sub
-    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
         Try
             ' GoPage raises cboPage_SelectedIndexChanged, which resets all navigation states
             ' afterwards. The settings made here are then overwritten.
@@ -227,7 +226,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub btnLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLastPage.Click
         Try
             GoPage(PageTotal_A)
             btnNext.Enabled = False
@@ -237,7 +236,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub btnPre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPre.Click
         Try
             If PageCurNo_A - 1 = 1 Then
                 btnPre.Enabled = False
@@ -253,7 +252,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub btnFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFirstPage.Click
         Try
             GoPage(1)
             btnPre.Enabled = False
@@ -263,7 +262,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub pdocDrawOutput_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub pdocDrawOutput_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles pdocDrawOutput.PrintPage
         Try
             Application.DoEvents()
             ' Printing draws in millimetres while the preview draws in pixels, so StartDrawing
@@ -307,7 +306,7 @@ Partial Public Class ucDataReport
         End Try
     End Sub
 
-    Private Sub pdocDrawOutput_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
+    Private Sub pdocDrawOutput_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles pdocDrawOutput.BeginPrint
         pdocDrawOutput.DocumentName = ""
         ' PrintDocument raises BeginPrint before the first PrintPage, so the counters are reset
         ' here for every job.
@@ -315,7 +314,7 @@ Partial Public Class ucDataReport
         PrintAmountCount = PrintAmount
     End Sub
 
-    Private Sub pdocDrawOutput_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
+    Private Sub pdocDrawOutput_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles pdocDrawOutput.EndPrint
         ' Resetting the markers makes the next job default to the current page unless a dialog
         ' sets a range again.
         BeginPageNo = -1

@@ -55,6 +55,20 @@ Partial Public Class ucDataReport
     Friend WithEvents tipInfo As System.Windows.Forms.ToolTip
     Friend WithEvents btnSave As System.Windows.Forms.Button
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        frmPrintSet = New frmBeforePrintSet
+        frmPrintDialog = New frmPrintDialog
+    End Sub
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso Not (components Is Nothing) Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.pnlPaper = New System.Windows.Forms.Panel

@@ -60,7 +60,7 @@ Partial Public Class ucDrawingOutput
     Friend WithEvents btnLastPage As System.Windows.Forms.Button
     Friend WithEvents picPaperShadow As System.Windows.Forms.PictureBox
 
-    Private Sub cboPage_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cboPage_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboPage.KeyDown
         Try
             If e.KeyCode = Keys.Enter AndAlso (Not TransectPage Is Nothing) Then
                 ' The box holds a 1-based page number, but PageCurNo_A is 0-based. Text that is
@@ -88,7 +88,7 @@ Partial Public Class ucDrawingOutput
     ''' <summary>
     ''' 打印
     ''' </summary>
-    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
         Try
             If Not TransectPage Is Nothing Then
                 frmBeforePrintSet.MaxPage = TransectPage.Length
@@ -126,7 +126,7 @@ Partial Public Class ucDrawingOutput
     ''' <remarks>
     ''' 每个测段存为一个文件，包括在内的所有断面
     ''' </remarks>
-    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
             If Not TransectPage Is Nothing Then
                 frmBeforePrintSet.MaxPage = TransectPage.Length
@@ -164,7 +164,7 @@ Partial Public Class ucDrawingOutput
     ''' <summary>
     ''' 打印当前页面
     ''' </summary>
-    Private Sub pdocDrawOutput_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub pdocDrawOutput_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles pdocDrawOutput.PrintPage
         ' Called once per printed sheet. Each copy prints the whole range before the next copy
         ' starts. Example: begin 0, end 2, amount 2 prints pages 1,2,3,1,2,3, and DocumentName
         ' becomes (2-0+1)*2 = 6.
@@ -211,14 +211,14 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub pdocDrawOutput_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
+    Private Sub pdocDrawOutput_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles pdocDrawOutput.BeginPrint
         pdocDrawOutput.DocumentName = ""
         ' Resets the counters for each job. In current-page mode PrintCount is never read.
         PrintCount = PrintBeginNo - 1
         PrintAmountCount = PrintAmount
     End Sub
 
-    Private Sub pdocDrawOutput_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
+    Private Sub pdocDrawOutput_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles pdocDrawOutput.EndPrint
         ' Returns to current-page mode and puts back the page number shown on screen, because
         ' range printing overwrote TableInfo_A.CurPage and ReportNo.
         PrintBeginNo = -1

@@ -15,7 +15,6 @@ Partial Public Class ucDrawingOutput
     ''' <summary>
     ''' Used in the layout as a 25 mm column width.
     ''' </summary>
-    Private Const MaxTextHeight As Single = 25.0# 'mm  
 
     ''' <summary>
     ''' Draws the 210 x 24 mm title block in the bottom-right corner of PageFrameRect. PageFrame

@@ -14,7 +14,6 @@ Namespace LanviRioComponent
 #End Region
 
 #Region "全局变量定义"
-        Private Const MaxTextHeight = 25.0! '文字的宽度
 #End Region
         ''' <summary>
         ''' 产生图框样式。

@@ -9,7 +9,6 @@ Imports NorvoVel.LanviRioComponent.CDataType
 Imports NorvoVel.LanviRioComponent.ucDataOutput
 
 Imports NorvoVel.LanviRioComponent.ucDrawingOutput.TFrameOfDWG
-Imports NorvoVel.LanviRioComponent.ucDrawingOutput.CSaveToDWG
 
 Namespace LanviRioComponent
 Partial Public Class ucDrawingOutput

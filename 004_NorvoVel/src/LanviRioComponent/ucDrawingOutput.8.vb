@@ -9,7 +9,7 @@ Partial Public Class ucDrawingOutput
     Partial Private Class CSaveToDWG
         '调用DLL导出DWG函数
         '开始记录数据
-        Private Declare Function startdwg Lib "dwg.dll" (ByVal Name As String) As Integer
+        Private Declare Function startdwg Lib "dwg.dll" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal Name As String) As Integer
         Private Declare Sub enddwg Lib "dwg.dll" () '结束记录数据，关闭文件
         Private Declare Sub wsolid Lib "dwg.dll" (ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double)
         Private Declare Sub chgcolor Lib "dwg.dll" (ByVal x1 As Integer) '改变颜色
@@ -34,7 +34,7 @@ Partial Public Class ucDrawingOutput
 
         Private Declare Sub cltextset Lib "dwg.dll" ()
 
-        Private Declare Sub setlayer Lib "dwg.dll" (ByVal layname As String, ByVal color As Integer, ByVal linetype As Integer)
+        Private Declare Sub setlayer Lib "dwg.dll" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal layname As String, ByVal color As Integer, ByVal linetype As Integer)
 
         '生成多边形
         Private Declare Sub setplinew Lib "dwg.dll" (ByVal sw As Double, ByVal ew As Double) '设指后写入的多边线高度
@@ -57,7 +57,7 @@ Partial Public Class ucDrawingOutput
         Private Declare Function getbasex Lib "dwg.dll" () As Double
         Private Declare Function getbasey Lib "dwg.dll" () As Double
         '文本
-        Private Declare Sub wtext1 Lib "dwg.dll" (ByVal x As Double, ByVal y As Double, ByVal text As String, ByVal dqx As Double, ByVal dqy As Double)
+        Private Declare Sub wtext1 Lib "dwg.dll" (ByVal x As Double, ByVal y As Double, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal text As String, ByVal dqx As Double, ByVal dqy As Double)
 
         Private StrFilenName_A As String = ""
         Public Property FileNameOfDWG() As String

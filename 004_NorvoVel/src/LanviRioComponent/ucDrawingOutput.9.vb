@@ -289,7 +289,6 @@ Namespace LanviRioComponent
 
             End Function
 
-            Dim DrawScale_A As Double = 1
         End Class
 
         Public Structure TFrameOfDWG

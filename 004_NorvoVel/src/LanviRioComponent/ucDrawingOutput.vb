@@ -6,6 +6,40 @@ Namespace LanviRioComponent
 Partial Public Class ucDrawingOutput
     Inherits System.Windows.Forms.UserControl
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        frmBeforePrintSet = New frmBeforePrintSet
+    End Sub
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso Not (components Is Nothing) Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+    Private GraphicPaper As Graphics
+    Private ClickPaintPos As Point
+    Friend WithEvents pnlTools As System.Windows.Forms.Panel
+    Friend WithEvents btnSave As System.Windows.Forms.Button
+    Friend WithEvents cboZoom As System.Windows.Forms.ComboBox
+    Friend WithEvents btnPrinter As System.Windows.Forms.Button
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents btnPrint As System.Windows.Forms.Button
+    Friend WithEvents cmnuClickRight As System.Windows.Forms.ContextMenu
+    Friend WithEvents mnuZoom As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuZoomOut As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuZoomIn As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuZoomFit As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPrintCurPage As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSaveCurPage As System.Windows.Forms.MenuItem
+    Friend WithEvents tipInfo As System.Windows.Forms.ToolTip
+
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.pdocDrawOutput = New System.Drawing.Printing.PrintDocument
@@ -454,7 +488,7 @@ Partial Public Class ucDrawingOutput
         End With
     End Sub
 
-    Private Sub ucDrawingOutput_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ucDrawingOutput_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         picPaper.Parent = pnlPaper
 
         If Initialed Then
@@ -474,19 +508,19 @@ Partial Public Class ucDrawingOutput
         End If
     End Sub
 
-    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         RaiseEvent ClosePreview()
     End Sub
 
     ''' <summary>
     ''' Places the close button's right edge at the horizontal centre of the control.
     ''' </summary>
-    Private Sub ucDrawingOutput_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ucDrawingOutput_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         '自动调整关闭按钮的位置
         btnClose.Left = Me.Width / 2 - btnClose.Width
     End Sub
 
-    Private Sub picPaper_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub picPaper_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picPaper.Paint
         '开始绘制断面 
         GraphicPaper = e.Graphics
         ' Pixel units keep drawing coordinates in step with the picture box size.
@@ -496,7 +530,7 @@ Partial Public Class ucDrawingOutput
     End Sub
 
 
-    Private Sub picPaper_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picPaper_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picPaper.MouseMove
         Dim posCursor As Point
         Try
             If e.Button = MouseButtons.Right Then
@@ -525,7 +559,7 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub picPaper_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picPaper_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picPaper.MouseDown
         If e.Button = MouseButtons.Right Then
             picPaper.ContextMenu = cmnuClickRight
             pnlPaper.ContextMenu = cmnuClickRight
@@ -537,11 +571,11 @@ Partial Public Class ucDrawingOutput
     End Sub
 
 
-    Private Sub picPaper_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picPaper_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picPaper.MouseUp
         picPaper.Cursor = Cursors.Arrow
     End Sub
 
-    Private Sub mnuZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuZoomOut.Click
         Try
             Dim zoomscale As Single
             zoomscale = GetZoomScale(cboZoom.Text) * 100
@@ -555,7 +589,7 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub mnuZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuZoomIn.Click
         Try
             Dim zoomscale As Single
             zoomscale = GetZoomScale(cboZoom.Text) * 100
@@ -570,7 +604,7 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub mnuZoomFit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuZoomFit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuZoomFit.Click
         Try
             Zoom("整页")
             cboZoom.Text = "整页"
@@ -580,11 +614,11 @@ Partial Public Class ucDrawingOutput
 
     End Sub
 
-    Private Sub mnuFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFirstPage.Click
         GoPage(0)
     End Sub
 
-    Private Sub mnuLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLastPage.Click
         Try
             If TransectPage Is Nothing Then Exit Sub
             ' Without pages there is no last page to go to.
@@ -594,7 +628,7 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub mnuPrePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPrePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrePage.Click
         Try
             ' Keeps the menu from moving before the first page.
             If PageCurNo_A > 0 Then GoPage(PageCurNo_A - 1)
@@ -603,7 +637,7 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub mnuNextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNextPage.Click
         Try
             If TransectPage Is Nothing Then Exit Sub
             If PageCurNo_A <= TransectPage.GetUpperBound(0) Then GoPage(PageCurNo_A + 1)
@@ -612,7 +646,7 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub mnuPrintCurPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPrintCurPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrintCurPage.Click
         ' These fields must be set before Print(), which raises the document's page-printing
         ' events during the call.
         PrintBeginNo = -1
@@ -621,35 +655,35 @@ Partial Public Class ucDrawingOutput
         pdocDrawOutput.Print()
     End Sub
 
-    Private Sub mnuSaveCurPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSaveCurPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveCurPage.Click
         SaveToDwg(PageCurNo_A, PageCurNo_A)
 
     End Sub
 
 
-    Private Sub btnFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFirstPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFirstPage.Click
         GoPage(0)
 
     End Sub
 
 
-    Private Sub btnLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLastPage.Click
         ' The last page is taken from the number of entries in the page combo box.
         GoPage(cboPage.Items.Count - 1)
 
     End Sub
 
-    Private Sub btnPrePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPrePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrePage.Click
         GoPage(PageCurNo_A - 1)
 
     End Sub
 
-    Private Sub btnNextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnNextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNextPage.Click
         GoPage(PageCurNo_A + 1)
 
     End Sub
 
-    Private Sub btnPrinter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPrinter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrinter.Click
         Try
             Application.DoEvents()
             Cursor = Cursors.WaitCursor
@@ -683,13 +717,13 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub cboZoom_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboZoom_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboZoom.SelectedIndexChanged
         ' Changes made before initialization, such as the designer setting the text, are ignored.
         If Initialed Then Zoom(cboZoom.Text)
     End Sub
 
 
-    Private Sub cboZoom_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cboZoom_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboZoom.KeyDown
 
         Try
             If e.KeyCode = Keys.Enter Then
@@ -716,7 +750,7 @@ Partial Public Class ucDrawingOutput
         End Try
     End Sub
 
-    Private Sub cboPage_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboPage_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboPage.SelectedIndexChanged
         Try
             PageCurNo_A = cboPage.SelectedIndex
             ' The label is 1-based. If no page array exists, the exception is swallowed and the

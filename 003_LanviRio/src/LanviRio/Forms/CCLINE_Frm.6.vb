@@ -9,7 +9,6 @@ Namespace LanviRio.Forms
 
 Partial Public Class CCLine_Frm
     Inherits System.Windows.Forms.UserControl
-    Implements System.Windows.Forms.IMessageFilter
 
     Friend WithEvents tbrLineSet As System.Windows.Forms.ToolBar
     Friend WithEvents lblDigTotal As System.Windows.Forms.Label

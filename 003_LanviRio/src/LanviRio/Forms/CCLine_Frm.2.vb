@@ -8,7 +8,6 @@ Imports NorvoVel.LanviRioComponent
 Namespace LanviRio.Forms
 Partial Public Class CCLine_Frm
     Inherits System.Windows.Forms.UserControl
-    Implements System.Windows.Forms.IMessageFilter
 
     Private dgColPointNo As System.Windows.Forms.DataGridTextBoxColumn
     Private dgColWidthToZero As System.Windows.Forms.DataGridTextBoxColumn

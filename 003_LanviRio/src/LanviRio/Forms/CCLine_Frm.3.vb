@@ -9,7 +9,6 @@ Imports DataImportExport
 Namespace LanviRio.Forms
 Partial Public Class CCLine_Frm
     Inherits System.Windows.Forms.UserControl
-    Implements IMessageFilter
     ''' <summary>
     ''' Sets toolbar and percent-group state from the current peg, the selected line, the point rows
     ''' and the construction-line selection. An exception stops the update partway and is swallowed.

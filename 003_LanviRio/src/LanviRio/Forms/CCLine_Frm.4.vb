@@ -19,7 +19,6 @@ Namespace LanviRio.Forms
 '*********************************************************************************************************************************************
 Partial Public Class CCLine_Frm
     Inherits System.Windows.Forms.UserControl
-    Implements System.Windows.Forms.IMessageFilter
 
 #Region " Global variables"
 #End Region

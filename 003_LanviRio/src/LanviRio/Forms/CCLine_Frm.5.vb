@@ -29,7 +29,6 @@ Namespace LanviRio.Forms
 
     Partial Public Class CCLine_Frm
         Inherits System.Windows.Forms.UserControl
-        Implements System.Windows.Forms.IMessageFilter
 
         Private objCLineDate_Frm As frmiCLineDate '定义施工线对话框对象(增加和修改)
         Private objAutoBuild_Frm As frmiCLineAutoBuild '定义施工线自动生成对话框对象

@@ -4,7 +4,6 @@ Namespace LanviRio.Forms
 
 Partial Public Class CCLine_Frm
     Inherits UserControl
-    Implements IMessageFilter
 
 #Region "Ű Ƿ  "
 

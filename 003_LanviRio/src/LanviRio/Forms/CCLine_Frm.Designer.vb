@@ -2,6 +2,108 @@ Namespace LanviRio.Forms
 Partial Class CCLine_Frm
     Inherits System.Windows.Forms.UserControl
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+
+        dtLinePoints = New DataTable("dtLinePoints")
+        dgColPointNo = New DataGridTextBoxColumn
+        dgColWidthToZero = New DataGridTextBoxColumn
+        dgColWidthToPre = New DataGridTextBoxColumn
+        dgColAbHeight = New DataGridTextBoxColumn
+        dgColHeightToZero = New DataGridTextBoxColumn
+        dgColHeightToPre = New DataGridTextBoxColumn
+        objCLineDate_Frm = New frmiCLineDate
+        objAutoBuild_Frm = New frmiCLineAutoBuild
+
+        AddHandler Me.Load, AddressOf frmCLine_Load
+        AddHandler Me.KeyDown, AddressOf CCLine_Frm_KeyDown
+        AddHandler lstPegs.SelectedIndexChanged, AddressOf lstPegs_SelectedIndexChanged
+        AddHandler lstPegs.MouseUp, AddressOf lstPegs_MouseUp
+        AddHandler cmnuSelectAllPegs.Click, AddressOf cmnuSelectAllPegs_Click
+        AddHandler tabCLine.SelectedIndexChanged, AddressOf tabCLine_SelectedIndexChanged
+        AddHandler lstLineList.SelectedIndexChanged, AddressOf lstLineList_SelectedIndexChanged
+        AddHandler lstConsLines.SelectedIndexChanged, AddressOf lstConsLines_SelectedIndexChanged
+        AddHandler lstConsLines.DoubleClick, AddressOf lstConsLines_DoubleClick
+        AddHandler ucpTransect.MouseOnLine, AddressOf ucpTransect_MouseOnLine
+        AddHandler ucpTransect.LineSelected, AddressOf ucpTransect_LineSelected
+        AddHandler ucpTransect.PointSelected, AddressOf ucpTransect_PointSelected
+        AddHandler ucpTransect.PointMoved, AddressOf ucpTransect_PointMoved
+        AddHandler ucpTransect.MouseDoubleClick, AddressOf ucpTransect_MouseDoubleClick
+        AddHandler dgLinePoints.CurrentCellChanged, AddressOf dgLinePoints_CurrentCellChanged
+        AddHandler dgLinePoints.Leave, AddressOf dgLinePoints_Leave
+        AddHandler dgLinePoints.EnterPress, AddressOf dgLinePoints_EnterPress
+        AddHandler dtLinePoints.RowChanged, AddressOf dtLinePoints_RowChanged
+        AddHandler dtLinePoints.ColumnChanged, AddressOf dtLinePoints_ColumnChanged
+        AddHandler ucnTxtConsHeight.Leave, AddressOf ucnTxtConsHeight_Leave
+        AddHandler ucnTxtConsHeight.KeyDown, AddressOf ucnTxtConsHeight_KeyDown
+        AddHandler ucnTxtConsHeight.MouseMove, AddressOf ucnTxtConsHeight_MouseMove
+        AddHandler tbrPointsButtons.ButtonClick, AddressOf tbrCPointsButtons_ButtonClick
+        AddHandler tbrPointsButtons.MouseDown, AddressOf tbrPointsButtons_MouseDown
+        AddHandler tbrHeight.ButtonClick, AddressOf tbrHeight_ButtonClick
+        AddHandler mnuiAverageMethod.Click, AddressOf mnuiAverageMethod_Click
+        AddHandler mnuiPrismMethod.Click, AddressOf mnuiPrismMethod_Click
+        AddHandler mnuAbHeight.Click, AddressOf mnuAbHeight_Click
+        AddHandler mnuHeightToZero.Click, AddressOf mnuHeightToZero_Click
+        AddHandler mnuHeightToPre.Click, AddressOf mnuHeightToPre_Click
+        AddHandler tbrConsLine.ButtonClick, AddressOf tbrConsLine_ButtonClick
+        AddHandler tbrLineSet.ButtonClick, AddressOf tbrLineSet_ButtonClick
+        AddHandler tbrLineSet.StyleChanged, AddressOf tbrLineSet_StyleChanged
+        AddHandler mnuSaveToLine.Click, AddressOf mnuSaveToLine_Click
+        AddHandler mnuSaveToPeg.Click, AddressOf mnuSaveToPeg_Click
+        For Each txt As Control In New Control() {uctxtFillSoil, uctxtFillStone, uctxtFillCustom1, uctxtFillCustom2}
+            AddHandler txt.TextChanged, AddressOf uctxtFillSoil_TextChanged
+        Next
+        For Each txt As Control In New Control() {uctxtDigSoil, uctxtDigHardSoil, uctxtDigStone, uctxtDigHardStone}
+            AddHandler txt.TextChanged, AddressOf uctxtDigSoil_TextChanged
+        Next
+        For Each txt As Control In New Control() {uctxtFillSoil, uctxtFillStone, uctxtFillCustom1, uctxtFillCustom2, uctxtDigSoil, uctxtDigHardSoil, uctxtDigStone, uctxtDigHardStone}
+            AddHandler txt.KeyDown, AddressOf Percent_KeyDown
+            AddHandler txt.Enter, AddressOf BeEditingPercent
+        Next
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents cmnuLstPeg As System.Windows.Forms.ContextMenu
+    Friend WithEvents cmnuSelectAllPegs As System.Windows.Forms.MenuItem
+    Friend WithEvents tabClineDispose As System.Windows.Forms.TabPage
+    Friend WithEvents pnlClineANdPoints As System.Windows.Forms.Panel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents tbrAddPoint As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrInsertPoint As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrDeletePoint As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrClearPoints As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrSeparator2 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrAutoMakeCLine As System.Windows.Forms.ToolBarButton
+    Friend WithEvents mnuCalcMethod As System.Windows.Forms.ContextMenu
+    Friend WithEvents mnuiAverageMethod As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuiPrismMethod As System.Windows.Forms.MenuItem
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents mnuAbHeight As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHeightToZero As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHeightToPre As System.Windows.Forms.MenuItem
+    Friend WithEvents tabSetCline As System.Windows.Forms.TabPage
+    Friend WithEvents pnlPercent As System.Windows.Forms.Panel
+    Friend WithEvents gbDigPercent As System.Windows.Forms.GroupBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents gbFillPercent As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents tbrSaveConsInfo As System.Windows.Forms.ToolBarButton
+    Friend WithEvents mnuSaveMethod As System.Windows.Forms.ContextMenu
+    Friend WithEvents tbrSeparator1 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrAddNewConsLine As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrInsertConsLine As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrModifyConsLine As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrConsSepatator2 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrDelConsLine As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbrClearConsLines As System.Windows.Forms.ToolBarButton
+
     ''注意:  以下过程是 Windows 窗体设计器所必需的
     ''可以使用 Windows 窗体设计器修改它。
     '不要使用代码编辑器修改它。
