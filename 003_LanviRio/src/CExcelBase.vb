@@ -161,6 +161,37 @@ Public MustInherit Class CExcelBase
 
     Protected MustOverride Sub InitCellData()
 
+    ''' <summary>
+    ''' Pages needed for the body rows, pMaxCellRow rows a page; at least one.
+    ''' </summary>
+    Protected Function GetPageCount(ByVal pMaxCellRow As Integer) As Long
+        If gudtInterface.udtBodyCells Is Nothing Then Return 1
+        Return gudtInterface.udtBodyCells.GetUpperBound(0) \ pMaxCellRow + 1
+    End Function
+
+    ''' <summary>
+    ''' Writes udtBodyCells into the sheet: buffer row i goes to slot i Mod pMaxCellRow of page
+    ''' i \ pMaxCellRow, buffer column c to sheet column c + 1. Sheet columns listed in
+    ''' pSecondRowCols go on the slot's second row. Cells left Nothing are not written.
+    ''' </summary>
+    Protected Sub WriteBodyCells(ByVal pBeginRow As Integer, ByVal pMaxCellRow As Integer, ByVal pTotalCellRow As Integer, _
+                                 ByVal pAddRowNum As Integer, ByVal ParamArray pSecondRowCols() As Integer)
+        Dim lngRow As Long
+        If gudtInterface.udtBodyCells Is Nothing Then Exit Sub
+        For i As Long = 0 To gudtInterface.udtBodyCells.GetUpperBound(0)
+            lngRow = pBeginRow + (i \ pMaxCellRow) * pTotalCellRow + (i Mod pMaxCellRow) * pAddRowNum
+            For j As Integer = 0 To gudtInterface.udtBodyCells.GetUpperBound(1)
+                If gudtInterface.udtBodyCells(i, j).strValue IsNot Nothing Then
+                    If Array.IndexOf(pSecondRowCols, j + 1) >= 0 Then
+                        SetCellValue(lngRow + 1, j + 1, gudtInterface.udtBodyCells(i, j).strValue)
+                    Else
+                        SetCellValue(lngRow, j + 1, gudtInterface.udtBodyCells(i, j).strValue)
+                    End If
+                End If
+            Next
+        Next
+    End Sub
+
     Protected Sub SetCellValue(ByVal pintRow As Integer, ByVal pintCol As Integer, ByVal pstrValue As String)
         Try
             ' Writes to the active sheet, and rows and columns are 1-based. Numbers from callers

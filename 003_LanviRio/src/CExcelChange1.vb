@@ -334,4 +334,19 @@ Partial Public Class CExcelChange1
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(CChangeProject1.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(CChangeProject1.CELLBEGINROW, CChangeProject1.MAXCELLROW, CChangeProject1.TOTALCELLROW, CChangeProject1.ADDROWNUM, 5, 6, 7, 8, 9, 10)
+        WriteTableTotal(lngPageCount)
+    End Sub
+
 End Class

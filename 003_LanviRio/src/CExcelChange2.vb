@@ -220,4 +220,18 @@ Public Class CExcelChange2
         End Try
     End Sub
 #End Region
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(CChangeProject2.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(CChangeProject2.CELLBEGINROW, CChangeProject2.MAXCELLROW, CChangeProject2.TOTALCELLROW, CChangeProject2.ADDROWNUM)
+    End Sub
+
 End Class

@@ -299,4 +299,19 @@ Public Class CExcelClear
 
 #End Region
 
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(CClearProject.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(CClearProject.CELLBEGINROW, CClearProject.MAXCELLROW, CClearProject.TOTALCELLROW, CClearProject.ADDROWNUM, 3, 4, 5, 6)
+        WriteTableTotal(lngPageCount)
+    End Sub
+
 End Class

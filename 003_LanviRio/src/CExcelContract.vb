@@ -4,11 +4,11 @@ Option Explicit On
 Public Class CExcelContract
     Inherits CExcelBase
 
-    Public Property ContractRecords() As LanviRio.ControlCls.CContractRecord()
+    Public Property ContractRecords() As Global.LanviRio.ControlCls.CContractRecord()
         Get
             Return objContractRecords_A
         End Get
-        Set(ByVal Value As LanviRio.ControlCls.CContractRecord())
+        Set(ByVal Value As Global.LanviRio.ControlCls.CContractRecord())
             ' Stores the array reference as given, so later changes to its elements show up in
             ' this report.
             objContractRecords_A = Value
@@ -369,4 +369,19 @@ Public Class CExcelContract
             MsgBox("CExcelContract:InitCellData" & ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "错误提示！")
         End Try
     End Sub
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(CContractProject.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(CContractProject.CELLBEGINROW, CContractProject.MAXCELLROW, CContractProject.TOTALCELLROW, CContractProject.ADDROWNUM, CContractProject.IDDISTANCE + 1, CContractProject.IDAVEFILLAREA + 1, CContractProject.IDAVEDIGAREA + 1, CContractProject.IDTOTALMEASURE + 1, CContractProject.IDFILL + 1, CContractProject.IDDIG + 1)
+        WriteTableTotal(lngPageCount)
+    End Sub
+
 End Class

@@ -466,4 +466,19 @@ Public Class CExcelDig
     End Sub
 
 
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(CDig.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(CDig.CELLBEGINROW, CDig.MAXCELLROW, CDig.TOTALCELLROW, CDig.ADDROWNUM, 6, 7, 8, 9, 10, 11, 12, 13)
+        WriteTableTotal(lngPageCount)
+    End Sub
+
 End Class

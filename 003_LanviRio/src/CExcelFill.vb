@@ -517,4 +517,19 @@ Public Class CExcelFill
             MsgBox("CExcelFill:InitCellData" + ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "错误提示！")
         End Try
     End Sub
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(CFill.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(CFill.CELLBEGINROW, CFill.MAXCELLROW, CFill.TOTALCELLROW, CFill.ADDROWNUM, 6, 7, 8, 9, 10, 11, 12, 13)
+        WriteTableTotal(lngPageCount)
+    End Sub
+
 End Class

@@ -360,4 +360,19 @@ Public Class CExcelMeasure
 #End Region
 
 
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(CMeasureProject.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(CMeasureProject.CELLBEGINROW, CMeasureProject.MAXCELLROW, CMeasureProject.TOTALCELLROW, CMeasureProject.ADDROWNUM, 6, 7, 8, 9, 10, 11)
+        WriteTableTotal(lngPageCount)
+    End Sub
+
 End Class

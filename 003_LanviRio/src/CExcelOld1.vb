@@ -243,4 +243,18 @@ Public Class CExcelOld1
 #End Region
 
 
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(COldData1.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(COldData1.CELLBEGINROW, COldData1.MAXCELLROW, COldData1.TOTALCELLROW, COldData1.ADDROWNUM)
+    End Sub
+
 End Class

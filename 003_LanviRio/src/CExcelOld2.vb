@@ -243,4 +243,18 @@ Partial Public Class CExcelOld2
             MsgBox("CExcelOld2:InitCellData" + e.Message, MsgBoxStyle.Exclamation, "错误提示！")
         End Try
     End Sub
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(COldData2.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(COldData2.CELLBEGINROW, COldData2.MAXCELLROW, COldData2.TOTALCELLROW, COldData2.ADDROWNUM)
+    End Sub
+
 End Class

@@ -234,4 +234,18 @@ Partial Public Class CExcelOld3
             MsgBox("CExcelOld3:InitCellData" + e.Message, MsgBoxStyle.Exclamation, "错误提示！")
         End Try
     End Sub
+    ''' <summary>
+    ''' Writes every page of the opened template: title and signature rows, the body cells, and
+    ''' the totals. The last page's record slots are blanked first, since it may be partly filled.
+    ''' </summary>
+    Protected Overrides Sub FillData()
+        Dim lngPageCount As Long = GetPageCount(COldData3.MAXCELLROW)
+        For lngPage As Long = 1 To lngPageCount
+            WriteTableTitle(lngPage)
+            WriteTableBrief(lngPage, lngPageCount)
+        Next
+        ClearLastPage(lngPageCount)
+        WriteBodyCells(COldData3.CELLBEGINROW, COldData3.MAXCELLROW, COldData3.TOTALCELLROW, COldData3.ADDROWNUM)
+    End Sub
+
 End Class

@@ -287,13 +287,17 @@ Public Class DesignTests
         Import(WriteFile("g.csv", "K0+020,-30,0,30", ",101,101,101"), THeightMode.HEIGHT_AB, TFileFormat.CSV_FORMAT)
         SaveRoadParameters(Peg("K0+020"))
         DesignAndAreas("K0+020")
-        Assert.True(gobjDB.SelectDB("Select * From point Where lineno=220").HasRows)
-
         Dim p As CTraPeg = Peg("K0+020")
+        p.InitialAllDesLine()
+        Assert.NotNull(p.DesShoulderLine.DesPoints)
+
         p.DeleteTraLine()
-        p.DeleteAllDesLine()
+        p.DeleteAllDesLine(True)
         p.DeleteAllConsLine()
 
-        Assert.False(gobjDB.SelectDB("Select * From point").HasRows)
+        p = Peg("K0+020")
+        Assert.False(p.InitialTraLine())
+        Assert.False(p.InitialDesLine())
+        Assert.False(p.InitialDesShoulderLine())
     End Sub
 End Class

@@ -30,20 +30,19 @@ Public Class PaintTests
         p.Zero = New Point(200, 150)
         p.TraHeight = 100
         Dim lines(0) As CDataType.TTransectLine
-        lines(0).LineID = 0
-        lines(0).LineName = "地面线"
+        ' Built like BindPointToPalette's design line: no PointID or OfLineID on the points.
+        lines(0).LineID = 220
+        lines(0).LineName = "设计线"
         ReDim lines(0).Points(2)
         Dim xs() As Single = {-5, 0, 5}
         Dim ys() As Single = {101, 100, 99}
         For i As Integer = 0 To 2
-            lines(0).Points(i).PointID = i
-            lines(0).Points(i).OfLineID = 0
             lines(0).Points(i).X = xs(i) : lines(0).Points(i).Y = ys(i)
             lines(0).Points(i).DrawPen = New Pen(Color.Red)
             lines(0).Points(i).Modifiable = (i <> 2)
         Next
         p.TransectLines = lines
-        p.CurLineNo = 0
+        p.CurLineNo = 220
         Return p
     End Function
 
@@ -67,7 +66,7 @@ Public Class PaintTests
             Assert.Equal(1, selected(0).PointID)
             Assert.Single(moved)
             Assert.Equal(1, moved(0).PointID)
-            Assert.Equal(0, moved(0).OfLineID)
+            Assert.Equal(220, moved(0).OfLineID)
             Assert.Equal(5.0!, moved(0).X, 3)
             Assert.Equal(102.0!, moved(0).Y, 3)
             Assert.Equal(5.0!, p.TransectLines(0).Points(1).X, 3)
@@ -106,6 +105,41 @@ Public Class PaintTests
             Assert.False(p.UserDrawAble)
             p.Mouse("down", 300, 100)
             Assert.Single(drawn)
+        End Using
+    End Sub
+
+    ''' <summary>Types one character at the caret the way a key press does; True when the box takes it.</summary>
+    Private Class TypedNumBox
+        Inherits NumTextBox
+        Public Function Type(ByVal c As Char) As Boolean
+            Dim e As New KeyPressEventArgs(c)
+            OnKeyPress(e)
+            If Not e.Handled Then Me.SelectedText = c
+            Return Not e.Handled
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub NumTextBoxTakesOnlyNumbersItsSwitchesAllow()
+        ' As CDLineDesign_Frm's slope boxes: OnlyNum with the full Long range, OnlyPlus toggled at run time.
+        Using box As New TypedNumBox With {.OnlyNum = True, .MaxNum = 9223372036854775800L, .MinNum = -9223372036854775800L}
+            Assert.True(box.Type("-"c))
+            Assert.True(box.Type("1"c))
+            Assert.True(box.Type("."c))
+            Assert.False(box.Type("."c))
+            Assert.False(box.Type("a"c))
+            Assert.True(box.Type("5"c))
+            Assert.Equal("-1.5", box.Text)
+
+            box.Text = "" : box.OnlyPlus = True
+            Assert.False(box.Type("-"c))
+            box.OnlyPlus = False : box.OnlyPlusInt = True
+            Assert.True(box.Type("2"c))
+            Assert.False(box.Type("."c))
+            box.Text = "" : box.OnlyPlusInt = False : box.MaxNum = 100
+            Assert.True(box.Type("9"c))
+            Assert.True(box.Type("9"c))
+            Assert.False(box.Type("9"c))
         End Using
     End Sub
 End Class

@@ -38,7 +38,7 @@ Public Class AbstractDesDataFromFile
         End Get
     End Property
 
-    Public Overridable Function Parse(ByVal FileName As String, ByVal HeightModel As LanviRio.Common.THeightMode) As System.Collections.ArrayList Implements IParaDataFromFile.Parse
+    Public Overridable Function Parse(ByVal FileName As String, ByVal HeightModel As Global.LanviRio.Common.THeightMode) As System.Collections.ArrayList Implements IParaDataFromFile.Parse
         Return m_SuccessTegs
     End Function
 
@@ -46,14 +46,14 @@ Public Class AbstractDesDataFromFile
     ''' Builds one stake from a row of the form "stake,X1,Y1,X2,Y2,...". It stops at the first blank
     ''' field.
     ''' </summary>
-    Protected Overridable Function CreateTraPeg(ByVal Line As String, ByVal HeightModel As LanviRio.Common.THeightMode, ByVal ParseChar As String) As Entity.CTraPeg
+    Protected Overridable Function CreateTraPeg(ByVal Line As String, ByVal HeightModel As Global.LanviRio.Common.THeightMode, ByVal ParseChar As String) As Entity.CTraPeg
         Dim LineString As String = Line
         Dim Items() As String = LineString.Split(ParseChar)
         ' A row with no field after the stake number yields Nothing and is recorded in no list.
         If Items Is Nothing Or Items.Length <= 1 Then
             Return Nothing
         End If
-        Dim TmpPeg As New LanviRio.Entity.CTraPeg
+        Dim TmpPeg As New Global.LanviRio.Entity.CTraPeg
         TmpPeg.PegNo = gobjCommon.GetRightPegNo(UCase(Items(0)))
         Try
             For I As Int16 = 1 To Items.Length - 1
@@ -75,20 +75,20 @@ Public Class AbstractDesDataFromFile
     Protected Overridable Sub AddTraPegPoint(ByVal TraPeg As Entity.CTraPeg, _
                               ByVal X As Double, _
                        ByVal Y As Double, _
-                       ByVal HeightModel As LanviRio.Common.THeightMode)
+                       ByVal HeightModel As Global.LanviRio.Common.THeightMode)
 
         ' The point is a CDesPoint appended to the design line, which is created on the first
         ' call. Only the fields for the height mode are set.
         Dim pTraPoint As New Entity.CDesPoint
 
         Select Case HeightModel
-            Case LanviRio.Common.THeightMode.HEIGHT_AB
+            Case Global.LanviRio.Common.THeightMode.HEIGHT_AB
                 pTraPoint.WidthToZero = X
                 pTraPoint.AbHeight = Y
-            Case LanviRio.Common.THeightMode.HEIGHT_TO_ZERO
+            Case Global.LanviRio.Common.THeightMode.HEIGHT_TO_ZERO
                 pTraPoint.WidthToZero = X
                 pTraPoint.HeightToZero = Y
-            Case LanviRio.Common.THeightMode.HEIGHT_TO_PRE
+            Case Global.LanviRio.Common.THeightMode.HEIGHT_TO_PRE
                 pTraPoint.WidthToPre = X
                 pTraPoint.HeightToPre = Y
         End Select
@@ -96,7 +96,7 @@ Public Class AbstractDesDataFromFile
         Dim Count As Integer
         Count = 0
         If TraPeg.DesLine Is Nothing Then
-            TraPeg.DesLine = New LanviRio.Entity.CDesLine
+            TraPeg.DesLine = New Global.LanviRio.Entity.CDesLine
         End If
 
         If Not TraPeg.DesLine.DesPoints Is Nothing Then

@@ -1738,7 +1738,7 @@ Start:
     ''' left fill top at LeftFillHeight on the design part, then the terrain part, else a clone of
     ''' the first design point.
     ''' </summary>
-    Default Private ReadOnly Property GetFillLeftTopPointForLFRD(ByVal pDesPoints As CSurveyPoint(), ByVal pTraPoints() As CSurveyPoint) As CSurveyPoint
+    Default Friend ReadOnly Property GetFillLeftTopPointForLFRD(ByVal pDesPoints As CSurveyPoint(), ByVal pTraPoints() As CSurveyPoint) As CSurveyPoint
         Get
             If pDesPoints Is Nothing OrElse pTraPoints Is Nothing Then
                 Return Nothing

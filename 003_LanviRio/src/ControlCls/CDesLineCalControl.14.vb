@@ -167,7 +167,7 @@ Partial Public Class CDesLineCalControl
                         objLLayerPointArr = GetLayerPoints(objLStartDesPointArr, TLeftRightType.LEFT, intLayer1, intHwObjIndex1)
                         ' Read before the reversal below, so intHwObjIndex1 indexes the array in
                         ' the order GetLayerPoints returned it.
-                        objLStartDesPoint = objLLayerPointArr(intHwObjIndex1)
+                        If objLLayerPointArr IsNot Nothing Then objLStartDesPoint = objLLayerPointArr(intHwObjIndex1)
 
                         '检查高低点是在左面还是右面
                         If intHalfNum = THalfNum.LEFT_SURFACE Then
@@ -547,7 +547,7 @@ Partial Public Class CDesLineCalControl
                     objLAvertLayerPointArr = GetLayerPoints(objLAvertStartDesPointArr, TLeftRightType.RIGHT, intAvertLayer1, intAvertHwObjIndex2)
                     ' There is no reversal on this side: the right layer points are used in the
                     ' order GetLayerPoints returns them.
-                    objLAvertStartDesPoint = objLAvertLayerPointArr(intAvertHwObjIndex2)
+                    If objLAvertLayerPointArr IsNot Nothing Then objLAvertStartDesPoint = objLAvertLayerPointArr(intAvertHwObjIndex2)
                     '检查高低点是在左面还是右面
                     If intHalfNum = THalfNum.RIGHT_SURFACE Then
                         objSurveyPoint = GetInterPoint(objTraPeg_A.TraLine.TraPoints, 0.0)

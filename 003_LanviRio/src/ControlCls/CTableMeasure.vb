@@ -61,8 +61,8 @@ Namespace ControlCls
             Call InitLines(True, True, False)
 
             '两个对象
-            Dim objPeg1 As CPeg
-            Dim objPeg2 As CPeg
+            Dim objPeg1 As CTraPeg
+            Dim objPeg2 As CTraPeg
             '断面面积
             Dim dblBreakFill1#, dblBreakFill2#
             Dim dblBreakDig1#, dblBreakDig2#

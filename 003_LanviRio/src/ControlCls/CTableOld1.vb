@@ -253,7 +253,7 @@ Namespace ControlCls
         ' <summary>
         ' get the middle point index
         ' </summary>
-        Private Function GetMiddlePointIndex(ByVal pTraPoints() As LanviRio.Entity.CTraPoint, _
+        Private Function GetMiddlePointIndex(ByVal pTraPoints() As Global.LanviRio.Entity.CTraPoint, _
             ByVal pTraHeight As Double)
             Dim i As Integer
             Try

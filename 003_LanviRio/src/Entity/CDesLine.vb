@@ -243,8 +243,8 @@ Namespace Entity
                 With pDesPoint
                     ' Values are joined unquoted, so every field must format as a number.
                     ' DesParaType is stored as its integer value.
-                    mstrTemp = PegId.ToString & "," & .LineNo.ToString & "," & .PointNo.ToString & "," & .AbHeight.ToString & "," & .HeightToZero.ToString _
-                                & "," & .HeightToPre.ToString & "," & .WidthToZero.ToString & "," & .WidthToPre.ToString & "," & CInt(.DesParaType)
+                    mstrTemp = PegId.ToString & "," & .LineNo.ToString & "," & .PointNo.ToString & "," & GetStr(.AbHeight, True) & "," & GetStr(.HeightToZero, True) _
+                                & "," & GetStr(.HeightToPre, True) & "," & GetStr(.WidthToZero, True) & "," & GetStr(.WidthToPre, True) & "," & CInt(.DesParaType)
                 End With
                 mSQL = "Insert into Point (pegid,lineno,pointno,abheight,heighttozero,heighttopre,widthtozero,widthtopre,desparatype) Values (" & mstrTemp & ")"
                 ' Only the database gets the new point; the in-memory point array is not changed.
@@ -335,8 +335,8 @@ Namespace Entity
                 ' UBound of a zero-length array is -1, so no points and no areas are written then.
                 For mintIndex = 0 To UBound(objDesPoints_A)
                     With objDesPoints_A(mintIndex)
-                        mstrTemp = PegId.ToString & "," & .LineNo.ToString & "," & .PointNo.ToString & "," & .AbHeight.ToString & "," & .HeightToZero.ToString _
-                                    & "," & .HeightToPre.ToString & "," & .WidthToZero.ToString & "," & .WidthToPre.ToString & "," & CInt(.DesParaType)
+                        mstrTemp = PegId.ToString & "," & .LineNo.ToString & "," & .PointNo.ToString & "," & GetStr(.AbHeight, True) & "," & GetStr(.HeightToZero, True) _
+                                    & "," & GetStr(.HeightToPre, True) & "," & GetStr(.WidthToZero, True) & "," & GetStr(.WidthToPre, True) & "," & CInt(.DesParaType)
                     End With
                     mSQL = "Insert into Point (pegid,lineno,pointno,abheight,heighttozero,heighttopre,widthtozero,widthtopre,desparatype) Values (" & mstrTemp & ")"
                     gobjDB.Insert(mSQL)
@@ -405,8 +405,8 @@ Namespace Entity
                 'insert新的设计点
                 For mintPointIndex = 0 To UBound(objDesPoints_A)
                     With objDesPoints_A(mintPointIndex)
-                        mstrTemp = PegId & "," & .LineNo & "," & .PointNo & "," & .AbHeight & "," & .HeightToZero _
-                                    & "," & .HeightToPre & "," & .WidthToZero & "," & .WidthToPre _
+                        mstrTemp = PegId & "," & .LineNo & "," & .PointNo & "," & GetStr(.AbHeight, True) & "," & GetStr(.HeightToZero, True) _
+                                    & "," & GetStr(.HeightToPre, True) & "," & GetStr(.WidthToZero, True) & "," & GetStr(.WidthToPre, True) _
                                     & "," & .IsCompart & "," & CInt(.DesParaType)
                     End With
                     mSQL = "Insert into Point (pegid,lineno,pointno,abheight,heighttozero,heighttopre,widthtozero,widthtopre,iscompart,desparatype) Values (" & mstrTemp & ")"
@@ -447,8 +447,8 @@ Namespace Entity
                 'insert新的设计点
                 For mintPointIndex = 0 To UBound(objDesPoints_A)
                     With objDesPoints_A(mintPointIndex)
-                        mstrTemp = PegId & "," & .LineNo & "," & .PointNo & "," & .AbHeight & "," & .HeightToZero _
-                                    & "," & .HeightToPre & "," & .WidthToZero & "," & .WidthToPre _
+                        mstrTemp = PegId & "," & .LineNo & "," & .PointNo & "," & GetStr(.AbHeight, True) & "," & GetStr(.HeightToZero, True) _
+                                    & "," & GetStr(.HeightToPre, True) & "," & GetStr(.WidthToZero, True) & "," & GetStr(.WidthToPre, True) _
                                     & "," & .IsCompart & "," & CInt(.DesParaType)
                     End With
                     mSQL = "Insert into Point (pegid,lineno,pointno,abheight,heighttozero,heighttopre,widthtozero,widthtopre,iscompart,desparatype) Values (" & mstrTemp & ")"

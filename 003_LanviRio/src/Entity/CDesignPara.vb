@@ -264,28 +264,28 @@ Public Class CDesignPara
             ' Drain must be set before calling. If it is Nothing, the method stops after the
             ' insert above. That leaves an empty row and a raised flag with no values written.
             With Drain
-                ' Every assignment but the last is followed by its own comma. The last one passes
-                ' True to GetStr and runs straight into the Where clause, so a new column has to
-                ' go before it, with a comma.
-                strSQL = "lbottomwidth=" & GetStr(.LBottomWidth, False) & "," & _
-                         "linnergrade=" & GetStr(.LInnerGrade, False) & "," & _
-                         "linnerheight=" & GetStr(.LInnerHeight, False) & "," & _
-                         "loutergrade=" & GetStr(.LOuterGrade, False) & "," & _
-                         "lslopefoottodrainwidth=" & GetStr(.LSlopeFootToDrainWidth, False) & "," & _
-                         "rbottomwidth=" & GetStr(.RBottomWidth, False) & "," & _
-                         "rinnergrade=" & GetStr(.RInnerGrade, False) & "," & _
-                         "rinnerheight=" & GetStr(.RInnerHeight, False) & "," & _
-                         "routergrade=" & GetStr(.ROuterGrade, False) & "," & _
-                         "lslopefoottodraingrade=" & GetStr(.LSlopeFootToDrainGrade, False) & "," & _
-                         "rslopefoottodraingrade=" & GetStr(.RSlopeFootToDrainGrade, False) & "," & _
-                         "lrnnerPointHeight=" & GetStr(.LInnerPointHeight, False) & "," & _
-                         "rinnerPointHeight=" & GetStr(.RInnerPointHeight, False) & "," & _
-                         "rslopefoottodrainwidth=" & GetStr(.RSlopeFootToDrainWidth, False) & "," & _
-                         "leftDtnInnerWidth=" & GetStr(.LeftDtnInnerWidth, False) & "," & _
-                         "leftOuterHeight=" & GetStr(.LeftOuterHeight, False) & "," & _
-                         "rightDtnInnerWidth=" & GetStr(.RightDtnInnerWidth, False) & "," & _
-                         "rightOuterHeight=" & GetStr(.RightOuterHeight, False) & "," & _
-                         "leftDtnGrade=" & GetStr(.LeftDtnGrade, False) & "," & _
+                ' GetStr adds the comma after every value but the last. The last one passes True
+                ' to GetStr and runs straight into the Where clause, so a new column has to go
+                ' before it.
+                strSQL = "lbottomwidth=" & GetStr(.LBottomWidth, False) & _
+                         "linnergrade=" & GetStr(.LInnerGrade, False) & _
+                         "linnerheight=" & GetStr(.LInnerHeight, False) & _
+                         "loutergrade=" & GetStr(.LOuterGrade, False) & _
+                         "lslopefoottodrainwidth=" & GetStr(.LSlopeFootToDrainWidth, False) & _
+                         "rbottomwidth=" & GetStr(.RBottomWidth, False) & _
+                         "rinnergrade=" & GetStr(.RInnerGrade, False) & _
+                         "rinnerheight=" & GetStr(.RInnerHeight, False) & _
+                         "routergrade=" & GetStr(.ROuterGrade, False) & _
+                         "lslopefoottodraingrade=" & GetStr(.LSlopeFootToDrainGrade, False) & _
+                         "rslopefoottodraingrade=" & GetStr(.RSlopeFootToDrainGrade, False) & _
+                         "lrnnerPointHeight=" & GetStr(.LInnerPointHeight, False) & _
+                         "rinnerPointHeight=" & GetStr(.RInnerPointHeight, False) & _
+                         "rslopefoottodrainwidth=" & GetStr(.RSlopeFootToDrainWidth, False) & _
+                         "leftDtnInnerWidth=" & GetStr(.LeftDtnInnerWidth, False) & _
+                         "leftOuterHeight=" & GetStr(.LeftOuterHeight, False) & _
+                         "rightDtnInnerWidth=" & GetStr(.RightDtnInnerWidth, False) & _
+                         "rightOuterHeight=" & GetStr(.RightOuterHeight, False) & _
+                         "leftDtnGrade=" & GetStr(.LeftDtnGrade, False) & _
                          "rightDtnGrade=" & GetStr(.RightDtnGrade, True) & _
                          " Where pegid=" & PegId.ToString
             End With
@@ -391,15 +391,15 @@ Public Class CDesignPara
             ' SideChimb must be set before calling; otherwise only the bare row and the flag are
             ' written.
             With SideChimb
-                strSQL = "lbottomwidth=" & GetStr(.LBottomWidth, False) & "," & _
-                         "linnergrade=" & GetStr(.LInnerGrade, False) & "," & _
-                         "linnerheight=" & GetStr(.LInnerHeight, False) & "," & _
-                         "loutergrade=" & GetStr(.LOuterGrade, False) & "," & _
-                         "louterheight=" & GetStr(.LOuterHeight, False) & "," & _
-                         "rbottomwidth=" & GetStr(.RBottomWidth, False) & "," & _
-                         "rinnergrade=" & GetStr(.RInnerGrade, False) & "," & _
-                         "rinnerheight=" & GetStr(.RInnerHeight, False) & "," & _
-                         "routergrade=" & GetStr(.ROuterGrade, False) & "," & _
+                strSQL = "lbottomwidth=" & GetStr(.LBottomWidth, False) & _
+                         "linnergrade=" & GetStr(.LInnerGrade, False) & _
+                         "linnerheight=" & GetStr(.LInnerHeight, False) & _
+                         "loutergrade=" & GetStr(.LOuterGrade, False) & _
+                         "louterheight=" & GetStr(.LOuterHeight, False) & _
+                         "rbottomwidth=" & GetStr(.RBottomWidth, False) & _
+                         "rinnergrade=" & GetStr(.RInnerGrade, False) & _
+                         "rinnerheight=" & GetStr(.RInnerHeight, False) & _
+                         "routergrade=" & GetStr(.ROuterGrade, False) & _
                          "routerheight=" & GetStr(.ROuterHeight, True) & _
                          " Where pegid=" & PegId.ToString
             End With
@@ -479,9 +479,9 @@ Public Class CDesignPara
             End If
 
             With SideSlope
-                strSQL = "ldigslopepara=" & GetStr(.LDigSlopePara, False) & "," & _
-                         "lfillslopepara=" & GetStr(.LFillSlopePara, False) & "," & _
-                         "rdigslopepara=" & GetStr(.RDigSlopePara, False) & "," & _
+                strSQL = "ldigslopepara=" & GetStr(.LDigSlopePara, False) & _
+                         "lfillslopepara=" & GetStr(.LFillSlopePara, False) & _
+                         "rdigslopepara=" & GetStr(.RDigSlopePara, False) & _
                          "rfillslopepara=" & GetStr(.RFillSlopePara, True) & _
                          " Where pegid=" & PegId.ToString
 
@@ -574,18 +574,18 @@ Public Class CDesignPara
 
             With CatchWater
                 ' The last column written is rslopetoptocatch, with True, so any new column goes
-                ' before it with a comma.
-                strSQL = "lbottomwidth=" & GetStr(.LBottomWidth, False) & "," & _
-                         "linnergrade=" & GetStr(.LInnerGrade, False) & "," & _
-                         "linnerheight=" & GetStr(.LInnerHeight, False) & "," & _
-                         "loutergrade=" & GetStr(.LOuterGrade, False) & "," & _
-                         "lslopetoptocatch=" & GetStr(.LSlopeTopToCatch, False) & "," & _
-                         "rbottomwidth=" & GetStr(.RBottomWidth, False) & "," & _
-                         "rinnergrade=" & GetStr(.RInnerGrade, False) & "," & _
-                         "rinnerheight=" & GetStr(.RInnerHeight, False) & "," & _
-                         "routergrade=" & GetStr(.ROuterGrade, False) & "," & _
-                         "lslopetoptocatchgrade=" & GetStr(.LSlopeGradeTopToCatch, False) & "," & _
-                         "rslopetoptocatchgrade=" & GetStr(.RSlopeGradeTopToCatch, False) & "," & _
+                ' before it.
+                strSQL = "lbottomwidth=" & GetStr(.LBottomWidth, False) & _
+                         "linnergrade=" & GetStr(.LInnerGrade, False) & _
+                         "linnerheight=" & GetStr(.LInnerHeight, False) & _
+                         "loutergrade=" & GetStr(.LOuterGrade, False) & _
+                         "lslopetoptocatch=" & GetStr(.LSlopeTopToCatch, False) & _
+                         "rbottomwidth=" & GetStr(.RBottomWidth, False) & _
+                         "rinnergrade=" & GetStr(.RInnerGrade, False) & _
+                         "rinnerheight=" & GetStr(.RInnerHeight, False) & _
+                         "routergrade=" & GetStr(.ROuterGrade, False) & _
+                         "lslopetoptocatchgrade=" & GetStr(.LSlopeGradeTopToCatch, False) & _
+                         "rslopetoptocatchgrade=" & GetStr(.RSlopeGradeTopToCatch, False) & _
                          "rslopetoptocatch=" & GetStr(.RSlopeTopToCatch, True) & _
                          " Where pegid =" & PegId.ToString
             End With
@@ -687,25 +687,25 @@ Public Class CDesignPara
             With KeepOutDustWall
                 ' KeepOutDustWall must be set before calling; otherwise only the bare row and the
                 ' flag are written.
-                strSQL = "lpoiseweightstagewidth=" & GetStr(.LPoiseWeightStageWidth, False) & "," & _
-                         "lwallbackgrade=" & GetStr(.LWallBackGrade, False) & "," & _
-                         "lwallbottomgrade=" & GetStr(.LWallBottomGrade, False) & "," & _
-                         "lwallchestgrade=" & GetStr(.LWallChestGrade, False) & "," & _
-                         "lwallheighth1=" & GetStr(.LWallHeightH1, False) & "," & _
-                         "lwallheighth2=" & GetStr(.LWallHeightH2, False) & "," & _
-                         "lwalltoeheight=" & GetStr(.LWallToeHeight, False) & "," & _
-                         "lwalltoewidth=" & GetStr(.LWallToeWidth, False) & "," & _
-                         "lwalltopheight=" & GetStr(.LWallTopHeight, False) & "," & _
-                         "lwalltopwidth=" & GetStr(.LWallTopWidth, False) & "," & _
-                         "rpoiseweightstagewidth=" & GetStr(.RPoiseWeightStageWidth, False) & "," & _
-                         "rwallbackgrade=" & GetStr(.RWallBackGrade, False) & "," & _
-                         "rwallbottomgrade=" & GetStr(.RWallBottomGrade, False) & "," & _
-                         "rwallchestgrade=" & GetStr(.RWallChestGrade, False) & "," & _
-                         "rwallheighth1=" & GetStr(.RWallHeightH1, False) & "," & _
-                         "rwallheighth2=" & GetStr(.RWallHeightH2, False) & "," & _
-                         "rwalltoeheight=" & GetStr(.RWallToeHeight, False) & "," & _
-                         "rwalltoewidth=" & GetStr(.RWallToeWidth, False) & "," & _
-                         "rwalltopheight=" & GetStr(.RWallTopHeight, False) & "," & _
+                strSQL = "lpoiseweightstagewidth=" & GetStr(.LPoiseWeightStageWidth, False) & _
+                         "lwallbackgrade=" & GetStr(.LWallBackGrade, False) & _
+                         "lwallbottomgrade=" & GetStr(.LWallBottomGrade, False) & _
+                         "lwallchestgrade=" & GetStr(.LWallChestGrade, False) & _
+                         "lwallheighth1=" & GetStr(.LWallHeightH1, False) & _
+                         "lwallheighth2=" & GetStr(.LWallHeightH2, False) & _
+                         "lwalltoeheight=" & GetStr(.LWallToeHeight, False) & _
+                         "lwalltoewidth=" & GetStr(.LWallToeWidth, False) & _
+                         "lwalltopheight=" & GetStr(.LWallTopHeight, False) & _
+                         "lwalltopwidth=" & GetStr(.LWallTopWidth, False) & _
+                         "rpoiseweightstagewidth=" & GetStr(.RPoiseWeightStageWidth, False) & _
+                         "rwallbackgrade=" & GetStr(.RWallBackGrade, False) & _
+                         "rwallbottomgrade=" & GetStr(.RWallBottomGrade, False) & _
+                         "rwallchestgrade=" & GetStr(.RWallChestGrade, False) & _
+                         "rwallheighth1=" & GetStr(.RWallHeightH1, False) & _
+                         "rwallheighth2=" & GetStr(.RWallHeightH2, False) & _
+                         "rwalltoeheight=" & GetStr(.RWallToeHeight, False) & _
+                         "rwalltoewidth=" & GetStr(.RWallToeWidth, False) & _
+                         "rwalltopheight=" & GetStr(.RWallTopHeight, False) & _
                          "rwalltopwidth=" & GetStr(.RWallTopWidth, True) & _
                          " Where pegid=" & PegId.ToString
 

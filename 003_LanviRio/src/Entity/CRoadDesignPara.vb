@@ -299,18 +299,18 @@ Public Class CRoadDesignPara
                 gobjDB.Update(strSQL)
             End If
             With StructureLayer
-                strSQL = "lfirstslotheight=" & modCommon.GetStr(.LFirstSlotHeight, False) & "," & _
-                         "lfirstslotwidth=" & modCommon.GetStr(.LFirstSlotWidth, False) & "," & _
-                         "lsecondslotheight=" & modCommon.GetStr(.LSecondSlotHeight, False) & "," & _
-                         "lslottolbaseedge=" & modCommon.GetStr(.LSlotToLBaseEdge, False) & "," & _
-                         "rfirstslotheight=" & modCommon.GetStr(.RFirstSlotHeight, False) & "," & _
-                         "rfirstslotwidth=" & modCommon.GetStr(.RFirstSlotWidth, False) & "," & _
-                         "rsecondslotheight=" & modCommon.GetStr(.RSecondSlotHeight, False) & "," & _
-                         "rslottorbaseedge=" & modCommon.GetStr(.RSlotToRBaseEdge, False) & "," & _
-                         "lthirdslotheight=" & modCommon.GetStr(.LThirdSlotHeight, False) & "," & _
-                         "rthirdslotheight=" & modCommon.GetStr(.RThirdSlotHeight, False) & "," & _
-                         "lsecondslotwidth=" & modCommon.GetStr(.LSecondSlotWidth, False) & "," & _
-                         "rsecondslotwidth=" & modCommon.GetStr(.RSecondSlotWidth, False) & "," & _
+                strSQL = "lfirstslotheight=" & modCommon.GetStr(.LFirstSlotHeight, False) & _
+                         "lfirstslotwidth=" & modCommon.GetStr(.LFirstSlotWidth, False) & _
+                         "lsecondslotheight=" & modCommon.GetStr(.LSecondSlotHeight, False) & _
+                         "lslottolbaseedge=" & modCommon.GetStr(.LSlotToLBaseEdge, False) & _
+                         "rfirstslotheight=" & modCommon.GetStr(.RFirstSlotHeight, False) & _
+                         "rfirstslotwidth=" & modCommon.GetStr(.RFirstSlotWidth, False) & _
+                         "rsecondslotheight=" & modCommon.GetStr(.RSecondSlotHeight, False) & _
+                         "rslottorbaseedge=" & modCommon.GetStr(.RSlotToRBaseEdge, False) & _
+                         "lthirdslotheight=" & modCommon.GetStr(.LThirdSlotHeight, False) & _
+                         "rthirdslotheight=" & modCommon.GetStr(.RThirdSlotHeight, False) & _
+                         "lsecondslotwidth=" & modCommon.GetStr(.LSecondSlotWidth, False) & _
+                         "rsecondslotwidth=" & modCommon.GetStr(.RSecondSlotWidth, False) & _
                          "ifcaldustshoulder=" & .IfCalDustShoulder & _
                          " Where pegid=" & PegId
                 strSQL = "Update structurelayer set " & strSQL
@@ -324,9 +324,9 @@ Public Class CRoadDesignPara
                 ' 1.5 = 3.5, the inverse of the point-coordinate derivation on load.
                 dblRigShx = .LRigShX - StructureLayer.LSlotToLBaseEdge
                 dblRigShx2 = .RRigShX + StructureLayer.RSlotToRBaseEdge
-                strSQL = "lsoftshwidth=" & modCommon.GetStr(StructureLayer.LSlotToLBaseEdge, False) & "," & _
-                        "lsoftshx=" & modCommon.GetStr(dblRigShx, False) & "," & _
-                        "rsoftshwidth=" & modCommon.GetStr(StructureLayer.RSlotToRBaseEdge, False) & "," & _
+                strSQL = "lsoftshwidth=" & modCommon.GetStr(StructureLayer.LSlotToLBaseEdge, False) & _
+                        "lsoftshx=" & modCommon.GetStr(dblRigShx, False) & _
+                        "rsoftshwidth=" & modCommon.GetStr(StructureLayer.RSlotToRBaseEdge, False) & _
                         "rsoftshx=" & modCommon.GetStr(dblRigShx2, True) & _
                         " where pegid=" & PegId.ToString
                 strSQL = "Update twosurface set " & strSQL

@@ -212,11 +212,11 @@ Public Class CTraLine
                 With objTraPoint
                     strSql = PegID & "," & 0
                     strSql = strSql & "," & .PointNo
-                    strSql = strSql & "," & .AbHeight
-                    strSql = strSql & "," & .HeightToZero
-                    strSql = strSql & "," & .HeightToPre
-                    strSql = strSql & "," & .WidthToZero
-                    strSql = strSql & "," & .WidthToPre
+                    strSql = strSql & "," & GetStr(.AbHeight, True)
+                    strSql = strSql & "," & GetStr(.HeightToZero, True)
+                    strSql = strSql & "," & GetStr(.HeightToPre, True)
+                    strSql = strSql & "," & GetStr(.WidthToZero, True)
+                    strSql = strSql & "," & GetStr(.WidthToPre, True)
                     strSql = strSql & "," & .LExtended
                     strSql = strSql & "," & .RExtended
                     strSql = "Insert into Point (pegid,lineno,pointno,abheight,heighttozero,heighttopre,widthtozero,widthtopre,ifleftextend,ifrightextend) Values (" & strSql & ")"

@@ -5,7 +5,6 @@ Imports LanviRio.Common
 Imports LanviRio.DB
 Imports LanviRio.Main.modMain
 Imports System.Math
-Imports System.String
 
 Namespace Forms
 Partial Public Class CDLineDesign_Frm

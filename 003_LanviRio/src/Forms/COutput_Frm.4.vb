@@ -33,15 +33,15 @@ Partial Public Class COutput_Frm
         Dim lintTraPointIndex As Integer
 
         Dim blnNoCurDesign As Boolean = True '是否存在附加给该断面的施工线
-        Dim lobjConsLine As LanviRio.Entity.CConstructLine
-        Dim lobjConsLine2 As LanviRio.Entity.CConstructLine
+        Dim lobjConsLine As Global.LanviRio.Entity.CConstructLine
+        Dim lobjConsLine2 As Global.LanviRio.Entity.CConstructLine
 
         Dim intCurConsLineIndex As Integer = -1
         Dim intLatestConsLineIndex As Integer = -1
         Dim lintcurLine As Integer = -1
 
         Dim larytotalTransects() As TTransectOut
-        Dim lTraPoint As LanviRio.Entity.CSurveyPoint
+        Dim lTraPoint As Global.LanviRio.Entity.CSurveyPoint
 
         Dim lintcur As Integer = 0
 

@@ -121,6 +121,13 @@ Partial Public Class COutput_Frm
         '装载所选报表的表头表尾
         LoadReportIni()
         LoadReportCaption()
+        '原始数据记录表1按数据类型取线，其余报表按施工线范围
+        gbOutputDataType.Visible = (CboReport.SelectedIndex = 7)
+        If gbOutputDataType.Visible Then
+            tabTableSelectLine.Width = gbOutputDataType.Left - tabTableSelectLine.Left - 12
+        Else
+            tabTableSelectLine.Width = GroupBox9.Width - tabTableSelectLine.Left * 2
+        End If
     End Sub
 
     ''' <summary>

@@ -98,7 +98,7 @@ Namespace LanviRioComponent
       ''' <summary>
       ''' 判断输入中的文本是否可以接受：允许只有负号、以小数点结尾等未输完的形式。
       ''' </summary>
-      Public Function IsValidText(ByVal pText As String) As Boolean
+      Private Function IsValidText(ByVal pText As String) As Boolean
          Dim blnInt As Boolean = blnOnlyPlusInt Or blnOnlyMinusInt
          Dim blnNoMinus As Boolean = blnOnlyPlus Or blnOnlyPlusInt
          Dim blnMinus As Boolean = blnOnlyMinus Or blnOnlyMinusInt

@@ -48,44 +48,58 @@ Public Class UcPrintDialog
         Me.udCopies = New System.Windows.Forms.NumericUpDown
         Me.SuspendLayout()
         Me.lblPrinter.Location = New System.Drawing.Point(8, 12)
+        Me.lblPrinter.Name = "lblPrinter"
         Me.lblPrinter.Size = New System.Drawing.Size(60, 16)
         Me.lblPrinter.Text = "打印机"
         Me.cboPrinter.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboPrinter.Location = New System.Drawing.Point(72, 8)
+        Me.cboPrinter.Name = "cboPrinter"
         Me.cboPrinter.Size = New System.Drawing.Size(240, 20)
         Me.lblPaper.Location = New System.Drawing.Point(8, 40)
+        Me.lblPaper.Name = "lblPaper"
         Me.lblPaper.Size = New System.Drawing.Size(60, 16)
         Me.lblPaper.Text = "纸张"
         Me.cboPaper.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboPaper.Location = New System.Drawing.Point(72, 36)
+        Me.cboPaper.Name = "cboPaper"
         Me.cboPaper.Size = New System.Drawing.Size(240, 20)
         Me.grpOrient.Controls.AddRange(New System.Windows.Forms.Control() {Me.rbPortrait, Me.rbLandScape})
         Me.grpOrient.Location = New System.Drawing.Point(8, 64)
+        Me.grpOrient.Name = "grpOrient"
         Me.grpOrient.Size = New System.Drawing.Size(100, 72)
         Me.grpOrient.Text = "方向"
         Me.rbPortrait.Location = New System.Drawing.Point(10, 18)
+        Me.rbPortrait.Name = "rbPortrait"
         Me.rbPortrait.Size = New System.Drawing.Size(80, 22)
         Me.rbPortrait.Text = "纵向"
         Me.rbLandScape.Location = New System.Drawing.Point(10, 42)
+        Me.rbLandScape.Name = "rbLandScape"
         Me.rbLandScape.Size = New System.Drawing.Size(80, 22)
         Me.rbLandScape.Text = "横向"
         Me.grpMargin.Controls.AddRange(New System.Windows.Forms.Control() {Me.udLeft, Me.udRight, Me.udTop, Me.udBottom})
         Me.grpMargin.Location = New System.Drawing.Point(116, 64)
+        Me.grpMargin.Name = "grpMargin"
         Me.grpMargin.Size = New System.Drawing.Size(196, 72)
         Me.grpMargin.Text = "页边距(毫米) 左/右/上/下"
         Me.udLeft.Location = New System.Drawing.Point(8, 20)
+        Me.udLeft.Name = "udLeft"
         Me.udRight.Location = New System.Drawing.Point(100, 20)
+        Me.udRight.Name = "udRight"
         Me.udTop.Location = New System.Drawing.Point(8, 44)
+        Me.udTop.Name = "udTop"
         Me.udBottom.Location = New System.Drawing.Point(100, 44)
+        Me.udBottom.Name = "udBottom"
         For Each ud As System.Windows.Forms.NumericUpDown In New System.Windows.Forms.NumericUpDown() {Me.udLeft, Me.udRight, Me.udTop, Me.udBottom}
             ud.Size = New System.Drawing.Size(84, 21)
             ud.DecimalPlaces = 1
             ud.Maximum = 100
         Next
         Me.lblCopies.Location = New System.Drawing.Point(8, 148)
+        Me.lblCopies.Name = "lblCopies"
         Me.lblCopies.Size = New System.Drawing.Size(60, 16)
         Me.lblCopies.Text = "份数"
         Me.udCopies.Location = New System.Drawing.Point(72, 144)
+        Me.udCopies.Name = "udCopies"
         Me.udCopies.Size = New System.Drawing.Size(60, 21)
         Me.udCopies.Minimum = 1
         Me.udCopies.Maximum = 999

@@ -23,10 +23,12 @@ Public Class frmPrintDialog
         Me.ucpdlgPrinter.Location = New System.Drawing.Point(4, 4)
         Me.ucpdlgPrinter.Name = "ucpdlgPrinter"
         Me.btnOK.Location = New System.Drawing.Point(160, 184)
+        Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(72, 24)
         Me.btnOK.Text = "确定(&O)"
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnCancel.Location = New System.Drawing.Point(244, 184)
+        Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(72, 24)
         Me.btnCancel.Text = "取消(&C)"
         Me.AcceptButton = Me.btnOK

@@ -111,6 +111,11 @@ Namespace LanviRioComponent
          ptZero = New Point(Me.Width \ 2, Me.Height \ 2)
       End Sub
 
+      Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+         If disposing Then tipInfo.Dispose()
+         MyBase.Dispose(disposing)
+      End Sub
+
 #Region "数据属性"
       Public Property TransectLines() As CDataType.TTransectLine()
          Get
@@ -762,7 +767,10 @@ Namespace LanviRioComponent
       End Sub
 
       Private Sub cboScale_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboScale.SelectedIndexChanged
-         If cboScale.SelectedIndex >= 0 Then Zoom(ZoomScales(cboScale.SelectedIndex))
+         '程序设置 cboScale.Text 时也会触发本事件：比例不变则不再缩放
+         If cboScale.SelectedIndex >= 0 AndAlso Math.Abs(ParseZoom(ZoomScales(cboScale.SelectedIndex)) - sngZoomScale) > 0.001 Then
+            Zoom(ZoomScales(cboScale.SelectedIndex))
+         End If
       End Sub
 
       Private Sub cboScale_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles cboScale.KeyDown
@@ -807,6 +815,14 @@ Namespace LanviRioComponent
       Public Sub EndUserDrawPoint()
          Me.UserDrawAble = False
       End Sub
+
+      '拾取到的点：PointID 为它在线中的序号，OfLineID 为所在线的线号（调用者按这两项找回数据行）
+      Private Function PickedPoint(ByVal pLine As Integer, ByVal pPoint As Integer) As CDataType.TTransectPoint
+         Dim pt As CDataType.TTransectPoint = arrLines(pLine).Points(pPoint)
+         pt.PointID = pPoint
+         pt.OfLineID = arrLines(pLine).LineID
+         Return pt
+      End Function
 
       Private Function FindLine(ByVal pLineID As Integer) As Integer
          Dim i As Integer
@@ -887,11 +903,18 @@ Namespace LanviRioComponent
             End If
             Dim iLine, iPoint As Integer
             If HitPoint(e.Location, iLine, iPoint) Then
+               Dim arrBefore() As CDataType.TTransectLine = arrLines
+               Dim intLineID As Integer = arrLines(iLine).LineID
                intSelLine = iLine : intSelPoint = iPoint
-               blnDragging = arrLines(iLine).Points(iPoint).Modifiable
-               blnDragMoved = False
                Me.Invalidate()
-               RaiseEvent PointSelected(arrLines(iLine).Points(iPoint))
+               RaiseEvent PointSelected(PickedPoint(iLine, iPoint))
+               '事件处理中可能重新绑定了 TransectLines：按线号找回该点再开始拖动
+               If arrLines IsNot arrBefore Then iLine = FindLine(intLineID)
+               If iLine >= 0 AndAlso arrLines(iLine).Points IsNot Nothing AndAlso iPoint <= UBound(arrLines(iLine).Points) Then
+                  intSelLine = iLine : intSelPoint = iPoint
+                  blnDragging = arrLines(iLine).Points(iPoint).Modifiable
+                  blnDragMoved = False
+               End If
             Else
                Dim lines() As CDataType.TTransectLine = HitLines(e.Location)
                If lines IsNot Nothing Then RaiseEvent LineSelected(lines(0))
@@ -946,7 +969,7 @@ Namespace LanviRioComponent
             blnDragging = False
             If blnDragMoved Then
                blnDragMoved = False
-               RaiseEvent PointMoved(arrLines(intSelLine).Points(intSelPoint))
+               RaiseEvent PointMoved(PickedPoint(intSelLine, intSelPoint))
             End If
          End If
       End Sub
@@ -954,7 +977,7 @@ Namespace LanviRioComponent
       Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
          MyBase.OnMouseDoubleClick(e)
          Dim w As PointF = ToWorld(e.Location)
-         RaiseEvent MouseDoubleClick(w.X, w.Y)
+         RaiseEvent MouseDoubleClick(Math.Round(CDbl(w.X), 2), Math.Round(CDbl(w.Y), 3))
       End Sub
 
       Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)

@@ -1,0 +1,212 @@
+Imports System.Reflection
+Imports LanviRio.Common
+Imports LanviRio.ControlCls
+Imports LanviRio.Entity
+Imports LanviRio.Forms
+Imports LanviRio.LanviRio.Forms
+Imports LanviRio.Main.modMain
+Imports Xunit
+
+''' <summary>
+''' The construction-line module: stations with a ground line (flat at 100) and a fill design line
+''' (crown 104 from -5 to 5, 1:1 slopes to the ground at -9 and 9), as the design module leaves them.
+''' </summary>
+<Collection("modMain")>
+Public Class ConstructionTests
+
+    Private Shared Function Pts(Of T As {CSurveyPoint, New})(ByVal pLineNo As Integer, ByVal pXY As Double()) As T()
+        Dim arr(pXY.Length \ 2 - 1) As T
+        For i As Integer = 0 To UBound(arr)
+            arr(i) = New T
+            arr(i).LineNo = pLineNo
+            arr(i).PointNo = i
+            arr(i).WidthToZero = pXY(2 * i)
+            arr(i).AbHeight = pXY(2 * i + 1)
+        Next
+        Return arr
+    End Function
+
+    ''' <summary>A sub-contract with stations K0+100 and K0+120 (bed, ground 100, design 104).</summary>
+    Private Shared Function MakeStations() As CTraPeg()
+        LoginAsAdmin()
+        Dim objSub As CSubContract = AddContractWithSubContract("施工")
+        CProjectTree_Frm.SetCurrent(objSub.ContractId, objSub.SubContractId)
+        Dim dtPeg As DataTable = CPeg_Frm.LoadPegTable(objSub.SubContractId)
+        For Each dblMile As Double In New Double() {100, 120}
+            Dim objRow As DataRow = dtPeg.NewRow()
+            objRow("pegno") = "K0+" & dblMile.ToString("000")
+            objRow("pegmile") = dblMile
+            objRow("traheight") = 100
+            objRow("desheight") = 104
+            objRow("isbed") = True
+            dtPeg.Rows.Add(objRow)
+        Next
+        CPeg_Frm.SavePegs(dtPeg, Nothing)
+        For Each objPeg As CTraPeg In gobjSubContract.TraPegs.TraPegs
+            objPeg.InitialTraLine()
+            objPeg.TraLine.TraPoints = Pts(Of CTraPoint)(0, {-20, 100, 20, 100})
+            CCommon.RefreshLinePoints(objPeg.TraLine.TraPoints, objPeg.TraHeight)
+            objPeg.SaveTraLine()
+            objPeg.InitialAllDesLine()
+            objPeg.DesLine.DesPoints = Pts(Of CDesPoint)(220, {-9, 100, -5, 104, 0, 104, 5, 104, 9, 100})
+            CCommon.RefreshLinePoints(objPeg.DesLine.DesPoints, objPeg.DesHeight)
+            objPeg.DesLine.FillDigType = TFillDigType.ALL_FULL
+            objPeg.SaveDesLine(True)
+        Next
+        ' Reloaded from the database, as the module finds them.
+        gobjSubContract.InitialTraPegList()
+        Return gobjSubContract.TraPegs.TraPegs
+    End Function
+
+    ''' <summary>Adds construction line 1 with its points as the date dialog and the point grid save it.</summary>
+    Private Shared Function AddConsLine(ByVal pPeg As CTraPeg, ByVal pHeight As Single, ByVal pXY As Double()) As CConstructLine
+        Dim objLine As New CConstructLine With {.PegId = pPeg.PegID, .LineNo = 1, .LineName = "施工线1", .ConstructData = Today, .ConsHeight = pHeight}
+        pPeg.InitialAllConsLine()
+        pPeg.AddConsLine(objLine)
+        objLine = pPeg.GetConsLine(1)
+        objLine.UpdateConsHeight()
+        If pXY IsNot Nothing Then
+            objLine.ConsPoints = Pts(Of CSurveyPoint)(1, pXY)
+            CCommon.RefreshLinePoints(objLine.ConsPoints, pHeight)
+            objLine.SaveConsLinePoints()
+        End If
+        pPeg.CurConsLine = objLine
+        Return objLine
+    End Function
+
+    Private Shared Function ReadLine(ByVal pPeg As CTraPeg) As CConstructLine
+        Dim objLine As New CConstructLine With {.PegId = pPeg.PegID, .LineNo = 1}
+        objLine.InitialConsLine()
+        Return objLine
+    End Function
+
+    <Fact>
+    Public Sub VolumesBetweenTwoStationsFollowTheAverageAndPrismMethods()
+        Dim objPegs As CTraPeg() = MakeStations()
+        ' Fill of 2 m (area (18 + 14) / 2 * 2 = 32) and of 3 m (area (18 + 12) / 2 * 3 = 45), 20 m apart.
+        AddConsLine(objPegs(0), 102, {-9, 100, -7, 102, 0, 102, 7, 102, 9, 100})
+        AddConsLine(objPegs(1), 103, {-9, 100, -6, 103, 0, 103, 6, 103, 9, 100})
+        gLockType = TLockType.SENSE4
+        For Each objPeg As CTraPeg In objPegs
+            CLineCalControl.CheckConsLines(objPeg)
+        Next
+
+        Assert.True(New CPegCalControl(objPegs, TCalcMode.Average, gobjMain_Frm.ucProcess).CalcConsCubage())
+        Assert.Equal(32, objPegs(0).ConsLines(0).FillArea, 6)
+        Assert.Equal(45, objPegs(1).ConsLines(0).FillArea, 6)
+        Assert.Equal(0, objPegs(1).ConsLines(0).DigArea, 6)
+        Assert.Equal((32 + 45) / 2 * 20, ReadLine(objPegs(1)).FillType1Cubage, 3)
+
+        Assert.True(New CPegCalControl(objPegs, TCalcMode.Prism, gobjMain_Frm.ucProcess).CalcConsCubage())
+        Assert.Equal(20 / 3 * (32 + 45 + Math.Sqrt(32 * 45)), ReadLine(objPegs(1)).FillType1Cubage, 3)
+        Assert.Equal(TCalcMode.Prism.ToString(), modCommon.LoadCalcMode(objPegs(1).PegID))
+    End Sub
+
+    <Fact>
+    Public Sub AutoBuildingRunsFromTheGivenHeightDownTheSlopesToTheGround()
+        Dim objPegs As CTraPeg() = MakeStations()
+        Dim objLine As CConstructLine = AddConsLine(objPegs(0), 102, Nothing)
+        objLine.LeftFillHeight = "102"
+        objLine.RightFillHeight = "102"
+        objLine.LeftFillGrade = "100"
+        objLine.RightFillGrade = "100"
+
+        Dim objPoints As CSurveyPoint() = New CBuildConsLine(objPegs(0)).Building()
+        Assert.NotNull(objPoints)
+        Dim objFirst As CSurveyPoint = objPoints(0)
+        Dim objLast As CSurveyPoint = objPoints(UBound(objPoints))
+        ' Both ends stand on the ground, the crown at the construction height in between.
+        Assert.Equal(100, objFirst.AbHeight, 3)
+        Assert.Equal(100, objLast.AbHeight, 3)
+        Assert.True(objFirst.WidthToZero < -7 AndAlso objLast.WidthToZero > 7)
+        Assert.Contains(objPoints, Function(p) Math.Abs(p.WidthToZero) < 0.001 AndAlso Math.Abs(p.AbHeight - 102) < 0.001)
+        Assert.All(objPoints, Sub(p) Assert.InRange(p.AbHeight, 99.999, 102.001))
+    End Sub
+
+    <Fact>
+    Public Sub VerificationTrimsTheEndsToTheGroundDropsNearDuplicatesAndSaves()
+        Dim objPegs As CTraPeg() = MakeStations()
+        ' The ends hang below the ground; (0.0002, 102.0001) repeats (0, 102) to three decimals.
+        AddConsLine(objPegs(0), 102, {-8, 99, -6, 102, 0, 102, 0.0002, 102.0001, 6, 102, 8, 99})
+
+        CLineCalControl.CheckConsLines(objPegs(0))
+
+        Dim objSaved As CConstructLine = ReadLine(objPegs(0))
+        Dim dblExpected As Double() = {-22 / 3, 100, -6, 102, 0, 102, 6, 102, 22 / 3, 100}
+        Assert.Equal(5, objSaved.ConsPoints.Length)
+        For i As Integer = 0 To 4
+            Assert.Equal(dblExpected(2 * i), objSaved.ConsPoints(i).WidthToZero, 3)
+            Assert.Equal(dblExpected(2 * i + 1), objSaved.ConsPoints(i).AbHeight, 3)
+            Assert.Equal(i, objSaved.ConsPoints(i).PointNo)
+        Next
+    End Sub
+
+    ''' <summary>Closes the message boxes a module action shows and returns their texts.</summary>
+    Private Shared Function AnswerMessages(ByVal pAction As Action) As List(Of String)
+        Dim lstTexts As New List(Of String)
+        Dim objTimer As New Timer With {.Interval = 100}
+        AddHandler objTimer.Tick, Sub()
+                                      For Each objForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                          If objForm.Modal Then
+                                              lstTexts.Add(String.Join(" ", objForm.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                              objForm.Close()
+                                          End If
+                                      Next
+                                  End Sub
+        objTimer.Start()
+        Try
+            pAction()
+        Finally
+            objTimer.Stop()
+        End Try
+        Return lstTexts
+    End Function
+
+    Private Shared Sub ClickButton(ByVal pFrm As CCLine_Frm, ByVal pToolBar As String, ByVal pTag As String)
+        Dim objBar As ToolBar = CType(pFrm.Controls.Find(pToolBar, True)(0), ToolBar)
+        Dim objButton As ToolBarButton = objBar.Buttons.Cast(Of ToolBarButton)().First(Function(b) CStr(b.Tag) = pTag)
+        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objBar, {New ToolBarButtonClickEventArgs(objButton)})
+    End Sub
+
+    Private Shared Sub SetPercents(ByVal pFrm As CCLine_Frm, ByVal pValues As String())
+        Dim strNames As String() = {"uctxtFillSoil", "uctxtFillStone", "uctxtFillCustom1", "uctxtFillCustom2", "uctxtDigSoil", "uctxtDigHardSoil", "uctxtDigStone", "uctxtDigHardStone"}
+        For i As Integer = 0 To 7
+            pFrm.Controls.Find(strNames(i), True)(0).Text = pValues(i)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PercentagesAreSavedOnlyWhenFillAndDigEachTotal100()
+        Dim objPegs As CTraPeg() = MakeStations()
+        AddConsLine(objPegs(0), 102, {-9, 100, -7, 102, 0, 102, 7, 102, 9, 100})
+        Dim objFrm As New CCLine_Frm
+        gobjCLine_Frm = objFrm
+        objFrm.objCurTraPeg = objPegs(0)
+
+        SetPercents(objFrm, {"60", "30", "5", "0", "100", "0", "0", "0"})
+        Dim lstTexts As List(Of String) = AnswerMessages(Sub() ClickButton(objFrm, "tbrLineSet", "savetoline"))
+        Assert.Contains(lstTexts, Function(s) s.Contains("不足 100%"))
+        Assert.Equal(100, ReadLine(objPegs(0)).FillType1Per)
+
+        SetPercents(objFrm, {"60", "30", "10", "0", "50", "50", "0", "0"})
+        lstTexts = AnswerMessages(Sub() ClickButton(objFrm, "tbrLineSet", "savetoline"))
+        Assert.Contains(lstTexts, Function(s) s.Contains("单线保存操作完成"))
+        Dim objSaved As CConstructLine = ReadLine(objPegs(0))
+        Assert.Equal(New Single() {60, 30, 10, 0, 50, 50, 0, 0}, {objSaved.FillType1Per, objSaved.FillType2Per, objSaved.FillType3Per, objSaved.FillType4Per, objSaved.DigType1Per, objSaved.DigType2Per, objSaved.DigType3Per, objSaved.DigType4Per})
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheKeyTheCalculationButtonShowsTheLockMessageAndComputesNothing()
+        Dim objPegs As CTraPeg() = MakeStations()
+        AddConsLine(objPegs(0), 102, {-9, 100, -7, 102, 0, 102, 7, 102, 9, 100})
+        gLockType = TLockType.SENSE4
+        Dim objFrm As New CCLine_Frm
+        gobjCLine_Frm = objFrm
+        objFrm.objCurTraPeg = objPegs(0)
+        CType(objFrm.Controls.Find("lstPegs", True)(0), ListBox).DataSource = objPegs
+
+        Dim lstTexts As List(Of String) = AnswerMessages(Sub() ClickButton(objFrm, "tbrPointsButtons", TCalcMode.Average.ToString()))
+        Assert.Contains(lstTexts, Function(s) s.Contains("软件锁"))
+        Assert.Equal(0, ReadLine(objPegs(0)).FillArea)
+    End Sub
+End Class
