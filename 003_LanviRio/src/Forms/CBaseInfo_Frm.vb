@@ -229,7 +229,7 @@ Namespace Forms
 
         Private Sub btnDelContract_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDelContract.Click
             If mobjContract Is Nothing Then Exit Sub
-            If MessageBox.Show("删除合同“" & mobjContract.ContractName & "”及其全部路段？", "问题", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            If MessageBox.Show("删除合同[" & mobjContract.ContractName & "]及其全部路段？", "问题", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
             DelContract(mobjContract)
             BindContracts(gobjOperator.CurContractId)
             AfterChange()
@@ -262,7 +262,7 @@ Namespace Forms
             Dim objSub As CSubContract
             If mobjContract Is Nothing OrElse lstSubContract.SelectedIndex < 0 Then Exit Sub
             objSub = mobjContract.GetSubContractByIndex(lstSubContract.SelectedIndex)
-            If MessageBox.Show("删除路段“" & objSub.SubContractName & "”？", "问题", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            If MessageBox.Show("删除路段[" & objSub.SubContractName & "]？", "问题", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
             DelSubContract(mobjContract, objSub.SubContractId)
             BindSubContracts(-1)
             AfterChange()

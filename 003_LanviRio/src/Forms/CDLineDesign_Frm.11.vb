@@ -42,7 +42,7 @@ Namespace Forms
                         ' DataGrid.EndEdit with shouldAbort False commits the cell still being
                         ' edited in the left grid, so a value typed but not yet confirmed is
                         ' copied too.
-                        dgdLeftFill.EndEdit(Nothing, dgdLeftFill.CurrentCell.RowNumber, False)
+                        dgdLeftFill.EndEdit(dgdLeftFill.TableStyles(0).GridColumnStyles(dgdLeftFill.CurrentCell.ColumnNumber), dgdLeftFill.CurrentCell.RowNumber, False)
                         dgdLeftFill.Refresh()
                         For I = 0 To CInt(nudRightFill.Text) - 1
                             ' Each slope level has four columns. The indexer is (row, column), so
@@ -53,7 +53,7 @@ Namespace Forms
                         Next
                     End If
                     If HaveSideSlope(nudRightDig.Text) Then
-                        dgdLeftDig.EndEdit(Nothing, dgdLeftDig.CurrentCell.RowNumber, False)
+                        dgdLeftDig.EndEdit(dgdLeftDig.TableStyles(0).GridColumnStyles(dgdLeftDig.CurrentCell.ColumnNumber), dgdLeftDig.CurrentCell.RowNumber, False)
                         dgdLeftDig.Refresh()
                         For I = 0 To CInt(nudRightDig.Text) - 1
                             For J = 0 To 3

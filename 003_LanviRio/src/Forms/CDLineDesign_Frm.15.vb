@@ -37,6 +37,7 @@ Partial Public Class CDLineDesign_Frm
          If ClickDgdType = TClickDgdType.DPOINTS_DGD Or dtbTra.Rows.Count = 0 Then Exit Sub
 
          intGRowNum = Me.dgGLinePoints.CurrentCell.RowNumber
+         clmTemp = Me.dgGLinePoints.TableStyles(0).GridColumnStyles(Me.dgGLinePoints.CurrentCell.ColumnNumber)
          Me.dgGLinePoints.EndEdit(clmTemp, intGRowNum, False)
          UpdatePoint(intGRowNum)
          Me.dgGLinePoints.CurrentRowIndex = intGRowNum
@@ -393,6 +394,7 @@ Partial Public Class CDLineDesign_Frm
       Try
          If ClickDgdType = TClickDgdType.GPOINTS_DGD Or dtbDes.Rows.Count = 0 Then Exit Sub
          intDRowNum = Me.dgDLinePoints.CurrentCell.RowNumber
+         clmTemp = Me.dgDLinePoints.TableStyles(0).GridColumnStyles(Me.dgDLinePoints.CurrentCell.ColumnNumber)
          Me.dgDLinePoints.EndEdit(clmTemp, intDRowNum, False)
          UpdatePoint(intDRowNum)
          Me.dgDLinePoints.CurrentRowIndex = intDRowNum

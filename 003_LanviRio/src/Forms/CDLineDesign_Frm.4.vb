@@ -255,6 +255,7 @@ Namespace Forms
 
                     ' Commits the cell being edited so Item returns the text just typed rather
                     ' than the previous value.
+                    pDataGridColumnStyle = pDataGrid.TableStyles(0).GridColumnStyles(pDataGrid.CurrentCell.ColumnNumber)
                     pDataGrid.EndEdit(pDataGridColumnStyle, pDataGrid.CurrentCell.RowNumber, False)
                     pDataGrid.Refresh()
 
@@ -295,6 +296,7 @@ Namespace Forms
             Dim bResult As Boolean
             Dim j As Integer
             If HaveSideSlope(pSlopeLevel) Then
+                pDataGridColumnStyle = pDataGrid.TableStyles(0).GridColumnStyles(pDataGrid.CurrentCell.ColumnNumber)
                 pDataGrid.EndEdit(pDataGridColumnStyle, pDataGrid.CurrentCell.RowNumber, False)
                 pDataGrid.Refresh()
                 For i = 0 To CInt(pSlopeLevel) - 1

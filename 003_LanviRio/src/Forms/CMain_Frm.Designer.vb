@@ -167,7 +167,7 @@ Partial Class CMain_Frm
         'CMain_Frm
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(6, 14)
-        Me.ClientSize = New System.Drawing.Size(792, 572)
+        Me.ClientSize = New System.Drawing.Size(1000, 700)
         Me.Controls.Add(Me.pnlDesk)
         Me.Controls.Add(Me.ucProcess)
         Me.Controls.Add(Me.tbrMain)

@@ -8,6 +8,8 @@ Partial Class CPeg_Frm
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.pnlTop = New System.Windows.Forms.Panel
+        Me.btnAddRow = New System.Windows.Forms.Button
+        Me.btnDelRow = New System.Windows.Forms.Button
         Me.lblSubContract = New System.Windows.Forms.Label
         Me.btnSave = New System.Windows.Forms.Button
         Me.btnCalMile = New System.Windows.Forms.Button
@@ -33,6 +35,8 @@ Partial Class CPeg_Frm
         Me.pnlTop.Controls.Add(Me.btnCalMile)
         Me.pnlTop.Controls.Add(Me.btnCalHeight)
         Me.pnlTop.Controls.Add(Me.btnRefresh)
+        Me.pnlTop.Controls.Add(Me.btnAddRow)
+        Me.pnlTop.Controls.Add(Me.btnDelRow)
         Me.pnlTop.Dock = System.Windows.Forms.DockStyle.Top
         Me.pnlTop.Location = New System.Drawing.Point(0, 0)
         Me.pnlTop.Name = "pnlTop"
@@ -78,6 +82,20 @@ Partial Class CPeg_Frm
         Me.btnRefresh.TabIndex = 4
         Me.btnRefresh.Text = "刷新"
         '
+        'btnAddRow
+        '
+        Me.btnAddRow.Location = New System.Drawing.Point(712, 5)
+        Me.btnAddRow.Name = "btnAddRow"
+        Me.btnAddRow.Size = New System.Drawing.Size(80, 26)
+        Me.btnAddRow.Text = "添加行"
+        '
+        'btnDelRow
+        '
+        Me.btnDelRow.Location = New System.Drawing.Point(800, 5)
+        Me.btnDelRow.Name = "btnDelRow"
+        Me.btnDelRow.Size = New System.Drawing.Size(80, 26)
+        Me.btnDelRow.Text = "删除行"
+        '
         'tabPeg
         '
         Me.tabPeg.Controls.Add(Me.tpgPeg)
@@ -97,6 +115,7 @@ Partial Class CPeg_Frm
         '
         'dgvPeg
         '
+        Me.dgvPeg.AllowUserToAddRows = False
         Me.dgvPeg.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgvPeg.Name = "dgvPeg"
         Me.dgvPeg.TabIndex = 0
@@ -109,6 +128,7 @@ Partial Class CPeg_Frm
         '
         'dgvSlopePeg
         '
+        Me.dgvSlopePeg.AllowUserToAddRows = False
         Me.dgvSlopePeg.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgvSlopePeg.Name = "dgvSlopePeg"
         Me.dgvSlopePeg.TabIndex = 0
@@ -134,6 +154,8 @@ Partial Class CPeg_Frm
     Friend WithEvents btnCalMile As System.Windows.Forms.Button
     Friend WithEvents btnCalHeight As System.Windows.Forms.Button
     Friend WithEvents btnRefresh As System.Windows.Forms.Button
+    Friend WithEvents btnAddRow As System.Windows.Forms.Button
+    Friend WithEvents btnDelRow As System.Windows.Forms.Button
     Friend WithEvents tabPeg As System.Windows.Forms.TabControl
     Friend WithEvents tpgPeg As System.Windows.Forms.TabPage
     Friend WithEvents dgvPeg As System.Windows.Forms.DataGridView

@@ -137,7 +137,17 @@ Namespace Forms
         End Sub
 
         ''保存中桩和变坡点，重新载入当前路段的中桩
+        ''未填桩号的新行不保存
+        Private Shared Sub RemoveBlankRows(ByVal pTable As DataTable, ByVal pNameColumn As String)
+            Dim i As Integer
+            For i = pTable.Rows.Count - 1 To 0 Step -1
+                If pTable.Rows(i).RowState = DataRowState.Added AndAlso Trim(Convert.ToString(pTable.Rows(i)(pNameColumn))) = "" Then pTable.Rows.RemoveAt(i)
+            Next
+        End Sub
+
         Public Shared Sub SavePegs(ByVal pPegTable As DataTable, ByVal pSlopePegTable As DataTable)
+            If Not pPegTable Is Nothing Then RemoveBlankRows(pPegTable, "pegno")
+            If Not pSlopePegTable Is Nothing Then RemoveBlankRows(pSlopePegTable, "slopepegno")
             If Not pPegTable Is Nothing Then SaveTable(pPegTable, "peg", "pegid", PEG_COLUMNS, gobjSubContract.SubContractId)
             If Not pSlopePegTable Is Nothing Then SaveTable(pSlopePegTable, "slopepeg", "slopepegid", SLOPEPEG_COLUMNS, gobjSubContract.SubContractId)
             gobjSubContract.InitialTraPegList()
@@ -176,24 +186,43 @@ Namespace Forms
         Private Sub BindTables()
             mdtPeg = LoadPegTable(gobjSubContract.SubContractId)
             mdtSlopePeg = LoadSlopePegTable(gobjSubContract.SubContractId)
-            BindGrid(dgvPeg, mdtPeg, New String() {"pegid"}, New String() {"pegmile"}, _
-                     New String() {"rowno", "行号", "pegno", "桩号", "isbreakpeg", "断链", "breakpegno", "断链桩号", "pegmile", "里程", "traheight", "地面高程", "desheight", "设计高程", "isbed", "桥", "isvary", "变更"})
-            BindGrid(dgvSlopePeg, mdtSlopePeg, New String() {"slopepegid"}, New String() {"slopemile", "gradedif", "tangentlength", "outlength"}, _
-                     New String() {"rowno", "行号", "slopepegno", "变坡点桩号", "height", "高程", "radius", "竖曲线半径", "slopemile", "里程", "gradedif", "坡度差", "tangentlength", "切线长", "outlength", "外距"})
+            BindGrid(dgvPeg, mdtPeg)
+            BindGrid(dgvSlopePeg, mdtSlopePeg)
         End Sub
 
-        Private Sub BindGrid(ByVal pGrid As DataGridView, ByVal pTable As DataTable, ByVal pHide As String(), ByVal pReadOnly As String(), ByVal pHeaders As String())
-            Dim i As Integer
+        Private Sub BindGrid(ByVal pGrid As DataGridView, ByVal pTable As DataTable)
+            pGrid.CurrentCell = Nothing
             pGrid.DataSource = pTable
-            For Each strCol As String In pHide
+            FormatGrid(pGrid)
+        End Sub
+
+        ''列标题、隐藏列和只读列(表格重新生成列时再次设置)
+        Private Sub FormatGrid(ByVal pGrid As DataGridView)
+            Dim strHide, strReadOnly, strHeaders As String()
+            Dim i As Integer
+            If pGrid Is dgvPeg Then
+                strHide = New String() {"pegid"}
+                strReadOnly = New String() {"pegmile"}
+                strHeaders = New String() {"rowno", "行号", "pegno", "桩号", "isbreakpeg", "断链", "breakpegno", "断链桩号", "pegmile", "里程", "traheight", "地面高程", "desheight", "设计高程", "isbed", "桥", "isvary", "变更"}
+            Else
+                strHide = New String() {"slopepegid"}
+                strReadOnly = New String() {"slopemile", "gradedif", "tangentlength", "outlength"}
+                strHeaders = New String() {"rowno", "行号", "slopepegno", "变坡点桩号", "height", "高程", "radius", "竖曲线半径", "slopemile", "里程", "gradedif", "坡度差", "tangentlength", "切线长", "outlength", "外距"}
+            End If
+            If pGrid.Columns.Count = 0 Then Exit Sub
+            For Each strCol As String In strHide
                 pGrid.Columns(strCol).Visible = False
             Next
-            For Each strCol As String In pReadOnly
+            For Each strCol As String In strReadOnly
                 pGrid.Columns(strCol).ReadOnly = True
             Next
-            For i = 0 To pHeaders.Length - 2 Step 2
-                pGrid.Columns(pHeaders(i)).HeaderText = pHeaders(i + 1)
+            For i = 0 To strHeaders.Length - 2 Step 2
+                pGrid.Columns(strHeaders(i)).HeaderText = strHeaders(i + 1)
             Next
+        End Sub
+
+        Private Sub dgv_DataBindingComplete(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs) Handles dgvPeg.DataBindingComplete, dgvSlopePeg.DataBindingComplete
+            FormatGrid(CType(sender, DataGridView))
         End Sub
 
         Private Sub SaveGrids()
@@ -221,6 +250,21 @@ Namespace Forms
                 MessageBox.Show("设计高程计算完成！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             BindTables()
+        End Sub
+
+        Private Function CurGrid() As DataGridView
+            If tabPeg.SelectedTab Is tpgSlopePeg Then Return dgvSlopePeg
+            Return dgvPeg
+        End Function
+
+        Private Sub btnAddRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddRow.Click
+            Dim dtTable As DataTable = CType(CurGrid().DataSource, DataTable)
+            dtTable.Rows.Add(dtTable.NewRow())
+        End Sub
+
+        Private Sub btnDelRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDelRow.Click
+            If CurGrid().CurrentRow Is Nothing Then Exit Sub
+            CType(CurGrid().CurrentRow.DataBoundItem, DataRowView).Row.Delete()
         End Sub
 
         Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRefresh.Click

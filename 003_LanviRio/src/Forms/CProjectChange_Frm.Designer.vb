@@ -8,6 +8,8 @@ Partial Class CProjectChange_Frm
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.pnlTop = New System.Windows.Forms.Panel
+        Me.btnAddRow = New System.Windows.Forms.Button
+        Me.btnDelRow = New System.Windows.Forms.Button
         Me.lblContract = New System.Windows.Forms.Label
         Me.btnSave = New System.Windows.Forms.Button
         Me.btnRefresh = New System.Windows.Forms.Button
@@ -21,6 +23,8 @@ Partial Class CProjectChange_Frm
         Me.pnlTop.Controls.Add(Me.lblContract)
         Me.pnlTop.Controls.Add(Me.btnSave)
         Me.pnlTop.Controls.Add(Me.btnRefresh)
+        Me.pnlTop.Controls.Add(Me.btnAddRow)
+        Me.pnlTop.Controls.Add(Me.btnDelRow)
         Me.pnlTop.Dock = System.Windows.Forms.DockStyle.Top
         Me.pnlTop.Location = New System.Drawing.Point(0, 0)
         Me.pnlTop.Name = "pnlTop"
@@ -50,8 +54,23 @@ Partial Class CProjectChange_Frm
         Me.btnRefresh.TabIndex = 2
         Me.btnRefresh.Text = "刷新"
         '
+        'btnAddRow
+        '
+        Me.btnAddRow.Location = New System.Drawing.Point(496, 5)
+        Me.btnAddRow.Name = "btnAddRow"
+        Me.btnAddRow.Size = New System.Drawing.Size(80, 26)
+        Me.btnAddRow.Text = "添加行"
+        '
+        'btnDelRow
+        '
+        Me.btnDelRow.Location = New System.Drawing.Point(584, 5)
+        Me.btnDelRow.Name = "btnDelRow"
+        Me.btnDelRow.Size = New System.Drawing.Size(80, 26)
+        Me.btnDelRow.Text = "删除行"
+        '
         'dgvProChange
         '
+        Me.dgvProChange.AllowUserToAddRows = False
         Me.dgvProChange.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgvProChange.Location = New System.Drawing.Point(0, 36)
         Me.dgvProChange.Name = "dgvProChange"
@@ -73,6 +92,8 @@ Partial Class CProjectChange_Frm
     Friend WithEvents lblContract As System.Windows.Forms.Label
     Friend WithEvents btnSave As System.Windows.Forms.Button
     Friend WithEvents btnRefresh As System.Windows.Forms.Button
+    Friend WithEvents btnAddRow As System.Windows.Forms.Button
+    Friend WithEvents btnDelRow As System.Windows.Forms.Button
     Friend WithEvents dgvProChange As System.Windows.Forms.DataGridView
 End Class
 End Namespace

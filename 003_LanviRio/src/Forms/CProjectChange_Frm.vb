@@ -60,6 +60,7 @@ Namespace Forms
             Dim strHeaders As String() = {"rowno", "序号", "prochangeno", "变更编号", "prochangenum", "变更令号", "pegno", "桩号", "prochangecontent", "变更内容", "proamount", "数量", "unit", "单位", "commont", "备注"}
             Dim i As Integer
             mdtProChange = LoadProChangeTable(gobjOperator.CurContractId)
+            dgvProChange.CurrentCell = Nothing
             dgvProChange.DataSource = mdtProChange
             dgvProChange.Columns("rowno").ReadOnly = True
             For i = 0 To strHeaders.Length - 2 Step 2
@@ -71,6 +72,15 @@ Namespace Forms
             dgvProChange.EndEdit()
             SaveProChange(mdtProChange, gobjOperator.CurContractId)
             BindTable()
+        End Sub
+
+        Private Sub btnAddRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddRow.Click
+            mdtProChange.Rows.Add(mdtProChange.NewRow())
+        End Sub
+
+        Private Sub btnDelRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDelRow.Click
+            If dgvProChange.CurrentRow Is Nothing Then Exit Sub
+            CType(dgvProChange.CurrentRow.DataBoundItem, DataRowView).Row.Delete()
         End Sub
 
         Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRefresh.Click

@@ -119,7 +119,7 @@ Namespace Forms
                         .Refresh()
                     End With
                 Case EventTag.StopForNaming
-                    strName = InputBox("合同“" & args.Name & "”已存在，请输入新的合同名称：", "合同重名", args.Name & "(1)")
+                    strName = InputBox("合同[" & args.Name & "]已存在，请输入新的合同名称：", "合同重名", args.Name & "(1)")
                     If Trim(strName) = "" Then
                         args.Tag = EventTag.Break
                     Else
@@ -131,6 +131,7 @@ Namespace Forms
 
         ''导入后重新载入操作员数据及工程树
         Private Sub RefreshAfterImport()
+            If Not gobjDB.isConnectionOpen Then gobjDB.OpenConnection()
             gobjOperatorList.InitialList()
             CFrmsLogin.LoadOperatorData()
             Initial()
@@ -157,7 +158,7 @@ Namespace Forms
                 objParam.ContractID = CInt(gobjOperator.CurContractId)
                 objParam.DestinationFileName = objDlg.FileName
                 objExport.Export(objParam)
-                MessageBox.Show("合同“" & gobjOperator.CurContract.ContractName & "”已导出到" & vbCrLf & objDlg.FileName, "导出工程备份", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("合同[" & gobjOperator.CurContract.ContractName & "]已导出到" & vbCrLf & objDlg.FileName, "导出工程备份", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch ex As InvalidExportFilePathException
                 MessageBox.Show("导出文件路径无效！", "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Catch ex As ContractNotExistException
@@ -183,9 +184,9 @@ Namespace Forms
                 AddHandler objImport.ImportExportEvent, AddressOf OnImportExport
                 objParam.Connection = gobjDB.cnnEM
                 objParam.Source = objDlg.FileName
-                ' 非管理员导入的合同记入其管理权限
-                If Not gobjOperator.isSysManager Then objParam.OperatorID = CInt(gobjOperator.OperatorId)
                 objImport.Import(objParam)
+                ' 非管理员获得导入合同及其路段的管理权限
+                If Not gobjOperator.isSysManager Then GrantImportedContract()
                 MessageBox.Show("工程备份导入完成！", "导入工程备份", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch ex As SourceFileNotFoundException
                 MessageBox.Show("备份文件不存在！", "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -201,6 +202,17 @@ Namespace Forms
                 gobjMain_Frm.ucProcess.Value = 0
             End Try
             RefreshAfterImport()
+        End Sub
+
+        ''刚导入的合同(编号最大)及其路段记入当前操作员的权限
+        Private Sub GrantImportedContract()
+            Dim objContract As New CContract
+            objContract.ContractId = gobjOperator.MixContracts.GetNewContractId()
+            gobjOperator.AddContract(objContract.ContractId)
+            objContract.InitialSubContracts()
+            For i As Integer = 0 To objContract.GetSubContractsCount() - 1
+                gobjOperator.AddSubContract(objContract.GetSubContractByIndex(i).SubContractId)
+            Next
         End Sub
 
         ''导入旧版备份数据库的全部合同

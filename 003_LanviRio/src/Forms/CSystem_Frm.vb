@@ -181,7 +181,7 @@ Namespace Forms
                 MessageBox.Show("不能删除当前登录的操作员！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
-            If MessageBox.Show("删除操作员“" & objOperator.OperatorName & "”？", "问题", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            If MessageBox.Show("删除操作员[" & objOperator.OperatorName & "]？", "问题", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
             DelOperator(objOperator)
             BindOperators(gobjOperator.OperatorId)
         End Sub
