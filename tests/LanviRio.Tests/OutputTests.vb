@@ -79,6 +79,14 @@ Public Class OutputTests
         gobjTableOld2 = New ControlCls.CTableOld2
         gobjTableOld3 = New ControlCls.CTableOld3
         CloseOutputs()
+        ' The report templates sit beside the program (Application.StartupPath).
+        Dim strTemplates As String = Path.Combine(Application.StartupPath, "Template")
+        If Not Directory.Exists(strTemplates) Then
+            Directory.CreateDirectory(strTemplates)
+            For Each strFile As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template"))
+                File.Copy(strFile, Path.Combine(strTemplates, Path.GetFileName(strFile)))
+            Next
+        End If
         Dim objHost As New Form
         Dim objOutput As New COutput_Frm
         objOutput.Dock = DockStyle.Fill
@@ -126,18 +134,20 @@ Public Class OutputTests
         Assert.Equal(CDataType.TReportStyle.DigAmountReport, objDig.ReportStyle)
         Assert.Equal(3, objDig.DigReportDatas.Length)
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objDig.DigReportDatas.Select(Function(r) r.strPegNo).ToArray())
-        Assert.Equal("100.000", objDig.DigReportDatas(0).sngPreConsHeight)
-        Assert.Equal("99.500", objDig.DigReportDatas(1).sngNowConsHeight)
-        Assert.Equal("12.00", objDig.DigReportDatas(0).sngNowMeasureArea)
-        Assert.Equal("20.00", objDig.DigReportDatas(0).sngDistance)
+        Assert.Equal(100.000, CDbl(objDig.DigReportDatas(0).sngPreConsHeight), 3)
+        Assert.Equal(99.500, CDbl(objDig.DigReportDatas(1).sngNowConsHeight), 3)
+        Assert.Equal(12.00, CDbl(objDig.DigReportDatas(0).sngNowMeasureArea), 3)
+        Assert.Equal(20.00, CDbl(objDig.DigReportDatas(0).sngDistance), 3)
         ' Average end areas: (12 + 20) / 2 * 20 and (20 + 30) / 2 * 20.
-        Assert.Equal("320.00", objDig.DigReportDatas(0).sngAddUpAmount)
-        Assert.Equal("500.00", objDig.DigReportDatas(1).sngAddUpAmount)
+        Assert.Equal(320.00, CDbl(objDig.DigReportDatas(0).sngAddUpAmount), 3)
+        Assert.Equal(500.00, CDbl(objDig.DigReportDatas(1).sngAddUpAmount), 3)
+        ' The next station's saved class-1 volume.
+        Assert.Equal(200.0, CDbl(objDig.DigReportDatas(0).sngType1), 3)
 
         Dim objFill As ucDataReport = ShowReport(objOutput, 1).UcDataReport1
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objFill.FillReportDatas.Select(Function(r) r.strPegNo).ToArray())
-        Assert.Equal("30.00", objFill.FillReportDatas(0).sngAddUpAmount)
-        Assert.Equal("50.00", objFill.FillReportDatas(1).sngAddUpAmount)
+        Assert.Equal(30.00, CDbl(objFill.FillReportDatas(0).sngAddUpAmount), 3)
+        Assert.Equal(50.00, CDbl(objFill.FillReportDatas(1).sngAddUpAmount), 3)
         CloseOutputs()
     End Sub
 
@@ -148,11 +158,11 @@ Public Class OutputTests
 
         Dim objMeasure As ucDataReport = ShowReport(objOutput, 2).UcDataReport1
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objMeasure.CountCheckDatas.Select(Function(r) r.strPegNo).ToArray())
-        Assert.Equal("101.000", objMeasure.CountCheckDatas(1).sngTraHeight)
+        Assert.Equal(101.000, CDbl(objMeasure.CountCheckDatas(1).sngTraHeight), 3)
 
         Dim objContract As ucDataReport = ShowReport(objOutput, 3).UcDataReport1
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objContract.ConsAmountDatas.Select(Function(r) r.strPegNo).ToArray())
-        Assert.Equal("20.00", objContract.ConsAmountDatas(1).sngNowMeasureAreaDig)
+        Assert.Equal(20.00, CDbl(objContract.ConsAmountDatas(1).sngNowMeasureAreaDig), 3)
 
         ' Only the changed station K0+020 and its neighbours.
         Dim objChange1 As ucDataReport = ShowReport(objOutput, 4).UcDataReport1
@@ -160,7 +170,7 @@ Public Class OutputTests
 
         Dim objChange2 As ucDataReport = ShowReport(objOutput, 5).UcDataReport1
         Assert.Equal("BG-01", objChange2.ProChange2Datas.Single().strProChangeNo)
-        Assert.Equal("12.50", objChange2.ProChange2Datas.Single().sngProAmount)
+        Assert.Equal(12.50, CDbl(objChange2.ProChange2Datas.Single().sngProAmount), 3)
 
         Dim objClear As frmReport = ShowReport(objOutput, 6)
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objClear.UcDataReport1.ClearSurAmount.Select(Function(r) r.strPegNo).ToArray())
@@ -203,8 +213,10 @@ Public Class OutputTests
         Dim strRows As String()() = File.ReadAllLines(strFile).Select(Function(l) l.Split(ControlChars.Tab)).ToArray()
         Assert.Equal("挖方工程量表", strRows(0)(0))
         Assert.Contains(strRows, Function(r) r.Contains("测试项目"))
-        Dim strRow1 As String() = strRows.First(Function(r) r(0) = "K0+000")
-        Assert.Contains("320", strRow1)
+        ' Two sheet rows a station: its heights and area, then the span to the next station.
+        Dim intRow As Integer = Array.FindIndex(strRows, Function(r) r(0) = "K0+000")
+        Assert.Equal({"K0+000", "98", "100", "99", "12"}, strRows(intRow).Take(5).ToArray())
+        Assert.Equal({"20", "0", "320"}, strRows(intRow + 1).Skip(5).Take(3).ToArray())
         Assert.Contains(strRows, Function(r) r(0) = "K0+040")
         CloseOutputs()
     End Sub

@@ -451,7 +451,7 @@ Namespace Forms
                     ' With several stations selected, each one has its lines reset and is gathered
                     ' into objCurrPegs, so save and delete act on all of them.
                     For I = 0 To lstPegs.SelectedItems.Count - 1
-                        InitialClass(lstPegs.SelectedItems.Item(I))
+                        InitialClass(CType(lstPegs.SelectedItems.Item(I), CTraPeg))
                         objCurrPegs.Add(lstPegs.SelectedItems.Item(I))
                         objCurrPegs.TrimToSize()
                     Next

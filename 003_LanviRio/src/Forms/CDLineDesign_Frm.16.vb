@@ -577,7 +577,7 @@ Partial Public Class CDLineDesign_Frm
 
 #Region "原始地面线的鼠标处理相关函数"
 
-    Private Sub EndUserDrawing_MouseMove(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDesignCalc.MouseMove, pnlPoints.MouseMove
+    Private Sub EndUserDrawing_MouseMove(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPoints.MouseMove, tbrPointButtons.MouseMove
         ' The drawing is ended only while user drawing is active. Otherwise mouse moves do nothing
         ' here.
         If ucPaint.UserDrawAble = True Then

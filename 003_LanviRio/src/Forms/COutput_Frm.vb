@@ -37,6 +37,7 @@ Partial Public Class COutput_Frm
 
     '定义几种状态下的笔颜色
     Private TraPen, PrePen, CurPen, DesPen As System.Drawing.Pen
+    Private mobjColorPen As System.Drawing.Pen '调色板所调颜色的钢笔
 
     '定义几个标志位
     Private isConsHeightCheck As Boolean '表示合并相邻同高的桩列
@@ -81,6 +82,16 @@ Partial Public Class COutput_Frm
         AddHandler picPreLine.Paint, AddressOf picLine_Paint
         AddHandler picCurLine.Paint, AddressOf picLine_Paint
         AddHandler picDesLine.Paint, AddressOf picLine_Paint
+        AddHandler btnTraColor.Click, AddressOf btnLineColor_Click
+        AddHandler btnPreColor.Click, AddressOf btnLineColor_Click
+        AddHandler btnCurColor.Click, AddressOf btnLineColor_Click
+        AddHandler btnDesColor.Click, AddressOf btnLineColor_Click
+        AddHandler ucplLineColor.ColorSelected, AddressOf ucplLineColor_ColorSelected
+        AddHandler uclTraLine.SelectedIndexChanged, AddressOf uclLine_SelectedIndexChanged
+        AddHandler uclPreLine.SelectedIndexChanged, AddressOf uclLine_SelectedIndexChanged
+        AddHandler uclCurLine.SelectedIndexChanged, AddressOf uclLine_SelectedIndexChanged
+        AddHandler uclDesLine.SelectedIndexChanged, AddressOf uclLine_SelectedIndexChanged
+        AddHandler btnGraphDefault.Click, AddressOf btnGraphDefault_Click
     End Sub
 
     ''' <summary>
@@ -183,6 +194,51 @@ Partial Public Class COutput_Frm
         ElseIf sender Is picDesLine Then
             DrawingLineType(e.Graphics, DesPen)
         End If
+    End Sub
+
+
+    ''' <summary>
+    ''' “调”按钮打开调色板，所选颜色给该线的钢笔；线型下拉框给钢笔线型；“默认”恢复缺省线宽、线型和颜色。
+    ''' </summary>
+    Private Sub btnLineColor_Click(sender As Object, e As System.EventArgs)
+        If sender Is btnTraColor Then
+            mobjColorPen = TraPen
+        ElseIf sender Is btnPreColor Then
+            mobjColorPen = PrePen
+        ElseIf sender Is btnCurColor Then
+            mobjColorPen = CurPen
+        Else
+            mobjColorPen = DesPen
+        End If
+        ucplLineColor.Top = CType(sender, Control).Bottom
+        ucplLineColor.Visible = True
+        ucplLineColor.BringToFront()
+    End Sub
+
+    Private Sub ucplLineColor_ColorSelected(ByVal pColor As System.Drawing.Color)
+        ucplLineColor.Visible = False
+        If mobjColorPen Is Nothing Then Exit Sub
+        mobjColorPen.Color = pColor
+        picTraLine.Refresh()
+        picPreLine.Refresh()
+        picCurLine.Refresh()
+        picDesLine.Refresh()
+    End Sub
+
+    Private Sub uclLine_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+        If sender Is uclTraLine Then
+            TraPen.DashStyle = uclTraLine.SelectedLineStyle : picTraLine.Refresh()
+        ElseIf sender Is uclPreLine Then
+            PrePen.DashStyle = uclPreLine.SelectedLineStyle : picPreLine.Refresh()
+        ElseIf sender Is uclCurLine Then
+            CurPen.DashStyle = uclCurLine.SelectedLineStyle : picCurLine.Refresh()
+        ElseIf sender Is uclDesLine Then
+            DesPen.DashStyle = uclDesLine.SelectedLineStyle : picDesLine.Refresh()
+        End If
+    End Sub
+
+    Private Sub btnGraphDefault_Click(sender As Object, e As System.EventArgs)
+        InitLine()
     End Sub
 
 #End Region

@@ -132,7 +132,6 @@ Namespace Forms
         ''导入后重新载入操作员数据及工程树
         Private Sub RefreshAfterImport()
             If Not gobjDB.isConnectionOpen Then gobjDB.OpenConnection()
-            gobjOperatorList.InitialList()
             CFrmsLogin.LoadOperatorData()
             Initial()
         End Sub
