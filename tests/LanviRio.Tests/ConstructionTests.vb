@@ -53,8 +53,15 @@ Public Class ConstructionTests
             objPeg.DesLine.FillDigType = TFillDigType.ALL_FULL
             objPeg.SaveDesLine(True)
         Next
-        ' Reloaded from the database, as the module finds them.
+        ' Reloaded from the database, as the module loads a selected station.
         gobjSubContract.InitialTraPegList()
+        For Each objPeg As CTraPeg In gobjSubContract.TraPegs.TraPegs
+            objPeg.InitialTraLine()
+            objPeg.InitialAllDesLine()
+            objPeg.InitialDesignPara()
+            objPeg.InitialAllConsLine()
+            objPeg.InitialPegInfor()
+        Next
         Return gobjSubContract.TraPegs.TraPegs
     End Function
 
@@ -111,7 +118,11 @@ Public Class ConstructionTests
         objLine.LeftFillGrade = "100"
         objLine.RightFillGrade = "100"
 
-        Dim objPoints As CSurveyPoint() = New CBuildConsLine(objPegs(0)).Building()
+        ' As the module builds it: on a copy whose ground is the part under the design line.
+        Dim objCopy As CTraPeg = objPegs(0).Clone
+        objCopy.TraLine.TraPoints = objCopy.GetCalcAreaTraPoints
+        Dim objPoints As CSurveyPoint()
+        Assert.Empty(AnswerMessages(Sub() objPoints = New CBuildConsLine(objCopy).Building()))
         Assert.NotNull(objPoints)
         Dim objFirst As CSurveyPoint = objPoints(0)
         Dim objLast As CSurveyPoint = objPoints(UBound(objPoints))
@@ -132,6 +143,7 @@ Public Class ConstructionTests
         CLineCalControl.CheckConsLines(objPegs(0))
 
         Dim objSaved As CConstructLine = ReadLine(objPegs(0))
+        IO.File.WriteAllLines("/tmp/cline_pts.txt", objSaved.ConsPoints.Select(Function(p) p.WidthToZero & "," & p.AbHeight))
         Dim dblExpected As Double() = {-22 / 3, 100, -6, 102, 0, 102, 6, 102, 22 / 3, 100}
         Assert.Equal(5, objSaved.ConsPoints.Length)
         For i As Integer = 0 To 4
@@ -148,7 +160,9 @@ Public Class ConstructionTests
         AddHandler objTimer.Tick, Sub()
                                       For Each objForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                                           If objForm.Modal Then
-                                              lstTexts.Add(String.Join(" ", objForm.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                              For Each objField As FieldInfo In objForm.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+                                                  If objField.FieldType Is GetType(String) Then lstTexts.Add(CStr(objField.GetValue(objForm)))
+                                              Next
                                               objForm.Close()
                                           End If
                                       Next

@@ -168,6 +168,25 @@ Public Class DesignTests
         Assert.Equal(3, p.DesLine.DesPoints.Length)
     End Sub
 
+    <Fact>
+    Public Sub EachImportDesSectionEntryNamesAParserThatReadsItsFile()
+        ' The section as ConfigurationSettings.GetConfig("ImportDesSection") hands it to the import.
+        Dim doc As New Xml.XmlDocument
+        doc.Load(GetType(DesignTests).Assembly.GetManifestResourceStream("LanviRio.App.config"))
+        Dim section As IDictionary = CType(New System.Configuration.DictionarySectionHandler().Create(Nothing, Nothing, doc.SelectSingleNode("/configuration/ImportDesSection")), IDictionary)
+        Assert.Equal(2, section.Count)
+        Dim strFile As String = WriteFile("l.txt", "k0+020,-6,0.5,0,0,6,-0.3")
+        For Each key As String In section.Keys
+            Assert.Equal(2, key.Split("|"c).Length)
+            Dim parser As IParaDataFromFile = CCommon.CreateInstance(CStr(section(key)))
+            Assert.NotNull(parser)
+            parser.Parse(strFile, THeightMode.HEIGHT_TO_ZERO)
+            Dim p As CTraPeg = CType(parser.SuccessTegs(0), CTraPeg)
+            Assert.Equal("K0+020", p.PegNo)
+            Assert.Equal(New Double() {0.5, 0, -0.3}, p.DesLine.DesPoints.Select(Function(d) d.HeightToZero).ToArray())
+        Next
+    End Sub
+
     ''' <summary>A full two-surface road crown and 1:1.5 fill/dig slopes saved on a station, as the parameter page does.</summary>
     Private Sub SaveRoadParameters(ByVal p As CTraPeg)
         gobjDesign_Frm.chkDesParaVaild.Checked = True

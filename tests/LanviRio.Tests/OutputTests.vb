@@ -81,12 +81,10 @@ Public Class OutputTests
         CloseOutputs()
         ' The report templates sit beside the program (Application.StartupPath).
         Dim strTemplates As String = Path.Combine(Application.StartupPath, "Template")
-        If Not Directory.Exists(strTemplates) Then
-            Directory.CreateDirectory(strTemplates)
-            For Each strFile As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template"))
-                File.Copy(strFile, Path.Combine(strTemplates, Path.GetFileName(strFile)))
-            Next
-        End If
+        Directory.CreateDirectory(strTemplates)
+        For Each strFile As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template"))
+            File.Copy(strFile, Path.Combine(strTemplates, Path.GetFileName(strFile)), True)
+        Next
         Dim objHost As New Form
         Dim objOutput As New COutput_Frm
         objOutput.Dock = DockStyle.Fill
@@ -148,6 +146,26 @@ Public Class OutputTests
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objFill.FillReportDatas.Select(Function(r) r.strPegNo).ToArray())
         Assert.Equal(30.00, CDbl(objFill.FillReportDatas(0).sngAddUpAmount), 3)
         Assert.Equal(50.00, CDbl(objFill.FillReportDatas(1).sngAddUpAmount), 3)
+        CloseOutputs()
+    End Sub
+
+    <Fact>
+    Public Sub ReportByDateTakesOnlyTheLinesBuiltBeforeTheEndDate()
+        Dim objOutput As COutput_Frm = OpenModule()
+        PickStationsForReports(objOutput)
+        Ctl(Of TabControl)(objOutput, "tabTableSelectLine").SelectedIndex = 1
+        Ctl(Of DateTimePicker)(objOutput, "dtpTableBeginDate").Value = New Date(2026, 1, 1)
+
+        ' Line 1 was built on 2026-01-10.
+        Ctl(Of DateTimePicker)(objOutput, "dtpTableEndDate").Value = New Date(2026, 1, 5)
+        Dim objBefore As ucDataReport = ShowReport(objOutput, 0).UcDataReport1
+        Assert.Equal(100.0, CDbl(objBefore.DigReportDatas(0).sngNowConsHeight), 3)
+        Assert.Equal(0.0, CDbl(objBefore.DigReportDatas(0).sngNowMeasureArea), 3)
+
+        Ctl(Of DateTimePicker)(objOutput, "dtpTableEndDate").Value = New Date(2026, 2, 1)
+        Dim objAfter As ucDataReport = ShowReport(objOutput, 0).UcDataReport1
+        Assert.Equal(99.0, CDbl(objAfter.DigReportDatas(0).sngNowConsHeight), 3)
+        Assert.Equal(12.0, CDbl(objAfter.DigReportDatas(0).sngNowMeasureArea), 3)
         CloseOutputs()
     End Sub
 

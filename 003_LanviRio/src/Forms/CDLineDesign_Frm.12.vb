@@ -200,6 +200,8 @@ Partial Public Class CDLineDesign_Frm
                 Call ReMoveDtbTraHandler()
                 Call ReMoveDtbTraHandler()
                 dtbTra.Rows.Clear()
+                ' 重填期间解除表格绑定(逐行通知时 Mono 的 DataGrid 会卡住当前单元格)
+                dgGLinePoints.DataSource = Nothing
 
                 With objCurrPeg.TraLine
                     If .TraPoints IsNot Nothing Then
@@ -215,12 +217,15 @@ Partial Public Class CDLineDesign_Frm
                         Next
                     End If
                 End With
+                dgGLinePoints.DataSource = dtbTra
                 Call AddDtbTraHandler()
             Case TClickDgdType.DPOINTS_DGD
                 If objCurrPeg.DesLine Is Nothing Then Exit Sub
                 Call ReMoveDtbDesHandler()
                 Call ReMoveDtbDesHandler()
                 dtbDes.Rows.Clear()
+                ' 重填期间解除表格绑定(逐行通知时 Mono 的 DataGrid 会卡住当前单元格)
+                dgDLinePoints.DataSource = Nothing
                 With objCurrPeg.DesLine
                     If .DesPoints IsNot Nothing Then
                         For i = 0 To UBound(.DesPoints)
@@ -235,6 +240,7 @@ Partial Public Class CDLineDesign_Frm
                         Next
                     End If
                 End With
+                dgDLinePoints.DataSource = dtbDes
                 Call AddDtbDesHandler()
             Case Else
                 '暂时不做处理

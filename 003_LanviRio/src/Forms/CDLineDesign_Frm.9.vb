@@ -43,7 +43,7 @@ Partial Public Class CDLineDesign_Frm
         For i = 0 To UBound(strDesParaTypes)
             ' This first pass checks every listed type before any peg is touched. A refused
             ' surface, side slope, drain, catch-water or side ditch entry therefore returns with
-            ' all pegs unchanged. Settlement does nothing here. The retaining wall is never
+            ' all pegs unchanged. The structure layer is not checked here. The retaining wall is never
             ' refused; only its empty type is taken.
             Select Case CInt(strDesParaTypes(i))
                 Case TDesParaType.DES_SURFACE
