@@ -28,6 +28,10 @@ Public Class ConstructionTests
 
     ''' <summary>A sub-contract with stations K0+100 and K0+120 (bed, ground 100, design 104).</summary>
     Private Shared Function MakeStations() As CTraPeg()
+        Return MakeStations({-20, 100, 20, 100}, {-9, 100, -5, 104, 0, 104, 5, 104, 9, 100})
+    End Function
+
+    Private Shared Function MakeStations(ByVal pGround As Double(), ByVal pDesign As Double()) As CTraPeg()
         LoginAsAdmin()
         Dim objSub As CSubContract = AddContractWithSubContract("施工")
         CProjectTree_Frm.SetCurrent(objSub.ContractId, objSub.SubContractId)
@@ -44,11 +48,11 @@ Public Class ConstructionTests
         CPeg_Frm.SavePegs(dtPeg, Nothing)
         For Each objPeg As CTraPeg In gobjSubContract.TraPegs.TraPegs
             objPeg.InitialTraLine()
-            objPeg.TraLine.TraPoints = Pts(Of CTraPoint)(0, {-20, 100, 20, 100})
+            objPeg.TraLine.TraPoints = Pts(Of CTraPoint)(0, pGround)
             CCommon.RefreshLinePoints(objPeg.TraLine.TraPoints, objPeg.TraHeight)
             objPeg.SaveTraLine()
             objPeg.InitialAllDesLine()
-            objPeg.DesLine.DesPoints = Pts(Of CDesPoint)(220, {-9, 100, -5, 104, 0, 104, 5, 104, 9, 100})
+            objPeg.DesLine.DesPoints = Pts(Of CDesPoint)(220, pDesign)
             CCommon.RefreshLinePoints(objPeg.DesLine.DesPoints, objPeg.DesHeight)
             objPeg.DesLine.FillDigType = TFillDigType.ALL_FULL
             objPeg.SaveDesLine(True)
@@ -110,13 +114,14 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
-    Public Sub AutoBuildingRunsFromTheGivenHeightDownTheSlopesToTheGround()
-        Dim objPegs As CTraPeg() = MakeStations()
-        Dim objLine As CConstructLine = AddConsLine(objPegs(0), 102, Nothing)
-        objLine.LeftFillHeight = "102"
-        objLine.RightFillHeight = "102"
-        objLine.LeftFillGrade = "100"
-        objLine.RightFillGrade = "100"
+    Public Sub AutoBuildingRunsFromTheGivenHeightsAlongTheSlopesToTheGround()
+        ' The ground falls 1:4 from the 8 m wide crest at 100; the fill slopes meet it at -32/3 and 32/3.
+        Dim objPegs As CTraPeg() = MakeStations({-20, 97, -4, 100, 4, 100, 20, 97}, {-32 / 3, 295 / 3.0, -5, 104, 0, 104, 5, 104, 32 / 3, 295 / 3.0})
+        Dim objLine As CConstructLine = AddConsLine(objPegs(0), 99, Nothing)
+        objLine.LeftFillHeight = "99"
+        objLine.RightFillHeight = "99"
+        objLine.LeftFillGrade = "2"
+        objLine.RightFillGrade = "2"
 
         ' As the module builds it: on a copy whose ground is the part under the design line.
         Dim objCopy As CTraPeg = objPegs(0).Clone
@@ -124,14 +129,15 @@ Public Class ConstructionTests
         Dim objPoints As CSurveyPoint()
         Assert.Empty(AnswerMessages(Sub() objPoints = New CBuildConsLine(objCopy).Building()))
         Assert.NotNull(objPoints)
-        Dim objFirst As CSurveyPoint = objPoints(0)
-        Dim objLast As CSurveyPoint = objPoints(UBound(objPoints))
-        ' Both ends stand on the ground, the crown at the construction height in between.
-        Assert.Equal(100, objFirst.AbHeight, 3)
-        Assert.Equal(100, objLast.AbHeight, 3)
-        Assert.True(objFirst.WidthToZero < -7 AndAlso objLast.WidthToZero > 7)
-        Assert.Contains(objPoints, Function(p) Math.Abs(p.WidthToZero) < 0.001 AndAlso Math.Abs(p.AbHeight - 102) < 0.001)
-        Assert.All(objPoints, Sub(p) Assert.InRange(p.AbHeight, 99.999, 102.001))
+        ' Each end starts at its height on the design slope, and its 2 % grade meets the ground (y = 101 - |x| / 4) at |x| = 180 / 23.
+        Dim dblMeet As Double = 180 / 23
+        Dim dblExpected As Double(,) = {{-10, 99}, {-dblMeet, 99 + 0.02 * (10 - dblMeet)}, {dblMeet, 99 + 0.02 * (10 - dblMeet)}, {10, 99}}
+        Dim objEnds As CSurveyPoint() = {objPoints(0), objPoints(1), objPoints(UBound(objPoints) - 1), objPoints(UBound(objPoints))}
+        For i As Integer = 0 To 3
+            Assert.Equal(dblExpected(i, 0), objEnds(i).WidthToZero, 3)
+            Assert.Equal(dblExpected(i, 1), objEnds(i).AbHeight, 3)
+        Next
+        Assert.Equal(101 - dblMeet / 4, objEnds(1).AbHeight, 3)
     End Sub
 
     <Fact>
@@ -143,7 +149,6 @@ Public Class ConstructionTests
         CLineCalControl.CheckConsLines(objPegs(0))
 
         Dim objSaved As CConstructLine = ReadLine(objPegs(0))
-        IO.File.WriteAllLines("/tmp/cline_pts.txt", objSaved.ConsPoints.Select(Function(p) p.WidthToZero & "," & p.AbHeight))
         Dim dblExpected As Double() = {-22 / 3, 100, -6, 102, 0, 102, 6, 102, 22 / 3, 100}
         Assert.Equal(5, objSaved.ConsPoints.Length)
         For i As Integer = 0 To 4

@@ -42,7 +42,7 @@ Public Class CCommon
     ''' 点按从左到右的顺序给出，顺序与点号不变。高程缺失(NaN)的点其推出的高也缺失。
     ''' pIsPara 表示点由设计参数生成，换算与其他点相同。
     ''' </summary>
-    Public Shared Sub RefreshLinePoints(ByVal pPoints() As CSurveyPoint, ByVal pHeight As Single, _
+    Public Shared Sub RefreshLinePoints(ByVal pPoints() As CSurveyPoint, ByVal pHeight As Double, _
                                         Optional ByVal pHeightMode As THeightMode = THeightMode.HEIGHT_AB, _
                                         Optional ByVal pIsPara As Boolean = False)
         Dim i, intCenter As Integer

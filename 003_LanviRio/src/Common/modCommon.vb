@@ -142,6 +142,7 @@ Module modCommon
         Dim strMode As String = TCalcMode.Average.ToString()
         objCmd.CommandText = "Select CalcMode From peg Where pegid=?"
         objCmd.Parameters.Add("@pegid", OleDbType.Integer).Value = pPegId
+        If Not gobjDB.isConnectionOpen Then gobjDB.OpenConnection()
         objReader = gobjDB.SelectDB(objCmd)
         If objReader Is Nothing Then Return strMode
         If objReader.Read() AndAlso Not IsDBNull(objReader(0)) Then strMode = CalcModeName(CStr(objReader(0)))
@@ -154,6 +155,7 @@ Module modCommon
         objCmd.CommandText = "Update peg set CalcMode=? Where pegid=?"
         objCmd.Parameters.Add("@calcmode", OleDbType.VarChar).Value = CInt(pCalcMode).ToString()
         objCmd.Parameters.Add("@pegid", OleDbType.Integer).Value = pPegId
+        If Not gobjDB.isConnectionOpen Then gobjDB.OpenConnection()
         gobjDB.Update(objCmd)
     End Sub
 #End Region

@@ -103,3 +103,12 @@ END;
 -- The system manager, so that a first login is possible.
 INSERT INTO operator(operatorname,passwords,issysmanager,logdate,contractid,subcontractid,pegid,disposaltype)
   VALUES('admin','',-1,datetime('now','localtime'),-1,-1,-1,0);
+
+-- Jet's relationship between line and point cascades: a line's points go with it, and follow it when
+-- it is renumbered (CTraPeg renumbers construction lines with "Update line Set lineno = ...").
+CREATE TRIGGER line_delete_points AFTER DELETE ON line BEGIN
+  DELETE FROM point WHERE pegid=OLD.pegid AND lineno=OLD.lineno;
+END;
+CREATE TRIGGER line_renumber_points AFTER UPDATE OF lineno ON line BEGIN
+  UPDATE point SET lineno=NEW.lineno WHERE pegid=OLD.pegid AND lineno=OLD.lineno;
+END;
