@@ -6,8 +6,6 @@ Imports LanviRio.Forms
 Imports LanviRio.ControlCls
 Imports LanviRio.Database
 
-' The tests reach the program's globals and forms as the program's own code does.
-<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("LanviRio.Tests")>
 
 Namespace Main
 ''' <summary>

@@ -208,6 +208,9 @@ Namespace LanviRio.Forms
                 Select Case Me.tabCLine.SelectedIndex
                     Case 0
                         If lstLineList.Items.Count > 0 Then
+                            ' The binding already selected the first item with the handler
+                            ' detached; going through -1 makes the selection below raise the event.
+                            lstLineList.SelectedIndex = -1
                             For i = lstLineList.Items.Count - 1 To 0 Step -1
                                 If DirectCast(lstLineList.Items(i), CLine).LineNo >= 1 AndAlso DirectCast(lstLineList.Items(i), CLine).LineNo <= 200 Then
                                     lstLineList.SelectedIndex = i
@@ -221,6 +224,7 @@ Namespace LanviRio.Forms
                         End If
                     Case 1
                         If lstConsLines.Items.Count > 0 Then
+                            lstConsLines.SelectedIndex = -1
                             lstConsLines.SelectedIndex = lstConsLines.Items.Count - 1
                         End If
                 End Select
