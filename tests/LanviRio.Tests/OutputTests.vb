@@ -15,6 +15,9 @@ Imports Xunit
 ''' </summary>
 <Collection("modMain")>
 Public Class OutputTests
+    Implements IDisposable
+
+    Private Shared mobjHosts As New List(Of Form)
 
     Private Shared ReadOnly DIG_AREAS As Double() = {12, 20, 30}
     Private Shared ReadOnly FILL_AREAS As Double() = {1, 2, 3}
@@ -86,6 +89,7 @@ Public Class OutputTests
             File.Copy(strFile, Path.Combine(strTemplates, Path.GetFileName(strFile)), True)
         Next
         Dim objHost As New Form
+        mobjHosts.Add(objHost)
         Dim objOutput As New COutput_Frm
         objOutput.Dock = DockStyle.Fill
         objHost.Controls.Add(objOutput)
@@ -295,5 +299,15 @@ Public Class OutputTests
         Assert.Equal("李四", Ctl(Of TextBox)(objAgain, "txtFoot1Content").Text)
         Ctl(Of ComboBox)(objAgain, "CboReport").SelectedIndex = 0
         Assert.NotEqual("李四", Ctl(Of TextBox)(objAgain, "txtFoot1Content").Text)
+    End Sub
+
+    ''' <summary>Closes the module's host windows and the report and drawing windows a test left open.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseOutputs()
+        For Each objHost As Form In mobjHosts
+            objHost.Close()
+            objHost.Dispose()
+        Next
+        mobjHosts.Clear()
     End Sub
 End Class

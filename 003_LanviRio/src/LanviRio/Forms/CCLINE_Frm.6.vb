@@ -195,7 +195,7 @@ Partial Public Class CCLine_Frm
                 dgLinePoints.Item(dgLinePoints.CurrentCell.RowNumber, 3) = Point.Y
                 ' The edit is committed before UpdateCurPoints reads the table; dragged points are
                 ' always taken as absolute heights.
-                dgLinePoints.EndEdit(Nothing, dgLinePoints.CurrentRowIndex, False)
+                dgLinePoints.EndEdit(dgLinePoints.TableStyles(0).GridColumnStyles(dgLinePoints.CurrentCell.ColumnNumber), dgLinePoints.CurrentRowIndex, False)
                 UpdateCurPoints(True, Common.THeightMode.HEIGHT_AB)
                 UpdateLinePoint()
                 BindPoints()
@@ -488,8 +488,9 @@ Partial Public Class CCLine_Frm
 
     End Sub
     Private Sub dgLinePoints_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' Commits a pending cell edit so it is counted before the dirty flag is checked.
-        dgLinePoints.EndEdit(Nothing, dgLinePoints.CurrentRowIndex, False)
+        ' Commits a pending cell edit so it is counted before the dirty flag is checked. The
+        ' current column is passed because Mono's DataGrid uses it.
+        dgLinePoints.EndEdit(dgLinePoints.TableStyles(0).GridColumnStyles(dgLinePoints.CurrentCell.ColumnNumber), dgLinePoints.CurrentRowIndex, False)
         If isDataGridChanged Then
             UpdateCurPoints(False, Common.THeightMode.HEIGHT_AB)
             UpdateLinePoint()
