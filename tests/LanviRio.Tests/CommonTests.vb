@@ -16,9 +16,7 @@ Public Class CommonTests
     Private ReadOnly mDir As String
 
     Public Sub New()
-        mDir = Path.Combine(Path.GetTempPath(), "lanvirio-common-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(mDir)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NorneRix0.MDB"), Path.Combine(mDir, "NorneRix0.MDB"))
+        mDir = NewDatabaseDir()
         gobjDB = New CDAOBase(mDir, "NorneRix0.MDB", "")
         Assert.True(gobjDB.OpenConnection())
         gobjCommon = New CCommon

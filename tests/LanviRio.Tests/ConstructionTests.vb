@@ -158,8 +158,11 @@ Public Class ConstructionTests
         Next
     End Sub
 
-    ''' <summary>Closes the message boxes a module action shows and returns their texts.</summary>
-    Private Shared Function AnswerMessages(ByVal pAction As Action) As List(Of String)
+    ''' <summary>
+    ''' Answers the dialogs and message boxes a module action shows (the button captioned pAnswer,
+    ''' else the accept button, else close) and returns their texts.
+    ''' </summary>
+    Private Shared Function AnswerMessages(ByVal pAction As Action, Optional ByVal pAnswer As String = "") As List(Of String)
         Dim lstTexts As New List(Of String)
         Dim objTimer As New Timer With {.Interval = 100}
         AddHandler objTimer.Tick, Sub()
@@ -168,7 +171,12 @@ Public Class ConstructionTests
                                               For Each objField As FieldInfo In objForm.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
                                                   If objField.FieldType Is GetType(String) Then lstTexts.Add(CStr(objField.GetValue(objForm)))
                                               Next
-                                              objForm.Close()
+                                              Dim objButton As Button = objForm.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = pAnswer)
+                                              If objButton IsNot Nothing Then
+                                                  objButton.PerformClick()
+                                              Else
+                                                  objForm.Close()
+                                              End If
                                           End If
                                       Next
                                   End Sub
@@ -180,6 +188,74 @@ Public Class ConstructionTests
         End Try
         Return lstTexts
     End Function
+
+    ''' <summary>The module opened on the sub-contract as the main form shows it.</summary>
+    Private Shared Function OpenModule() As CCLine_Frm
+        Dim objFrm As New CCLine_Frm With {.Dock = DockStyle.Fill}
+        Dim objHost As New Form With {.Size = New Size(900, 600)}
+        objHost.Controls.Add(objFrm)
+        objHost.Show()
+        gobjCLine_Frm = objFrm
+        objFrm.Initial()
+        Application.DoEvents()
+        Return objFrm
+    End Function
+
+    ''' <summary>The construction lines of a station in the database, as "lineno:points".</summary>
+    Private Shared Function LineNos(ByVal pPeg As CTraPeg) As String
+        Dim objCmd As New OleDb.OleDbCommand With {.CommandText = "Select l.lineno, (Select count(*) From point p Where p.pegid = l.pegid And p.lineno = l.lineno) From line l Where l.pegid = ? And l.lineno Between 1 And 200 Order By l.lineno"}
+        objCmd.Parameters.Add("@pegid", OleDb.OleDbType.Integer).Value = pPeg.PegID
+        Dim objReader As OleDb.OleDbDataReader = gobjDB.SelectDB(objCmd)
+        Dim lstNos As New List(Of String)
+        While objReader.Read()
+            lstNos.Add(objReader(0) & ":" & objReader(1))
+        End While
+        objReader.Close()
+        Return String.Join(" ", lstNos)
+    End Function
+
+    <Fact>
+    Public Sub ConstructionLinesAreAddedInsertedAndDeletedWithTheirPoints()
+        Dim objPegs As CTraPeg() = MakeStations()
+        Dim objFrm As CCLine_Frm = OpenModule()
+        Dim lstLines As ListBox = CType(objFrm.Controls.Find("lstConsLines", True)(0), ListBox)
+        CType(objFrm.Controls.Find("tabCLine", True)(0), TabControl).SelectedIndex = 1
+        AnswerMessages(Sub() ClickButton(objFrm, "tbrConsLine", "Add"), "确定")
+        AnswerMessages(Sub() ClickButton(objFrm, "tbrConsLine", "Add"), "确定")
+        Dim objFirst As CConstructLine = objFrm.objCurTraPeg.GetConsLine(1)
+        objFirst.ConsPoints = Pts(Of CSurveyPoint)(1, {-7, 102, 0, 102, 7, 102})
+        objFirst.SaveConsLinePoints()
+        Assert.Equal("1:3 2:0", LineNos(objPegs(0)))
+
+        ' A line inserted before the first pushes it, with its points, to number 2.
+        lstLines.SelectedIndex = 0
+        AnswerMessages(Sub() ClickButton(objFrm, "tbrConsLine", "Insert"), "确定")
+        Assert.Equal("1:0 2:3 3:0", LineNos(objPegs(0)))
+        Assert.Equal(3, lstLines.Items.Count)
+
+        lstLines.SelectedIndex = 0
+        Assert.Contains(AnswerMessages(Sub() ClickButton(objFrm, "tbrConsLine", "Del"), "Yes"), Function(s) s IsNot Nothing AndAlso s.Contains("删除"))
+        Assert.Equal("1:3 2:0", LineNos(objPegs(0)))
+        Assert.Equal(3, objFrm.objCurTraPeg.GetConsLine(1).ConsPoints.Length)
+    End Sub
+
+    <Fact>
+    Public Sub APointEditedInTheGridIsSaved()
+        Dim objPegs As CTraPeg() = MakeStations()
+        AddConsLine(objPegs(0), 102, {-7, 102, 0, 102, 7, 102})
+        Dim objFrm As CCLine_Frm = OpenModule()
+        CType(objFrm.Controls.Find("lstLineList", True)(0), ListBox).SelectedValue = 1
+        Dim objGrid As DataGrid = CType(objFrm.Controls.Find("dgLinePoints", True)(0), DataGrid)
+        objGrid.CurrentCell = New DataGridCell(2, 1)
+        objGrid(2, 1) = "8"
+        objGrid(2, 3) = "101.5"
+        objGrid.CurrentCell = New DataGridCell(1, 1)
+
+        Dim objSaved As CConstructLine = ReadLine(objPegs(0))
+        Assert.Equal(8, objSaved.ConsPoints(2).WidthToZero, 3)
+        Assert.Equal(101.5, objSaved.ConsPoints(2).AbHeight, 3)
+        Assert.Equal(-0.5, objSaved.ConsPoints(2).HeightToZero, 3)
+    End Sub
 
     Private Shared Sub ClickButton(ByVal pFrm As CCLine_Frm, ByVal pToolBar As String, ByVal pTag As String)
         Dim objBar As ToolBar = CType(pFrm.Controls.Find(pToolBar, True)(0), ToolBar)

@@ -19,9 +19,7 @@ Public Class DesignTests
     Private ReadOnly mList As New ListBox
 
     Public Sub New()
-        mDir = Path.Combine(Path.GetTempPath(), "lanvirio-design-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(mDir)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NorneRix0.MDB"), Path.Combine(mDir, "NorneRix0.MDB"))
+        mDir = NewDatabaseDir()
         gobjDB = New CDAOBase(mDir, "NorneRix0.MDB", "")
         Assert.True(gobjDB.OpenConnection())
         gobjCommon = New CCommon

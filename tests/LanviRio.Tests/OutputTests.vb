@@ -268,17 +268,21 @@ Public Class OutputTests
         PickStationsForReports(objOutput)
         Dim objReport As ucDataReport = ShowReport(objOutput, 0).UcDataReport1
         Dim strDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim intBefore As Integer = If(Directory.Exists(strDir), Directory.GetFiles(strDir, "*.pdf").Length, 0)
+        Dim strBefore As String() = If(Directory.Exists(strDir), Directory.GetFiles(strDir, "*.pdf"), New String() {})
 
         ' Printing is refused by the viewer without a key; its print code is called here.
         Dim objMenu As MenuItem = Ctl(Of MenuItem)(objReport, "mnuPrintCurPage")
         objMenu.PerformClick()
 
         Dim dtEnd As Date = Now.AddSeconds(60)
-        While Now < dtEnd AndAlso (Not Directory.Exists(strDir) OrElse Directory.GetFiles(strDir, "*.pdf").Length = intBefore)
+        While Now < dtEnd AndAlso (Not Directory.Exists(strDir) OrElse Directory.GetFiles(strDir, "*.pdf").Length = strBefore.Length)
             Threading.Thread.Sleep(500)
         End While
-        Assert.True(Directory.GetFiles(strDir, "*.pdf").Length > intBefore)
+        Dim strNew As String() = Directory.GetFiles(strDir, "*.pdf").Except(strBefore).ToArray()
+        Assert.NotEmpty(strNew)
+        For Each strFile As String In strNew
+            File.Delete(strFile)
+        Next
         CloseOutputs()
     End Sub
 

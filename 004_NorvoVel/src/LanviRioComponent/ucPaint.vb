@@ -369,13 +369,13 @@ Namespace LanviRioComponent
          Return New Point(rc.Left + rc.Width \ 2, rc.Top + rc.Height \ 2)
       End Function
 
-      Public Function ToScreen(ByVal pX As Single, ByVal pY As Single) As PointF
+      Private Function ToScreen(ByVal pX As Single, ByVal pY As Single) As PointF
          Dim k As Double = PixelsPerUnit()
          Return New PointF(CSng(ptZero.X + pX * k), CSng(ptZero.Y - (pY - BaseHeight()) * k))
       End Function
 
       '屏幕点换算为 (距中桩距离, 绝对高程)
-      Public Function ToWorld(ByVal pPoint As Point) As PointF
+      Private Function ToWorld(ByVal pPoint As Point) As PointF
          Dim k As Double = PixelsPerUnit()
          Return New PointF(CSng(Math.Round((pPoint.X - ptZero.X) / k, 2)), CSng(Math.Round(BaseHeight() + (ptZero.Y - pPoint.Y) / k, 3)))
       End Function

@@ -1,6 +1,6 @@
 Namespace LanviRioComponent
    ''' <summary>
-   ''' 调色板：4×4 的颜色格子，单击选中一种颜色（SelectedColor，触发 ColorSelected）。
+   ''' 调色板：4×4 的颜色格子，单击选中一种颜色（触发 ColorSelected）。
    ''' BeCustomColor 为真时最后一格打开颜色对话框自定义颜色；SelectedHide 为真时选中后自动隐藏。
    ''' </summary>
    Public Class ucPalette
@@ -43,16 +43,6 @@ Namespace LanviRioComponent
          End Set
       End Property
 
-      Public Property SelectedColor() As Color
-         Get
-            Return clrSelected
-         End Get
-         Set(ByVal Value As Color)
-            clrSelected = Value
-            Me.Invalidate()
-         End Set
-      End Property
-
       Private Function CellRect(ByVal pIndex As Integer) As Rectangle
          Dim w As Integer = Me.ClientSize.Width \ CELLS, h As Integer = Me.ClientSize.Height \ CELLS
          Return New Rectangle((pIndex Mod CELLS) * w, (pIndex \ CELLS) * h, w, h)
@@ -85,11 +75,12 @@ Namespace LanviRioComponent
                   Using dlg As New ColorDialog
                      dlg.Color = clrSelected
                      If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
-                     Me.SelectedColor = dlg.Color
+                     clrSelected = dlg.Color
                   End Using
                Else
-                  Me.SelectedColor = arrColors(i)
+                  clrSelected = arrColors(i)
                End If
+               Me.Invalidate()
                RaiseEvent ColorSelected(clrSelected)
                If blnSelectedHide Then Me.Visible = False
                Exit Sub

@@ -235,7 +235,6 @@ Namespace LanviRio.Forms
 
         Public Sub BindPoints()
             Dim i As Integer
-            Dim intColumn As Integer
             Dim dr As DataRow
             Dim strWidthToZero As String = ""
             Dim strWidthToPre As String = ""
@@ -251,11 +250,9 @@ Namespace LanviRio.Forms
                 ' every row is added.
                 RemoveHandler dtLinePoints.RowChanged, AddressOf dtLinePoints_RowChanged
                 RemoveHandler dtLinePoints.ColumnChanged, AddressOf dtLinePoints_ColumnChanged
-                ' The grid is unbound while the rows are loaded: Mono's DataGrid stops taking a
-                ' current cell when an empty bound table with AllowNew off gets its first row.
-                RemoveHandler dgLinePoints.CurrentCellChanged, AddressOf dgLinePoints_CurrentCellChanged
-                intColumn = dgLinePoints.CurrentCell.ColumnNumber
-                dgLinePoints.DataSource = Nothing
+                ' AllowNew is on while the rows are loaded: Mono's DataGrid stops taking a current
+                ' cell when an empty table with AllowNew off gets its first row.
+                dtLinePoints.DefaultView.AllowNew = True
 
                 BindHeightMode()
 
@@ -402,9 +399,7 @@ Namespace LanviRio.Forms
                         End If
                 End Select
 
-                dgLinePoints.DataSource = dtLinePoints
-                If dtLinePoints.Rows.Count > 0 Then dgLinePoints.CurrentCell = New DataGridCell(0, intColumn)
-                AddHandler dgLinePoints.CurrentCellChanged, AddressOf dgLinePoints_CurrentCellChanged
+                dtLinePoints.DefaultView.AllowNew = False
                 AddHandler dtLinePoints.RowChanged, AddressOf dtLinePoints_RowChanged
                 AddHandler dtLinePoints.ColumnChanged, AddressOf dtLinePoints_ColumnChanged
 

@@ -68,13 +68,13 @@ Namespace LanviRio.Forms
             Me.txtRightSlope.Location = New System.Drawing.Point(96, 94)
             Me.txtRightSlope.Size = New System.Drawing.Size(80, 21)
             Me.chkFinish.Location = New System.Drawing.Point(8, 124)
-            Me.chkFinish.Size = New System.Drawing.Size(56, 20)
+            Me.chkFinish.Size = New System.Drawing.Size(52, 20)
             Me.chkFinish.Text = "完成"
-            Me.chkFinishLeft.Location = New System.Drawing.Point(64, 124)
-            Me.chkFinishLeft.Size = New System.Drawing.Size(56, 20)
+            Me.chkFinishLeft.Location = New System.Drawing.Point(60, 124)
+            Me.chkFinishLeft.Size = New System.Drawing.Size(64, 20)
             Me.chkFinishLeft.Text = "左完成"
-            Me.chkFinishRight.Location = New System.Drawing.Point(120, 124)
-            Me.chkFinishRight.Size = New System.Drawing.Size(60, 20)
+            Me.chkFinishRight.Location = New System.Drawing.Point(124, 124)
+            Me.chkFinishRight.Size = New System.Drawing.Size(64, 20)
             Me.chkFinishRight.Text = "右完成"
             Me.btnOK.Location = New System.Drawing.Point(16, 152)
             Me.btnOK.Size = New System.Drawing.Size(70, 23)
@@ -85,7 +85,7 @@ Namespace LanviRio.Forms
             Me.btnCancel.Text = "取消"
             Me.AcceptButton = Me.btnOK
             Me.CancelButton = Me.btnCancel
-            Me.ClientSize = New System.Drawing.Size(186, 184)
+            Me.ClientSize = New System.Drawing.Size(192, 184)
             Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblLeftHeight, Me.txtLeftHeight, Me.lblRightHeight, Me.txtRightHeight, Me.lblLeftSlope, Me.txtLeftSlope, Me.lblRightSlope, Me.txtRightSlope, Me.chkFinish, Me.chkFinishLeft, Me.chkFinishRight, Me.btnOK, Me.btnCancel})
             Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
             Me.ShowInTaskbar = False
