@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Namespace LanviRioComponent
 ''' <summary>
 ''' Paints each cell in a per-row colour. RowCollection holds row numbers, and ForeColor(I) is the
 ''' colour for RowCollection(I).
@@ -46,4 +45,3 @@ Public Class DataGridColoredTextBoxColumn
       End Try
    End Sub
 End Class
-End Namespace

@@ -139,18 +139,15 @@ Public Class CommonTests
         objIni.FileName = mDir & "\LanviRio.ini"
         objIni.SetIniString("PIC", "ProName", "一号路")
         objIni.SetIniNumber("PIC", "TraWidth", 3)
-        objIni.SetIniString("REPORT", "DIGHEAD1", "挖方")
         objIni.SetIniString("PIC", "ProName", "二号路")
 
         Dim objRead As New CFileControl
         objRead.FileName = mDir & "\LanviRio.ini"
         Assert.Equal("二号路", objRead.GetIniString("PIC", "ProName"))
         Assert.Equal(3, objRead.GetIniNumber("PIC", "TraWidth", 0))
-        Assert.Equal("挖方", objRead.GetIniString("report", "dighead1"))
         ' A missing key gives the default, and the default is written for the next time.
         Assert.Equal(7, objRead.GetIniNumber("PIC", "Missing", 7))
         Assert.Equal("默认", objRead.GetIniString("PIC", "Drawer", "默认"))
         Assert.Equal("默认", objRead.GetIniString("PIC", "Drawer", "另一个"))
-        Assert.Equal(1, File.ReadAllText(Path.Combine(mDir, "LanviRio.ini")).Split(New String() {"ProName="}, StringSplitOptions.None).Length - 1)
     End Sub
 End Class

@@ -88,6 +88,32 @@ Public Class DataBaseTests
     End Sub
 
     <Fact>
+    Public Sub DeleteStarAndIdentityWorkAsInJet()
+        Dim db As CDAOBase = OpenDatabase()
+        db.Insert("Insert Into drain(pegid,lbottomwidth) Values(5,0.4)")
+        db.Insert("Insert Into drain(pegid,lbottomwidth) Values(6,0.4)")
+        db.Delete("Delete * From drain where pegid=5")
+        Dim r As OleDbDataReader = db.SelectDB("Select pegid From drain")
+        Assert.True(r.Read())
+        Assert.Equal(6, r("pegid"))
+        Assert.False(r.Read())
+
+        ' 002 reads the new AutoNumber through the connection, as an Int32.
+        Dim cmd As IDbCommand = CType(db.cnnEM, IDbConnection).CreateCommand()
+        cmd.CommandText = "Insert Into Contract (contractname,contracttype)Values(""合同一"",0)"
+        cmd.ExecuteNonQuery()
+        cmd.CommandText = "Insert Into Contract (contractname,contracttype)Values(""合同二"",1)"
+        cmd.ExecuteNonQuery()
+        cmd.CommandText = "Select @@Identity"
+        Dim id As Integer = DirectCast(cmd.ExecuteScalar(), Integer)
+        Assert.Equal(2, id)
+        r = db.SelectDB("Select contracttype From contract Where contractid=" & id)
+        Assert.True(r.Read())
+        Assert.Equal(1, r("contracttype"))
+    End Sub
+
+
+    <Fact>
     Public Sub OpenConnectionFailsOnAWrongDatabasePath()
         Dim dir As String = NewDatabaseDir()
         Assert.False(New CDAOBase(Path.Combine(dir, "missing"), "NorneRix0.MDB", "").OpenConnection())

@@ -313,5 +313,11 @@ Public Class OutputTests
             objHost.Dispose()
         Next
         mobjHosts.Clear()
+        ' The module's ini file and the copied templates sit beside the test host, not in a temp folder.
+        Dim strStartup As String = Path.GetFullPath(Application.StartupPath).TrimEnd(Path.DirectorySeparatorChar)
+        If strStartup <> Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory).TrimEnd(Path.DirectorySeparatorChar) Then
+            File.Delete(Path.Combine(strStartup, "LanviRio.ini"))
+            If Directory.Exists(Path.Combine(strStartup, "Template")) Then Directory.Delete(Path.Combine(strStartup, "Template"), True)
+        End If
     End Sub
 End Class

@@ -241,7 +241,7 @@ Namespace Entity
 
             Try
                 With pDesPoint
-                    ' Values are joined unquoted, so every field must format as a number.
+                    ' Values are joined unquoted; GetStr writes a missing (NaN) value as Null.
                     ' DesParaType is stored as its integer value.
                     mstrTemp = PegId.ToString & "," & .LineNo.ToString & "," & .PointNo.ToString & "," & GetStr(.AbHeight, True) & "," & GetStr(.HeightToZero, True) _
                                 & "," & GetStr(.HeightToPre, True) & "," & GetStr(.WidthToZero, True) & "," & GetStr(.WidthToPre, True) & "," & CInt(.DesParaType)

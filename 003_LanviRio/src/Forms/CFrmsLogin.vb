@@ -90,14 +90,21 @@ Namespace Forms
                 .InitialMixConList()
                 .InitialPureConList()
                 .InitialSubConList()
-                If .CurSubContract Is Nothing Then
-                    gobjSubContract = New CSubContract
-                    gobjSubContract.SubContractId = -1
-                Else
-                    gobjSubContract = .CurSubContract
-                    gobjSubContract.InitialTraPegList()
-                End If
             End With
+            LoadCurSubContract()
+        End Sub
+
+        '-------------------------------------------------------------
+        ''描述: 载入当前路段及其中桩(未选路段时为空路段)
+        '-------------------------------------------------------------
+        Public Shared Sub LoadCurSubContract()
+            If gobjOperator.CurSubContract Is Nothing Then
+                gobjSubContract = New CSubContract
+                gobjSubContract.SubContractId = -1
+            Else
+                gobjSubContract = gobjOperator.CurSubContract
+                gobjSubContract.InitialTraPegList()
+            End If
         End Sub
 
         Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click

@@ -31,7 +31,7 @@ Namespace Forms
 
 #Region "数据表读写"
         Private Shared Sub CheckConnection()
-            If gobjDB.cnnEM.State <> ConnectionState.Open Then gobjDB.OpenConnection()
+            If Not gobjDB.isConnectionOpen Then gobjDB.OpenConnection()
         End Sub
 
         ''按路段读入表

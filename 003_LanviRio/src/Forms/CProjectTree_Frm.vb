@@ -50,13 +50,7 @@ Namespace Forms
             gobjOperator.CurSubContractId = pSubContractId
             gobjOperator.CurPegId = -1
             gobjOperator.UpdateInfor()
-            If gobjOperator.CurSubContract Is Nothing Then
-                gobjSubContract = New CSubContract
-                gobjSubContract.SubContractId = -1
-            Else
-                gobjSubContract = gobjOperator.CurSubContract
-                gobjSubContract.InitialTraPegList()
-            End If
+            CFrmsLogin.LoadCurSubContract()
             gisPegChanged = True
         End Sub
 
