@@ -10,12 +10,6 @@ Partial Class CProjectTree_Frm
         Me.tvwProject = New System.Windows.Forms.TreeView
         Me.pnlButtons = New System.Windows.Forms.Panel
         Me.lblCurrent = New System.Windows.Forms.Label
-        Me.btnBaseInfo = New System.Windows.Forms.Button
-        Me.btnPeg = New System.Windows.Forms.Button
-        Me.btnDesign = New System.Windows.Forms.Button
-        Me.btnCLine = New System.Windows.Forms.Button
-        Me.btnProChange = New System.Windows.Forms.Button
-        Me.btnOutput = New System.Windows.Forms.Button
         Me.btnExportBackup = New System.Windows.Forms.Button
         Me.btnImportBackup = New System.Windows.Forms.Button
         Me.btnImportOldBackup = New System.Windows.Forms.Button
@@ -34,12 +28,6 @@ Partial Class CProjectTree_Frm
         'pnlButtons
         '
         Me.pnlButtons.Controls.Add(Me.lblCurrent)
-        Me.pnlButtons.Controls.Add(Me.btnBaseInfo)
-        Me.pnlButtons.Controls.Add(Me.btnPeg)
-        Me.pnlButtons.Controls.Add(Me.btnDesign)
-        Me.pnlButtons.Controls.Add(Me.btnCLine)
-        Me.pnlButtons.Controls.Add(Me.btnProChange)
-        Me.pnlButtons.Controls.Add(Me.btnOutput)
         Me.pnlButtons.Controls.Add(Me.btnExportBackup)
         Me.pnlButtons.Controls.Add(Me.btnImportBackup)
         Me.pnlButtons.Controls.Add(Me.btnImportOldBackup)
@@ -56,57 +44,9 @@ Partial Class CProjectTree_Frm
         Me.lblCurrent.Size = New System.Drawing.Size(180, 56)
         Me.lblCurrent.Text = ""
         '
-        'btnBaseInfo
-        '
-        Me.btnBaseInfo.Location = New System.Drawing.Point(24, 72)
-        Me.btnBaseInfo.Name = "btnBaseInfo"
-        Me.btnBaseInfo.Size = New System.Drawing.Size(150, 26)
-        Me.btnBaseInfo.TabIndex = 1
-        Me.btnBaseInfo.Text = "基本信息"
-        '
-        'btnPeg
-        '
-        Me.btnPeg.Location = New System.Drawing.Point(24, 104)
-        Me.btnPeg.Name = "btnPeg"
-        Me.btnPeg.Size = New System.Drawing.Size(150, 26)
-        Me.btnPeg.TabIndex = 2
-        Me.btnPeg.Text = "中桩管理"
-        '
-        'btnDesign
-        '
-        Me.btnDesign.Location = New System.Drawing.Point(24, 136)
-        Me.btnDesign.Name = "btnDesign"
-        Me.btnDesign.Size = New System.Drawing.Size(150, 26)
-        Me.btnDesign.TabIndex = 3
-        Me.btnDesign.Text = "设计线"
-        '
-        'btnCLine
-        '
-        Me.btnCLine.Location = New System.Drawing.Point(24, 168)
-        Me.btnCLine.Name = "btnCLine"
-        Me.btnCLine.Size = New System.Drawing.Size(150, 26)
-        Me.btnCLine.TabIndex = 4
-        Me.btnCLine.Text = "施工线"
-        '
-        'btnProChange
-        '
-        Me.btnProChange.Location = New System.Drawing.Point(24, 200)
-        Me.btnProChange.Name = "btnProChange"
-        Me.btnProChange.Size = New System.Drawing.Size(150, 26)
-        Me.btnProChange.TabIndex = 5
-        Me.btnProChange.Text = "工程变更"
-        '
-        'btnOutput
-        '
-        Me.btnOutput.Location = New System.Drawing.Point(24, 232)
-        Me.btnOutput.Name = "btnOutput"
-        Me.btnOutput.Size = New System.Drawing.Size(150, 26)
-        Me.btnOutput.TabIndex = 6
-        Me.btnOutput.Text = "报表与图形输出"
-        '
         'btnExportBackup
         '
-        Me.btnExportBackup.Location = New System.Drawing.Point(24, 280)
+        Me.btnExportBackup.Location = New System.Drawing.Point(24, 72)
         Me.btnExportBackup.Name = "btnExportBackup"
         Me.btnExportBackup.Size = New System.Drawing.Size(150, 26)
         Me.btnExportBackup.TabIndex = 7
@@ -114,7 +54,7 @@ Partial Class CProjectTree_Frm
         '
         'btnImportBackup
         '
-        Me.btnImportBackup.Location = New System.Drawing.Point(24, 312)
+        Me.btnImportBackup.Location = New System.Drawing.Point(24, 104)
         Me.btnImportBackup.Name = "btnImportBackup"
         Me.btnImportBackup.Size = New System.Drawing.Size(150, 26)
         Me.btnImportBackup.TabIndex = 8
@@ -122,7 +62,7 @@ Partial Class CProjectTree_Frm
         '
         'btnImportOldBackup
         '
-        Me.btnImportOldBackup.Location = New System.Drawing.Point(24, 344)
+        Me.btnImportOldBackup.Location = New System.Drawing.Point(24, 136)
         Me.btnImportOldBackup.Name = "btnImportOldBackup"
         Me.btnImportOldBackup.Size = New System.Drawing.Size(150, 26)
         Me.btnImportOldBackup.TabIndex = 9
@@ -141,12 +81,6 @@ Partial Class CProjectTree_Frm
     Friend WithEvents tvwProject As System.Windows.Forms.TreeView
     Friend WithEvents pnlButtons As System.Windows.Forms.Panel
     Friend WithEvents lblCurrent As System.Windows.Forms.Label
-    Friend WithEvents btnBaseInfo As System.Windows.Forms.Button
-    Friend WithEvents btnPeg As System.Windows.Forms.Button
-    Friend WithEvents btnDesign As System.Windows.Forms.Button
-    Friend WithEvents btnCLine As System.Windows.Forms.Button
-    Friend WithEvents btnProChange As System.Windows.Forms.Button
-    Friend WithEvents btnOutput As System.Windows.Forms.Button
     Friend WithEvents btnExportBackup As System.Windows.Forms.Button
     Friend WithEvents btnImportBackup As System.Windows.Forms.Button
     Friend WithEvents btnImportOldBackup As System.Windows.Forms.Button

@@ -64,30 +64,6 @@ Namespace Forms
             ShowCurrent()
         End Sub
 
-        Private Sub btnBaseInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBaseInfo.Click
-            gobjMain_Frm.ShowBaseInfo()
-        End Sub
-
-        Private Sub btnPeg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPeg.Click
-            gobjMain_Frm.ShowPeg()
-        End Sub
-
-        Private Sub btnDesign_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDesign.Click
-            gobjMain_Frm.ShowDesign()
-        End Sub
-
-        Private Sub btnCLine_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCLine.Click
-            gobjMain_Frm.ShowCLine()
-        End Sub
-
-        Private Sub btnProChange_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProChange.Click
-            gobjMain_Frm.ShowProChange()
-        End Sub
-
-        Private Sub btnOutput_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOutput.Click
-            gobjMain_Frm.ShowOutput()
-        End Sub
-
         Private Sub btnExportBackup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExportBackup.Click
             ExportBackup()
         End Sub
