@@ -114,7 +114,6 @@ static int find_value(const char *section, const char *key, const char *file, ch
         if (!ln.is_section && ln.key[0] && strcasecmp(ln.section, section) == 0 && strcasecmp(ln.key, key) == 0) {
             size_t n = strlen(ln.value);
             const char *v = ln.value;
-            if (n >= 2 && (v[0] == '"' || v[0] == '\'') && v[n - 1] == v[0]) { v++; n -= 2; }
             if (n >= size) n = size - 1;
             memcpy(out, v, n);
             out[n] = 0;
@@ -161,7 +160,7 @@ int GetPrivateProfileIntA(const char *section, const char *key, int def, const c
 
 /*
  * Sets key in section (adding the section at the end and the key at the end of its section when
- * missing). A NULL value deletes the key, a NULL key deletes the whole section. Nonzero on success.
+ * missing). Nonzero on success.
  */
 int WritePrivateProfileStringA(const char *section, const char *key, const char *value, const char *file)
 {
@@ -181,19 +180,15 @@ int WritePrivateProfileStringA(const char *section, const char *key, const char 
         int keep = 1;
         snprintf(cur, sizeof cur, "%s", ln.section);
         if (ln.is_section) {
-            if (in_section && !done && key && value) {
+            if (in_section && !done) {
                 fprintf(f, "%s=%s\n", key, value);
                 done = 1;
             }
             in_section = strcasecmp(ln.section, section) == 0;
             if (in_section) seen_section = 1;
-            if (in_section && key == NULL) keep = 0;
-        } else if (in_section) {
-            if (key == NULL) keep = 0;
-            else if (ln.key[0] && strcasecmp(ln.key, key) == 0) {
-                keep = 0;
-                if (value && !done) { fprintf(f, "%s=%s\n", key, value); done = 1; }
-            }
+        } else if (in_section && ln.key[0] && strcasecmp(ln.key, key) == 0) {
+            keep = 0;
+            if (!done) { fprintf(f, "%s=%s\n", key, value); done = 1; }
         }
         if (keep) {
             fwrite(ln.start, 1, (size_t)(ln.end - ln.start), f);
@@ -201,7 +196,7 @@ int WritePrivateProfileStringA(const char *section, const char *key, const char 
         }
         pos = ln.next;
     }
-    if (key && value && !done) {
+    if (!done) {
         if (!seen_section) fprintf(f, "[%s]\n", section);
         fprintf(f, "%s=%s\n", key, value);
     }

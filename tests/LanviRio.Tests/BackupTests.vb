@@ -116,6 +116,9 @@ Public Class BackupTests
         LoginAsAdmin()
         AddProject("旧标")
         gobjDB.OpenConnection()
+        ' K0+000 has only a left inner point height, K0+020 only a right one.
+        gobjDB.Update("Update drain Set lslopefoottodrainwidth=1.5,rslopefoottodrainwidth=1")
+        gobjDB.Update("Update drain Set lrnnerPointHeight=Null,rinnerPointHeight=0.3 Where pegid=" & gobjSubContract.TraPegs.TraPegs(1).PegID)
         For Each strCol As String In New String() {"leftDtnInnerWidth", "leftOuterHeight", "leftDtnGrade", "rightDtnInnerWidth", "rightOuterHeight", "rightDtnGrade"}
             gobjDB.Update("ALTER TABLE drain DROP COLUMN " & strCol)
         Next
@@ -128,7 +131,7 @@ Public Class BackupTests
         Assert.Equal(EM2Version.V223, objResult.BackupDataVersion)
         Assert.Equal(New String() {"旧标|旧标-1|K0+000", "旧标|旧标-1|K0+020"},
                      objResult.AlternativeDrainSlopeWidthInfos.Select(Function(i) i.ContractName & "|" & i.SubcontractName & "|" & i.PegNo).ToArray())
-        Assert.Equal(New String() {"K0+000|2|2|0.6|0.6|1|1", "K0+020|2|2|0.6|0.6|1|1"},
+        Assert.Equal(New String() {"K0+000|2|1|0.6|0.6|1|1", "K0+020|1.5|2|0.6|0.6|1|1"},
                      Dump(gobjDB, "Select peg.pegno,drain.lslopefoottodrainwidth,drain.rslopefoottodrainwidth,drain.leftOuterHeight,drain.leftDtnInnerWidth,drain.leftDtnGrade,drain.rightDtnGrade From peg,drain Where peg.pegid=drain.pegid Order by peg.rowno"))
     End Sub
 

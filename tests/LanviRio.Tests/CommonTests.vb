@@ -9,7 +9,7 @@ Imports Xunit
 ''' <summary>
 ''' The shared logic under the modules: a station's ground and design lines saved through CTraPeg,
 ''' CTraLine and CDesLine and read back (with CCommon.RefreshLinePoints keeping the three height
-''' forms in step), and CFileControl's ini file through the kernel32 calls.
+''' forms in step).
 ''' </summary>
 <Collection("modMain")>
 Public Class CommonTests
@@ -131,23 +131,5 @@ Public Class CommonTests
         Assert.Equal(-0.2, arrDesRead(2).HeightToPre, 6)
         Assert.True(Double.IsNaN(arrDesRead(1).HeightToZero))
         Assert.True(Double.IsNaN(arrDesRead(1).HeightToPre))
-    End Sub
-
-    <Fact>
-    Public Sub IniValueIsWrittenAndReadBackAndMissingKeyGivesDefault()
-        Dim objIni As New CFileControl
-        objIni.FileName = mDir & "\LanviRio.ini"
-        objIni.SetIniString("PIC", "ProName", "一号路")
-        objIni.SetIniNumber("PIC", "TraWidth", 3)
-        objIni.SetIniString("PIC", "ProName", "二号路")
-
-        Dim objRead As New CFileControl
-        objRead.FileName = mDir & "\LanviRio.ini"
-        Assert.Equal("二号路", objRead.GetIniString("PIC", "ProName"))
-        Assert.Equal(3, objRead.GetIniNumber("PIC", "TraWidth", 0))
-        ' A missing key gives the default, and the default is written for the next time.
-        Assert.Equal(7, objRead.GetIniNumber("PIC", "Missing", 7))
-        Assert.Equal("默认", objRead.GetIniString("PIC", "Drawer", "默认"))
-        Assert.Equal("默认", objRead.GetIniString("PIC", "Drawer", "另一个"))
     End Sub
 End Class

@@ -254,6 +254,42 @@ Public Class DesignTests
     End Sub
 
     <Fact>
+    Public Sub CalculationStoresTheAreasOfStationsWithoutDesignParameters()
+        ' Flat ground at 100; a 10 m top at 101 (fill) and at 99 (dig) with 1:1.5 slopes: 11.5 m2 each.
+        gobjDB.Update("Update peg Set traheight=100")
+        Import(WriteFile("g.csv", "K0+000,-20,0,20", ",100,100,100", "K0+020,-20,0,20", ",100,100,100"), THeightMode.HEIGHT_AB, TFileFormat.CSV_FORMAT)
+        Dim ctl As New CTraDataFileControl
+        ctl.TraPegs = Pegs()
+        ctl.InputDesLineData(WriteFile("l.csv", "K0+000,-6.5,100,-5,101,5,101,6.5,100", "K0+020,-6.5,100,-5,99,5,99,6.5,100"),
+                             THeightMode.HEIGHT_AB, New DesDataFromFileByCSV, mList)
+
+        ' 计算 as the form runs it for a station without parameters, then the areas of the selection.
+        Dim all As CTraPeg() = {Peg("K0+000"), Peg("K0+020")}
+        Dim calc As New CDesLineCalControl
+        For Each p As CTraPeg In all
+            p.InitialTraLine()
+            p.InitialAllDesLine()
+            p.InitialDesignPara()
+            Assert.False(p.ExistDesPara)
+            calc.TraPeg = p
+            Assert.True(calc.RaiseDesLineByData(TDesCrossTraType.HORIZONTAL))
+            p.SaveTraLine()
+            p.DesLine.SaveCalData()
+            p.InitialPegInfor()
+        Next
+        Assert.True(New CPegCalControl(all, gobjMain_Frm.ucProcess).CalcDesArea())
+
+        Dim fill As CTraPeg = Peg("K0+000")
+        fill.InitialDesLine()
+        Assert.Equal(11.5, fill.DesLine.FillAreaBeforeVary, 3)
+        Assert.Equal(0.0, fill.DesLine.DigAreaBeforeVary, 3)
+        Dim dig As CTraPeg = Peg("K0+020")
+        dig.InitialDesLine()
+        Assert.Equal(0.0, dig.DesLine.FillAreaBeforeVary, 3)
+        Assert.Equal(11.5, dig.DesLine.DigAreaBeforeVary, 3)
+    End Sub
+
+    <Fact>
     Public Sub DeletedDesignParametersLeaveTheStationWithoutThem()
         Dim p As CTraPeg = Peg("K0+000")
         SaveRoadParameters(p)

@@ -243,6 +243,17 @@ Public Class OutputTests
         CloseOutputs()
     End Sub
 
+    ''' <summary>The output button on the drawing tab; the three drawing options as the user clicks them.</summary>
+    Private Shared Function ShowDrawing(ByVal pOutput As COutput_Frm, ByVal pTicked As Boolean) As ucDrawingOutput
+        For Each strBox As String In New String() {"chkConsHeight", "chkConsArea", "chkCutSpillLine"}
+            Dim objBox As CheckBox = Ctl(Of CheckBox)(pOutput, strBox)
+            If objBox.Checked <> pTicked Then GetType(CheckBox).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(objBox, {EventArgs.Empty})
+        Next
+        CloseOutputs()
+        Ctl(Of Button)(pOutput, "btnOutOk").PerformClick()
+        Return Application.OpenForms.OfType(Of frmReportForGraph)().Single().ucoutGraph
+    End Function
+
     <Fact>
     Public Sub DrawingOfThreeStationsPagesThem()
         Dim objOutput As COutput_Frm = OpenModule()
@@ -250,15 +261,16 @@ Public Class OutputTests
         Ctl(Of TabControl)(objOutput, "tabOutType").SelectedIndex = 0
         objTree.SelectedNode = objTree.Nodes(0).Nodes(0)
         Ctl(Of ComboBox)(objOutput, "cboEndPeg").SelectedIndex = 2
-        CloseOutputs()
 
-        Ctl(Of Button)(objOutput, "btnOutOk").PerformClick()
-
-        Dim objGraph As ucDrawingOutput = Application.OpenForms.OfType(Of frmReportForGraph)().Single().ucoutGraph
+        Dim objGraph As ucDrawingOutput = ShowDrawing(objOutput, False)
+        Assert.False(objGraph.DrawH1Text Or objGraph.DrawTWAreaText Or objGraph.CutSpillLine)
+        objGraph = ShowDrawing(objOutput, True)
         Assert.False(objGraph.PrintEnable)
         Assert.False(objGraph.SaveEnable)
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objGraph.Transect.Select(Function(t) t.PegName).ToArray())
-        Assert.True(objGraph.PageTotal >= 1)
+        Assert.Equal(1, objGraph.PageTotal)
+        Assert.True(objGraph.DrawH1Text And objGraph.DrawTWAreaText And objGraph.CutSpillLine)
+        Assert.True(Ctl(Of CheckBox)(objOutput, "chkConsHeight").Checked And Ctl(Of CheckBox)(objOutput, "chkConsArea").Checked)
         CloseOutputs()
     End Sub
 

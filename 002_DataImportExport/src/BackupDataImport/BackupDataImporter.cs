@@ -223,7 +223,7 @@ namespace DataImportExport.BackupDataImport
             {
                 sqlBuilder = GetContractInfoSql(contractList, isLeft);
                 
-                sqlBuilder.Append(" AND drain.lrnnerPointHeight IS NOT NULL");
+                sqlBuilder.Append(isLeft ? " AND drain.lrnnerPointHeight IS NOT NULL" : " AND drain.rinnerPointHeight IS NOT NULL");
                 curDBAccess.OpenConnection();
                 DataTable table = curDBAccess.GetDatatable(sqlBuilder.ToString());
 

@@ -1,3 +1,4 @@
+' Stand-in for the SENSE3 licence-file check, which can't be had here: it always answers "not registered".
 Namespace Common
 ''' <summary>
 ''' 软件锁(SENSE3)的注册文件检查。

@@ -679,17 +679,6 @@ Public Class CPegCalControl
                     asss = Nothing
 
                     '这个临时添加
-                    objselfDesPoints = objTraPegs_A(A).DesShoulderLine.DesPoints
-                    For Each objTmpSPoint In objselfDesPoints
-                    Next
-                    asss = ""
-                    For Each objTmpSPoint In objselfDesPoints
-                        asss = asss + String.Format("({0:0.000}, {1:0.000}),", objTmpSPoint.AbHeight, objTmpSPoint.WidthToZero)
-                    Next
-                    For C = UBound(pCurClosePoints) - 1 To 1 Step -1
-                        asss = asss + String.Format("({0:0.000}, {1:0.000}),", pCurClosePoints(C).AbHeight, pCurClosePoints(C).WidthToZero)
-                    Next
-
                     objselfDesPoints = objTraPegs_A(A).DesLine.DesPoints
                     For Each objTmpSPoint In objselfDesPoints
                     Next

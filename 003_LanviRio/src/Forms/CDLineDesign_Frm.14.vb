@@ -155,6 +155,8 @@ Partial Public Class CDLineDesign_Frm
         If objParse.UnSuccessTegs.Count > 0 Then
             frmiListBox.ShowDialog()
         End If
+        ' The ground-line and design-data imports add to the same list's Items: unbind and empty it.
+        frmiListBox.lstPegNos.DataSource = Nothing
 
         ' The station list and this control are reloaded so the imported lines show. The bar is
         ' then reset for the next job.

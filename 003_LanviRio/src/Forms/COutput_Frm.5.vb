@@ -170,6 +170,9 @@ Partial Public Class COutput_Frm
             Else
                 chkConsArea.Checked = False
             End If
+            isCutSpillLine = chkCutSpillLine.Checked
+            isConsHeightCheck = chkConsHeight.Checked
+            isconsAreaCheck = chkConsArea.Checked
 
         Catch ex As Exception
             MsgBox("frmOutput:LoadPicIni" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")

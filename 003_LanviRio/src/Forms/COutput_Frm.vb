@@ -92,6 +92,9 @@ Partial Public Class COutput_Frm
         AddHandler uclCurLine.SelectedIndexChanged, AddressOf uclLine_SelectedIndexChanged
         AddHandler uclDesLine.SelectedIndexChanged, AddressOf uclLine_SelectedIndexChanged
         AddHandler btnGraphDefault.Click, AddressOf btnGraphDefault_Click
+        AddHandler chkConsHeight.Click, AddressOf chkPicOption_Click
+        AddHandler chkConsArea.Click, AddressOf chkPicOption_Click
+        AddHandler chkCutSpillLine.Click, AddressOf chkPicOption_Click
     End Sub
 
     ''' <summary>
@@ -239,6 +242,13 @@ Partial Public Class COutput_Frm
 
     Private Sub btnGraphDefault_Click(sender As Object, e As System.EventArgs)
         InitLine()
+    End Sub
+
+    '记住用户的勾选，InitPageSet 按图形类型恢复
+    Private Sub chkPicOption_Click(sender As Object, e As System.EventArgs)
+        If sender Is chkConsHeight Then isConsHeightCheck = chkConsHeight.Checked
+        If sender Is chkConsArea Then isconsAreaCheck = chkConsArea.Checked
+        If sender Is chkCutSpillLine Then isCutSpillLine = chkCutSpillLine.Checked
     End Sub
 
 #End Region

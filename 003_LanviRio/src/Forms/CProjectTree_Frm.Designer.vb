@@ -10,9 +10,6 @@ Partial Class CProjectTree_Frm
         Me.tvwProject = New System.Windows.Forms.TreeView
         Me.pnlButtons = New System.Windows.Forms.Panel
         Me.lblCurrent = New System.Windows.Forms.Label
-        Me.btnExportBackup = New System.Windows.Forms.Button
-        Me.btnImportBackup = New System.Windows.Forms.Button
-        Me.btnImportOldBackup = New System.Windows.Forms.Button
         Me.pnlButtons.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -28,9 +25,6 @@ Partial Class CProjectTree_Frm
         'pnlButtons
         '
         Me.pnlButtons.Controls.Add(Me.lblCurrent)
-        Me.pnlButtons.Controls.Add(Me.btnExportBackup)
-        Me.pnlButtons.Controls.Add(Me.btnImportBackup)
-        Me.pnlButtons.Controls.Add(Me.btnImportOldBackup)
         Me.pnlButtons.Dock = System.Windows.Forms.DockStyle.Right
         Me.pnlButtons.Location = New System.Drawing.Point(440, 0)
         Me.pnlButtons.Name = "pnlButtons"
@@ -43,30 +37,6 @@ Partial Class CProjectTree_Frm
         Me.lblCurrent.Name = "lblCurrent"
         Me.lblCurrent.Size = New System.Drawing.Size(180, 56)
         Me.lblCurrent.Text = ""
-        '
-        'btnExportBackup
-        '
-        Me.btnExportBackup.Location = New System.Drawing.Point(24, 72)
-        Me.btnExportBackup.Name = "btnExportBackup"
-        Me.btnExportBackup.Size = New System.Drawing.Size(150, 26)
-        Me.btnExportBackup.TabIndex = 7
-        Me.btnExportBackup.Text = "导出工程备份..."
-        '
-        'btnImportBackup
-        '
-        Me.btnImportBackup.Location = New System.Drawing.Point(24, 104)
-        Me.btnImportBackup.Name = "btnImportBackup"
-        Me.btnImportBackup.Size = New System.Drawing.Size(150, 26)
-        Me.btnImportBackup.TabIndex = 8
-        Me.btnImportBackup.Text = "导入工程备份..."
-        '
-        'btnImportOldBackup
-        '
-        Me.btnImportOldBackup.Location = New System.Drawing.Point(24, 136)
-        Me.btnImportOldBackup.Name = "btnImportOldBackup"
-        Me.btnImportOldBackup.Size = New System.Drawing.Size(150, 26)
-        Me.btnImportOldBackup.TabIndex = 9
-        Me.btnImportOldBackup.Text = "导入旧版备份数据库..."
         '
         'CProjectTree_Frm
         '
@@ -81,8 +51,5 @@ Partial Class CProjectTree_Frm
     Friend WithEvents tvwProject As System.Windows.Forms.TreeView
     Friend WithEvents pnlButtons As System.Windows.Forms.Panel
     Friend WithEvents lblCurrent As System.Windows.Forms.Label
-    Friend WithEvents btnExportBackup As System.Windows.Forms.Button
-    Friend WithEvents btnImportBackup As System.Windows.Forms.Button
-    Friend WithEvents btnImportOldBackup As System.Windows.Forms.Button
 End Class
 End Namespace

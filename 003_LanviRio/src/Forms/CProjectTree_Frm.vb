@@ -9,7 +9,7 @@ Imports DataImportExport.BackupDataImport
 
 Namespace Forms
     ''' <summary>
-    ''' 工程树：操作员的合同和路段，选择即设为当前；各模块入口及工程备份的导出导入
+    ''' 工程树：操作员的合同和路段，选择即设为当前；工程备份的导出导入（主窗口工程菜单调用）
     ''' </summary>
     Public Class CProjectTree_Frm
 
@@ -62,18 +62,6 @@ Namespace Forms
                 SetCurrent(CLng(e.Node.Parent.Tag), CLng(e.Node.Tag))
             End If
             ShowCurrent()
-        End Sub
-
-        Private Sub btnExportBackup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExportBackup.Click
-            ExportBackup()
-        End Sub
-
-        Private Sub btnImportBackup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnImportBackup.Click
-            ImportBackup()
-        End Sub
-
-        Private Sub btnImportOldBackup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnImportOldBackup.Click
-            ImportOldBackup()
         End Sub
 
 #Region "工程备份"
