@@ -39,7 +39,7 @@ namespace DataImportExport.EM2 {
                 data.Contract.Data["contractid"] = contractid;
 
                 if( operatorid != int.MinValue ) {
-                    cmd.CommandText = "Insert Into Conmanager operatorid=" + operatorid + ",contractid=" + contractid;
+                    cmd.CommandText = "Insert Into Conmanager (operatorid,contractid) Values(" + operatorid + "," + contractid + ")";
                     cmd.ExecuteNonQuery();
                 }
 
@@ -54,7 +54,7 @@ namespace DataImportExport.EM2 {
                     int subcontractid = (int)cmd.ExecuteScalar();
 
                     if( operatorid != int.MinValue ) {
-                        cmd.CommandText = "Insert Into Subconmanager operatorid=" + operatorid + ",subcontractid=" + subcontractid;
+                        cmd.CommandText = "Insert Into Subconmanager (operatorid,subcontractid) Values(" + operatorid + "," + subcontractid + ")";
                         cmd.ExecuteNonQuery();
                     }
 
@@ -231,7 +231,7 @@ namespace DataImportExport.EM2 {
                     || type == typeof( int )
                     || type == typeof( double )
                     || type == typeof( float ) )
-                    values.Append( v );
+                    values.Append( Convert.ToString( v, System.Globalization.CultureInfo.InvariantCulture ) );
                 else if( type == typeof( string ) ) {
                     values.Append( "\"" );
                     values.Append( ( (string)v ).Replace( "\"", "\"\"" ) );
