@@ -61,10 +61,11 @@ Public Class BackupTests
         Return strFile
     End Function
 
-    Private Shared Sub ImportFile(ByVal pFile As String, Optional ByVal pHandler As ImportExportEventHandler = Nothing)
+    Private Shared Sub ImportFile(ByVal pFile As String, Optional ByVal pHandler As ImportExportEventHandler = Nothing, Optional ByVal pOperatorId As Integer = Integer.MinValue)
         Dim objImport As New EM2ImportExport
         Dim objParam As New ImportParam
         If Not pHandler Is Nothing Then AddHandler objImport.ImportExportEvent, pHandler
+        objParam.OperatorID = pOperatorId
         objParam.Connection = gobjDB.cnnEM
         objParam.Source = pFile
         objImport.Import(objParam)
@@ -80,10 +81,19 @@ Public Class BackupTests
         Dim strFile As String = ExportCurrentContract()
 
         LoginAsAdmin()
-        ImportFile(strFile)
+        ' imported by an operator who is not the system manager, on a system whose decimal separator is a comma
+        Dim objCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            ImportFile(strFile, Nothing, 7)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = objCulture
+        End Try
         For i As Integer = 0 To PROJECT_QUERIES.Length - 1
             Assert.Equal(strExpected(i), Dump(gobjDB, PROJECT_QUERIES(i)))
         Next
+        Assert.Equal(New String() {"7|1"}, Dump(gobjDB, "Select operatorid,contractid From conmanager"))
+        Assert.Equal(New String() {"7|1"}, Dump(gobjDB, "Select operatorid,subcontractid From subconmanager"))
     End Sub
 
     <Fact>

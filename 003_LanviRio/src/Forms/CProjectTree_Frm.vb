@@ -141,9 +141,9 @@ Namespace Forms
                 AddHandler objImport.ImportExportEvent, AddressOf OnImportExport
                 objParam.Connection = gobjDB.cnnEM
                 objParam.Source = objDlg.FileName
-                objImport.Import(objParam)
                 ' 非管理员获得导入合同及其路段的管理权限
-                If Not gobjOperator.isSysManager Then GrantImportedContract()
+                If Not gobjOperator.isSysManager Then objParam.OperatorID = CInt(gobjOperator.OperatorId)
+                objImport.Import(objParam)
                 MessageBox.Show("工程备份导入完成！", "导入工程备份", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch ex As SourceFileNotFoundException
                 MessageBox.Show("备份文件不存在！", "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -159,17 +159,6 @@ Namespace Forms
                 gobjMain_Frm.ucProcess.Value = 0
             End Try
             RefreshAfterImport()
-        End Sub
-
-        ''刚导入的合同(编号最大)及其路段记入当前操作员的权限
-        Private Sub GrantImportedContract()
-            Dim objContract As New CContract
-            objContract.ContractId = gobjOperator.MixContracts.GetNewContractId()
-            gobjOperator.AddContract(objContract.ContractId)
-            objContract.InitialSubContracts()
-            For i As Integer = 0 To objContract.GetSubContractsCount() - 1
-                gobjOperator.AddSubContract(objContract.GetSubContractByIndex(i).SubContractId)
-            Next
         End Sub
 
         ''导入旧版备份数据库的全部合同

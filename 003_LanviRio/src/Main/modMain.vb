@@ -71,6 +71,10 @@ Module modMain
         Dim lngTimeSpan As Integer
         Dim strError As String = ""
         Application.EnableVisualStyles()
+        ' 数值一律以小数点书写和读取：SQL 语句与导入导出文件都以小数点为准
+        Dim objCulture As Globalization.CultureInfo = CType(Threading.Thread.CurrentThread.CurrentCulture.Clone(), Globalization.CultureInfo)
+        objCulture.NumberFormat = Globalization.NumberFormatInfo.InvariantInfo
+        Threading.Thread.CurrentThread.CurrentCulture = objCulture
 
         ' All globals are created first, so anything reached from the later steps finds them set.
         objTimer = New Timer
