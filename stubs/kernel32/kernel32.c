@@ -113,9 +113,8 @@ static int find_value(const char *section, const char *key, const char *file, ch
         snprintf(cur, sizeof cur, "%s", ln.section);
         if (!ln.is_section && ln.key[0] && strcasecmp(ln.section, section) == 0 && strcasecmp(ln.key, key) == 0) {
             size_t n = strlen(ln.value);
-            const char *v = ln.value;
             if (n >= size) n = size - 1;
-            memcpy(out, v, n);
+            memcpy(out, ln.value, n);
             out[n] = 0;
             found = 1;
             break;

@@ -72,7 +72,7 @@ Module modMain
         Dim strError As String = ""
         Application.EnableVisualStyles()
         ' 数值一律以小数点书写和读取：SQL 语句与导入导出文件都以小数点为准
-        Dim objCulture As Globalization.CultureInfo = CType(Threading.Thread.CurrentThread.CurrentCulture.Clone(), Globalization.CultureInfo)
+        Dim objCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture.Clone()
         objCulture.NumberFormat = Globalization.NumberFormatInfo.InvariantInfo
         Threading.Thread.CurrentThread.CurrentCulture = objCulture
 
