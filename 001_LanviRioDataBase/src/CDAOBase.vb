@@ -111,7 +111,7 @@ Public Class CDAOBase
     ''' <returns>返回数据查询</returns>
     Public Function SelectDB(ByVal pCommand As OleDbCommand) As OleDbDataReader
         ' This overload does not open the connection, so OpenConnection must be called first.
-        ' On any error Nothing is returned.
+        ' An error is passed on to the caller.
         Try
             If odrEM IsNot Nothing Then
                 odrEM.Close()
@@ -123,7 +123,7 @@ Public Class CDAOBase
             End With
             Return odrEM
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -151,7 +151,7 @@ Public Class CDAOBase
             End With
             Return odrEM
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -162,8 +162,8 @@ Public Class CDAOBase
     ''' <param name="pCommand">命令对象</param>
     Public Sub Insert(ByVal pCommand As OleDbCommand)
         Dim oleDA As New OleDbDataAdapter()
-        ' The connection must already be open. Any error is discarded, so callers get neither
-        ' a row count nor a failure signal; use Exc when the count matters.
+        ' The connection must already be open. An error is passed on to the caller; use Exc
+        ' when the row count matters.
         Try
             If odrEM IsNot Nothing Then
                 odrEM.Close()
@@ -175,7 +175,7 @@ Public Class CDAOBase
                 .ExecuteNonQuery()
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -199,7 +199,7 @@ Public Class CDAOBase
                 .ExecuteNonQuery()
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -221,7 +221,7 @@ Public Class CDAOBase
                 .ExecuteNonQuery()
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -245,7 +245,7 @@ Public Class CDAOBase
                 .ExecuteNonQuery()
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -266,7 +266,7 @@ Public Class CDAOBase
                 .ExecuteNonQuery()
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Public Function Exc(ByVal pCommand As OleDbCommand) As Integer
@@ -277,10 +277,11 @@ Public Class CDAOBase
                 pCommand.Connection.Open()
             End If
 
-            ' Number of affected rows. On an error the function returns 0.
+            ' Number of affected rows. An error is passed on to the caller.
             Dim cn As Integer = pCommand.ExecuteNonQuery()
             Return cn
         Catch ex As Exception
+            Throw
         Finally
             ' The shared connection is always closed here, even if it was open before the
             ' call. Insert, Delete, Update and SelectDB(OleDbCommand) need OpenConnection
@@ -345,7 +346,7 @@ Public Class CDAOBase
                 .ExecuteNonQuery()
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     ''' <summary>
