@@ -87,6 +87,7 @@ Public MustInherit Class CExcelBase
             ' Any failure here, such as a damaged template, also shows the not-installed message.
             MsgBox("CExcelBase:OpenExcelSheet" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
             MessageBox.Show("系统未安装Excel，请安装后重试！", "错误提示！", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            CloseExcel()
             Return False
         End Try
     End Function
@@ -139,8 +140,8 @@ Public MustInherit Class CExcelBase
     Public Function SaveAsExcelFile(ByVal pExcelFile As String) As Boolean
         Try
             ' The order matters. Cell data is built before Excel starts, FillData needs the opened
-            ' template, and SaveAs needs the filled active workbook. An exception returns False
-            ' without reaching CloseExcel.
+            ' template, and SaveAs needs the filled active workbook. An exception closes Excel
+            ' and returns False.
             InitCellData()
 
             If OpenReportTemplate() = False Then
@@ -154,6 +155,7 @@ Public MustInherit Class CExcelBase
             CloseExcel()
             Return True
         Catch ex As Exception
+            CloseExcel()
             Return False
         End Try
     End Function
@@ -210,7 +212,7 @@ Public MustInherit Class CExcelBase
             lBorderIndex = mobjExcel.ActiveSheet.Cells(pRow, pCol)
 
             With mobjExcel.ActiveSheet.Range(lBorderIndex, lBorderIndex).Borders
-                .LineStyle = Excel.XlLineStyle.xlLineStyleNone
+                .LineStyle = Excel.XlLineStyle.xlContinuous
                 .Weight = Excel.XlBorderWeight.xlThin       ' 边框宽度
             End With
         Catch ex As Exception

@@ -7,7 +7,7 @@ Imports System.Runtime.InteropServices
 Imports System.Text
 
 Public Enum XlLineStyle
-    xlLineStyleNone = -4142
+    xlContinuous = 1
 End Enum
 
 Public Enum XlBorderWeight
