@@ -103,6 +103,7 @@ Public Class CExcelChange2
             SetCellValue(mobjChangeU.DATEROW + pPageNum * mobjChangeU.TOTALCELLROW, mobjChangeU.DATECOL, strTemp)
 
         Catch excp As Exception
+            MsgBox("CExcelChange:WriteTableTitle" & excp.Message, MsgBoxStyle.Exclamation, "错误提示！")
         End Try
     End Sub
 
