@@ -447,7 +447,7 @@ Public Class CExcelFill
             End If
 
             ' One body row per record, with column indexes 0 to 13, matching the 14 sheet columns.
-            ReDim Preserve gudtInterface.udtBodyCells(UBound(FillRecords), CFill.MAXCELLCOL - 1)
+            ReDim gudtInterface.udtBodyCells(UBound(FillRecords), CFill.MAXCELLCOL - 1)
 
             For lngRow = 0 To UBound(FillRecords)
                 ' cell PegNo
@@ -455,8 +455,8 @@ Public Class CExcelFill
                     gudtInterface.udtBodyCells(lngRow, CFill.IDPEGNO).strValue = FillRecords(lngRow).PegNo
                 End If
                 ' Double.Equals treats NaN as equal to NaN, unlike the = operator, which never
-                ' matches NaN. NaN marks a missing value, and that cell keeps its previous content
-                ' instead of showing NaN.
+                ' matches NaN. NaN marks a missing value, and that cell is left empty instead of
+                ' showing NaN.
                 If Not (FillRecords(lngRow).DesignHeight.Equals(System.Double.NaN)) Then
                     gudtInterface.udtBodyCells(lngRow, CFill.IDDESIGNHEIGHT).strValue = FillRecords(lngRow).DesignHeight
                 End If
