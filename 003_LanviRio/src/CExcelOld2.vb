@@ -192,7 +192,7 @@ Partial Public Class CExcelOld2
                             gudtInterface.udtBodyCells(j, 0).strValue = Old2Records(i).strPegNo
                         End If
                         If maxLeftLineIndex > 0 Then
-                            maxLeftLineIndex = maxLeftLineIndex - 1
+                            If j = lLastTotal Then maxLeftLineIndex = maxLeftLineIndex - 1
                             If maxLeftLineIndex >= (j - lLastTotal) * COldData2.COLLEN \ 2 Then
                                 ' k is the first point index of this band. Band offsets 0, 2 and 4
                                 ' give k = 0, 9 and 18, because the offset is always even.
@@ -218,7 +218,7 @@ Partial Public Class CExcelOld2
                             End If
                         End If
                         If maxRightLineIndex > 0 Then
-                            maxRightLineIndex = maxRightLineIndex - 1
+                            If j = lLastTotal Then maxRightLineIndex = maxRightLineIndex - 1
                             If maxRightLineIndex >= (j - lLastTotal) * COldData2.COLLEN \ 2 Then
                                 k = (j - lLastTotal) * COldData2.COLLEN \ 2
                                 If maxRightLineIndex > ((j - lLastTotal) \ 2 + 1) * COldData2.COLLEN - 1 Then
