@@ -185,7 +185,7 @@ Partial Public Class CExcelOld3
                             gudtInterface.udtBodyCells(j, 0).strValue = Old3Records(i).strPegNo
                         End If
                         If maxLeftLineIndex > 0 Then
-                            maxLeftLineIndex = maxLeftLineIndex - 1
+                            If j = lLastTotal Then maxLeftLineIndex = maxLeftLineIndex - 1
                             If maxLeftLineIndex >= (j - lLastTotal) * COldData3.COLLEN \ 2 Then
                                 ' k is the index of the band's first point: 0, 9, 18 for band
                                 ' offsets 0, 2, 4.
@@ -209,7 +209,7 @@ Partial Public Class CExcelOld3
                             End If
                         End If
                         If maxRightLineIndex > 0 Then
-                            maxRightLineIndex = maxRightLineIndex - 1
+                            If j = lLastTotal Then maxRightLineIndex = maxRightLineIndex - 1
                             If maxRightLineIndex >= (j - lLastTotal) * COldData3.COLLEN \ 2 Then
                                 k = (j - lLastTotal) * COldData3.COLLEN \ 2
                                 If maxRightLineIndex > ((j - lLastTotal) \ 2 + 1) * COldData3.COLLEN - 1 Then
