@@ -105,10 +105,10 @@ Public Class CTableClear
                 If mobjTotalPegs(i).SubContractId <> mobjTotalPegs(i + 1).SubContractId Then
                     dblLeftSideWidth = GetWidth(mobjTotalPegs(i).SubContractId)
                     dblRightSideWidth = GetWidth(mobjTotalPegs(i + 1).SubContractId)
-                    ClearRecordList(i).Deep = IIf(dblLeftSideWidth > dblRightSideWidth, _
+                    ClearRecordList(i).Deep = IIf(dblLeftSideWidth > dblRightSideWidth OrElse System.Double.IsNaN(dblRightSideWidth), _
                                                        dblLeftSideWidth, _
                                                        dblRightSideWidth)
-                    dblTempSideWidth = IIf(dblLeftSideWidth > dblRightSideWidth, _
+                    dblTempSideWidth = IIf(dblLeftSideWidth > dblRightSideWidth OrElse System.Double.IsNaN(dblRightSideWidth), _
                                                        dblLeftSideWidth, _
                                                        dblRightSideWidth)
                 Else
