@@ -112,11 +112,12 @@ Public Class CTraDataFileControl
                     Select Case pFileFormat
                         Case TFileFormat.CSV_FORMAT
                             strTra = Split(aryStr(j), ",")
+                            strTra2 = Nothing
                             If aryStr.Length > j + 1 Then
                                 ' In CSV, a following line that starts with a comma is the height
                                 ' row for this line. It is consumed only when its second field is
                                 ' not blank.
-                                If aryStr(j + 1)(0) = "," Then
+                                If aryStr(j + 1).StartsWith(",") Then
                                     strTra2 = Split(aryStr(j + 1), ",")
                                     If Not strTra2(1).Trim = "" Then
                                         j = j + 1
@@ -321,6 +322,7 @@ Public Class CTraDataFileControl
             Next
 
         Catch e As Exception
+            MessageBox.Show(e.Message)
         End Try
     End Sub
 
@@ -331,7 +333,7 @@ Public Class CTraDataFileControl
         ' Two rows are written for each stake: the stake number followed by X values, then the Y
         ' values. The same height mode must be used on import for the data to round-trip.
         Try
-            Dim fileIO As New System.IO.StreamWriter(pFullFileName)
+            Using fileIO As New System.IO.StreamWriter(pFullFileName)
             Select Case pFileFormat
                 Case TFileFormat.TXT_FORMAT, TFileFormat.CSV_FORMAT
                     If pFileFormat = TFileFormat.CSV_FORMAT Then
@@ -387,8 +389,9 @@ Public Class CTraDataFileControl
                 Case TFileFormat.XLS_FORMAT
                     '未完成
             End Select
-        Catch
-
+            End Using
+        Catch e As Exception
+            MessageBox.Show(e.Message)
         End Try
     End Sub
     '导入设计数据
@@ -453,7 +456,8 @@ Public Class CTraDataFileControl
                 End If
             Next
             gobjMain_Frm.ucProcess.Value = 0
-        Catch
+        Catch e As Exception
+            MessageBox.Show(e.Message)
         End Try
     End Sub
 
@@ -511,7 +515,7 @@ Public Class CTraDataFileControl
         ' PegNO as text.
         strSql = "select * from peg where subcontractid=" & lngSubcontractId.ToString & " order by pegNO"
         curDt = gobjDB.GetDatatable(strSql)
-        If curDt Is Nothing Or curDt.Rows.Count <= 0 Then
+        If curDt Is Nothing OrElse curDt.Rows.Count <= 0 Then
             Exit Sub
         End If
         For curRowIndex = 0 To curDt.Rows.Count - 1

@@ -88,6 +88,7 @@ Public Class DesignTests
     Public Sub GroundLineOneRowImportTakesPairsAndABadNumberRejectsTheStation()
         Dim strFile As String = WriteFile("g1.csv",
             "K0+020,-6,0.5,0,0,6,-0.3",
+            "",
             "K0+040,-6,x,0,0")
 
         Assert.Equal(New String() {"K0+000", "K0+040"}, Import(strFile, THeightMode.HEIGHT_TO_ZERO, TFileFormat.CSV_FORMAT))
