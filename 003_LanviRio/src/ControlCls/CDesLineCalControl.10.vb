@@ -83,6 +83,7 @@ Partial Public Class CDesLineCalControl
                         ' of the ground end.
                         pDesPoints(UBound(pDesPoints)) = CalcDesPointByY(objTempDesPoint, dSlope, objTempTraPoint.AbHeight)
                         If pDesPoints(UBound(pDesPoints)) Is Nothing Then
+                            ReDim Preserve pDesPoints(UBound(pDesPoints) - 1)
                             Return Nothing
                         Else
                             If pLR = TLeftRightType.LEFT Then
@@ -183,8 +184,7 @@ Partial Public Class CDesLineCalControl
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function GetLastGrade(pFillOrDigType As TFillOrDigType, pLR As TLeftRightType) As Double
-        ' An exception here returns 0, not NaN, because the empty Catch falls off the end of a
-        ' Double function.
+        ' An exception here returns NaN, the same as when no slope is set.
         Try
             Dim strValue As String
             Dim strArr() As String
@@ -197,7 +197,7 @@ Partial Public Class CDesLineCalControl
             End If
             strArr = Split(strValue, ",")
             ' Reads the second-last comma field: for "a,b,c" it reads "b". With a single field the
-            ' index is -1, and the Catch path returns 0.
+            ' index is -1, and the Catch path returns NaN.
             dSlope = GetSlopeByScale(CDbl(strArr(UBound(strArr) - 1)))
             ' The sign follows the side: for fill on the right and cut on the left the grade g
             ' becomes -g.
@@ -212,7 +212,7 @@ Partial Public Class CDesLineCalControl
             End If
             Return dSlope
         Catch
-
+            Return Double.NaN
         End Try
     End Function
 
@@ -474,8 +474,10 @@ MySub:
 
             Return objDesPoints
 
-        Catch
-
+        Catch ex As Exception
+            If pIsBatch = False Then
+                MessageBox.Show(ex.Message, "信息")
+            End If
         End Try
     End Function
 
