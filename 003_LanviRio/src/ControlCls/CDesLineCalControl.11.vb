@@ -385,6 +385,7 @@ Namespace ControlCls
                     objTraPeg_A.DesLine.DesPoints = pPoints
                 ElseIf pLineNo = TLineType.XJX Then
                     objTraPeg_A.DesShoulderLine.DesPoints = pPoints
+                    CCommon.RefreshLinePoints(objTraPeg_A.DesShoulderLine.DesPoints, objTraPeg_A.DesHeight, THeightMode.HEIGHT_AB, pIsPara)
                 End If
                 With objTraPeg_A.DesLine
                     CCommon.RefreshLinePoints(.DesPoints, objTraPeg_A.DesHeight, THeightMode.HEIGHT_AB, pIsPara)
