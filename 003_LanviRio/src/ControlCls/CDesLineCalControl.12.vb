@@ -392,6 +392,7 @@ Partial Public Class CDesLineCalControl
                     '越界
                     If intTraInRoadsIndex(I) + 2 > UBound(pTraPoints) Then
                         dlgGrassWidth = False
+                        dlgHaveFill = True
                     Else
                         If pTraPoints(intTraInRoadsIndex(I) + 2).WidthToZero <= objInterPoints(I).WidthToZero Then
                             dlgHaveFill = True
@@ -415,6 +416,7 @@ Partial Public Class CDesLineCalControl
                     ' The design line ends at the crossing, so this pair gets no grass.
                     If intDesInRoadsIndex(I) + 2 > UBound(pDesPoints) Then
                         dlgGrassWidth = False
+                        dlgHaveFill = True
                     ElseIf pDesPoints(intDesInRoadsIndex(I) + 2).WidthToZero = objInterPoints(I).WidthToZero Then
                         If pDesPoints(intDesInRoadsIndex(I) + 2).AbHeight = objInterPoints(I).AbHeight Then
                             If dlgHaveFill Then dlgGrassWidth = False Else dlgGrassWidth = True
