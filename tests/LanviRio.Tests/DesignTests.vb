@@ -187,7 +187,7 @@ Public Class DesignTests
     End Sub
 
     ''' <summary>A full two-surface road crown and 1:1.5 fill/dig slopes saved on a station, as the parameter page does.</summary>
-    Private Sub SaveRoadParameters(ByVal p As CTraPeg)
+    Private Sub SaveRoadParameters(ByVal p As CTraPeg, Optional ByVal pDigSlope As String = "1,0,0,1.5,20")
         gobjDesign_Frm.chkDesParaVaild.Checked = True
         p.ContractType = TProjectType.ROAD
         p.InitialDesignPara()
@@ -202,8 +202,8 @@ Public Class DesignTests
         End With
         road.SideSlope.LFillSlopePara = "1,0,0,1.5,20"
         road.SideSlope.RFillSlopePara = "1,0,0,1.5,20"
-        road.SideSlope.LDigSlopePara = "1,0,0,1.5,20"
-        road.SideSlope.RDigSlopePara = "1,0,0,1.5,20"
+        road.SideSlope.LDigSlopePara = pDigSlope
+        road.SideSlope.RDigSlopePara = pDigSlope
         p.SaveDesignPara(TDesParaType.DES_SURFACE, TSurfaceType.TWO_SURFACE)
         p.SaveDesignPara(TDesParaType.DES_SIDESLOPE)
     End Sub
@@ -252,6 +252,18 @@ Public Class DesignTests
         p.InitialDesLine()
         Assert.Equal(101.0, p.DesLine.DesPoints(0).AbHeight, 2)
         Assert.Equal(101.0, p.DesLine.DesPoints(p.DesLine.DesPoints.Length - 1).AbHeight, 2)
+
+        ' Ground rising to 104 at 30 m on the right: a vertical cut face (ratio 0), then two layers
+        ' whose first 3 m face crosses the ground, both end on the ground.
+        For Each strDig As String In New String() {"1,0,0,0,20", "2,0,1,1,3,0,1,1.5,20"}
+            Import(WriteFile("g.csv", "K0+020,-30,-15,0,15,30", ",101,101,101,101,104"), THeightMode.HEIGHT_AB, TFileFormat.CSV_FORMAT)
+            SaveRoadParameters(Peg("K0+020"), strDig)
+            DesignAndAreas("K0+020")
+            p = Peg("K0+020")
+            p.InitialDesLine()
+            Assert.Equal(101.0, p.DesLine.DesPoints(0).AbHeight, 2)
+            Assert.Equal(101.0, p.DesLine.DesPoints(p.DesLine.DesPoints.Length - 1).AbHeight, 2)
+        Next
     End Sub
 
     <Fact>

@@ -259,6 +259,7 @@ Partial Public Class CDesLineCalControl
                         objPoints(nCount) = objTempSurveyPoint
                     End If
                 Next
+                objTempSurveyPoint = GetClosestPoint(pDesPoint, objPoints)
                 If objTempSurveyPoint Is Nothing Then GetInterPoint = Nothing : Exit Function
                 If pTop = -1 Then GetInterPoint = objTempSurveyPoint : Exit Function
                 ' TOP keeps the ground point only if it lies above the design point, and UNDER
@@ -465,7 +466,7 @@ Partial Public Class CDesLineCalControl
                     Exit For
                 Next
                 pI = I
-                If I < UBound(pDesPoints) - 1 Then
+                If I <= pDes Then
                     GetInterPoint = objPoint
                 Else
                     GetInterPoint = Nothing
@@ -484,7 +485,7 @@ Partial Public Class CDesLineCalControl
                     Exit For
                 Next
                 pI = I
-                If I < UBound(pDesPoints) - 1 Then
+                If I <= pDes Then
                     GetInterPoint = objPoint
                 Else
                     GetInterPoint = Nothing
@@ -518,7 +519,7 @@ Partial Public Class CDesLineCalControl
                     Exit For
                 Next
                 pI = I
-                If I < UBound(pDesPoints) - 1 Then
+                If I <= pDes Then
                     GetInterPoint = objPoint
                 Else
                     GetInterPoint = Nothing
@@ -537,7 +538,7 @@ Partial Public Class CDesLineCalControl
                     Exit For
                 Next
                 pI = I
-                If I < UBound(pDesPoints) - 1 Then
+                If I <= pDes Then
                     GetInterPoint = objPoint
                 Else
                     GetInterPoint = Nothing
