@@ -291,8 +291,8 @@ Namespace ControlCls
                         pDesPoints = GetAllSideSlopePoints(pLR, TFillOrDigType.TYPE_DIG, pBorderPoint)
                     End If
 
-                    ' The second index goes to a literal and is lost; only the one written into i
-                    ' decides where the list is cut.
+                    ' i receives the crossed slope segment, which decides where the list is cut; the
+                    ' -1 scans every slope segment.
                     objInterPoint = GetInterPoint(objTraPeg_A.TraLine.TraPoints, pDesPoints, i, -1)
                     If objInterPoint Is Nothing Then
                         ' No listed segment crosses, so the last grade is run from the final point
