@@ -50,7 +50,7 @@ Namespace ControlCls
                     If bHaveWall = True Then
                         'fix:20130122 相同边坡不同墙设置下，边坡点同时存在同墙高
 
-                        If Format(pBorderPoint.AbHeight, "0.000") < Format(dWallTopAbHeight, "0.000") Then
+                        If Round(pBorderPoint.AbHeight, 3, MidpointRounding.AwayFromZero) < Round(dWallTopAbHeight, 3, MidpointRounding.AwayFromZero) Then
                             Return Nothing
                         End If
 
@@ -79,7 +79,7 @@ Namespace ControlCls
                     ''如果有墙的设置，并且该点高程大于墙顶高程，那么就不存在边坡到地面交点
                     'fix:20130122 相同边坡不同墙设置下，边坡点同时存在同墙高
 
-                    If Format(pBorderPoint.AbHeight, "0.000") < Format(dWallTopAbHeight, "0.000") Then
+                    If Round(pBorderPoint.AbHeight, 3, MidpointRounding.AwayFromZero) < Round(dWallTopAbHeight, 3, MidpointRounding.AwayFromZero) Then
                         Return Nothing
                     End If
 
