@@ -120,9 +120,9 @@ Partial Public Class CDesLineCalControl
 
 
             '根据交点返回左或者右区域数组
-            ReDim pNotAreaPoints(0 To UBound(pWallDesPoints) - intCurr)
-            ' The array has UBound - intCurr + 1 slots. With UBound = 4 and intCurr = 1 it has 4
-            ' slots: the intersection, then wall(2), wall(3) and wall(4) from the loop.
+            ReDim pNotAreaPoints(0 To UBound(pWallDesPoints) - intCurr + 1)
+            ' The array has UBound - intCurr + 2 slots. With UBound = 4 and intCurr = 1 it has 5
+            ' slots: the intersection, then wall(2), wall(3) and wall(4) from the loop, then one more.
             pNotAreaPoints(0) = New CDesPoint
             pNotAreaPoints(0).WidthToZero = pIntersect.WidthToZero
             pNotAreaPoints(0).AbHeight = pIntersect.AbHeight
@@ -133,8 +133,8 @@ Partial Public Class CDesLineCalControl
                 pNotAreaPoints(intCount).AbHeight = pWallDesPoints(i).AbHeight
                 intCount = intCount + 1
             Next
-            ' The last slot is then set to wall(0), which replaces the value the loop wrote there.
-            ' In the example above the result is intersection, wall(2), wall(3), wall(0).
+            ' The last slot, which the loop leaves free, is then set to wall(0).
+            ' In the example above the result is intersection, wall(2), wall(3), wall(4), wall(0).
             pNotAreaPoints(UBound(pNotAreaPoints)) = New CDesPoint
             pNotAreaPoints(UBound(pNotAreaPoints)).WidthToZero = pWallDesPoints(0).WidthToZero
             pNotAreaPoints(UBound(pNotAreaPoints)).AbHeight = pWallDesPoints(0).AbHeight
