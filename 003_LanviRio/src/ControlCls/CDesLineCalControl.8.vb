@@ -915,7 +915,7 @@ Partial Public Class CDesLineCalControl
                                 Else
                                     If dblSlope_Surface <> 0 Then
                                         pTrPeg2 = pTrPeg.Clone
-                                        pTrPeg2.AbHeight -= (dblV + dblK1)  '边坡端点
+                                        pTrPeg2.AbHeight -= dblDeltaH  '边坡端点
                                         '过肩点水平线与过内0点的已知坡度直线的交点
                                         M0 = GetInterPoint(pRdPeg2, 0, pTrPeg2, dblSlope_Surface, TLeftRightType.LEFT, False)
                                         LayerPoints(n1) = New CDesPoint
