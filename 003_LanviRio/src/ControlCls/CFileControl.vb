@@ -45,6 +45,7 @@ Public Class CFileControl
             Dim pFileName As String = strFileName_A.Clone
             WritePrivateProfileString(pSectionName, pKeyWord, CStr(pValue).Clone, pFileName)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     '获取对应的字符串参数，如果没有获得，使用默认的值，并将默认的值写入ini.
@@ -72,6 +73,7 @@ Public Class CFileControl
                 Return pDefString
             End If
         Catch ex As Exception
+            Return pDefString
         End Try
     End Function
     '获取对应的数字参数。
@@ -82,6 +84,7 @@ Public Class CFileControl
             ' Unlike GetIniString, a missing key returns pDefValue without writing it to the file.
             Return GetPrivateProfileInt(pSectionName, pKeyWord, pDefValue, pFileName)
         Catch ex As Exception
+            Return pDefValue
         End Try
     End Function
     ''' <summary>
