@@ -523,7 +523,7 @@ Public Class CLineCalControl
         Dim lDesLine As New CDesLine
         Dim i As Integer
         Try
-            If Not pDesLine1 Is Nothing And Not pDesLine1.DesPoints Is Nothing Then
+            If Not pDesLine1 Is Nothing AndAlso Not pDesLine1.DesPoints Is Nothing Then
                 For i = 0 To pDesLine1.DesPoints.GetUpperBound(0)
                     lDesLine.Add(pDesLine1.DesPoints(i).Clone)
                 Next
@@ -621,16 +621,16 @@ Public Class CLineCalControl
     ''' </summary>
     Public Shared Function CalArea(ByVal pFirstLine As CLine, ByVal pSecondLine As CLine) As Double
         Try
-            Dim lClosePoints As New CLine, i As Integer
+            Dim lClosePoints() As CSurveyPoint, i As Integer
             If pFirstLine Is Nothing OrElse pFirstLine.SurPoints Is Nothing OrElse _
                pSecondLine Is Nothing OrElse pSecondLine.SurPoints Is Nothing Then
                 Return 0
             End If
-            lClosePoints = pFirstLine
+            lClosePoints = CopyPoint(pFirstLine.SurPoints)
             For i = pSecondLine.Count - 1 To 0 Step -1
-                lClosePoints.InsertAfter(lClosePoints.GetLast, pSecondLine.GetByPointNo(i))
+                ArrayAddNewPoint(lClosePoints, pSecondLine.GetByPointNo(i))
             Next
-            Return CalArea(lClosePoints.SurPoints)
+            Return CalArea(lClosePoints)
         Catch ex As Exception
         End Try
     End Function
@@ -820,7 +820,7 @@ Public Class CLineCalControl
             If pLinePoints Is Nothing OrElse pLinePoints.Length <= 1 Then Return False
             Dim i As Integer
             For i = 0 To pLinePoints.GetUpperBound(0) - 1
-                If JudgePointOnLine(pJudgePoint, pLinePoints(i), pLinePoints(i + 1)) Then
+                If JudgePointOnLine(pJudgePoint, pLinePoints(i), pLinePoints(i + 1), pPrecise) Then
                     Return True
                 End If
             Next
@@ -951,8 +951,7 @@ Public Class CLineCalControl
             ElseIf Math.Abs(pLine1BeginPoint.WidthToZero - pLine1EndPoint.WidthToZero) < pPrecise AndAlso _
                    Math.Abs(pLine2BeginPoint.WidthToZero - pLine2EndPoint.WidthToZero) < pPrecise Then
                 If Math.Abs(pLine1BeginPoint.WidthToZero - pLine2BeginPoint.WidthToZero) < pPrecise Then
-                    lReturnPoint = pLine1BeginPoint.Clone
-                    Return lReturnPoint
+                    Return Nothing
                 Else
                     Return Nothing
                 End If
@@ -1149,13 +1148,15 @@ Public Class CLineCalControl
             Dim lPoint As CSurveyPoint
             For i = 0 To pDesPoints.GetUpperBound(0) - 1
                 lPoint = GetInterPoint(pDesPoints(i), pDesPoints(i + 1), pBeJudgePoint, 0, TLeftRightType.RIGHT)
-                If Not lPoint Is Nothing Then
+                If Not lPoint Is Nothing AndAlso _
+                   (pDesPoints(i).AbHeight > pBeJudgePoint.AbHeight) <> (pDesPoints(i + 1).AbHeight > pBeJudgePoint.AbHeight) Then
                     lCount += 1
                 End If
             Next
             For i = 0 To pTraPoints.GetUpperBound(0) - 1
                 lPoint = GetInterPoint(pTraPoints(i), pTraPoints(i + 1), pBeJudgePoint, 0, TLeftRightType.RIGHT)
-                If Not lPoint Is Nothing Then
+                If Not lPoint Is Nothing AndAlso _
+                   (pTraPoints(i).AbHeight > pBeJudgePoint.AbHeight) <> (pTraPoints(i + 1).AbHeight > pBeJudgePoint.AbHeight) Then
                     lCount += 1
                 End If
             Next
