@@ -520,6 +520,7 @@ Public Class CPegCalControl
         Dim A As Integer
 
         If Not pOtherDesLine Is Nothing Then
+            objDesPoint = pOtherDesLine.DesPoints
             If Not pLRSlopePoints Is Nothing Then
                 If pLR = TLeftRightType.LEFT Then
                     ' Reversing a Clone leaves the caller's slope array in its original order.
@@ -531,7 +532,8 @@ Public Class CPegCalControl
                 End If
             End If
 
-            ' pOtherDesLine.DesPoints is overwritten with the combined, deduplicated points.
+            ' pOtherDesLine.DesPoints is overwritten with the combined (or, with no slope joined,
+            ' its own), deduplicated points.
             pOtherDesLine.DesPoints = CLineCalControl.ClearRedundancy(objDesPoint, THeightMode.HEIGHT_AB)
             pCurClosePoints = pTrapeg.GetCalcAreaTraPoints(pOtherDesLine.DesPoints)
             objCloseArea = GetLineCloseArea(pOtherDesLine.DesPoints, pCurClosePoints)
