@@ -44,13 +44,14 @@ Public Class OutputTests
     End Sub
 
     ''' <summary>Logs in, makes the stations and opens the module on its sub-contract.</summary>
-    Private Shared Function OpenModule() As COutput_Frm
+    Private Shared Function OpenModule(Optional ByVal pVaryIndex As Integer = 1, Optional ByVal pRail As Boolean = False) As COutput_Frm
         LoginAsAdmin()
         Dim objSub As CSubContract = AddContractWithSubContract("输出")
+        If pRail Then gobjOperator.MixContracts.GetById(objSub.ContractId).ContractType = TProjectType.RAILROAD
         CProjectTree_Frm.SetCurrent(objSub.ContractId, objSub.SubContractId)
         For i As Integer = 0 To 2
             Exec("Insert Into peg(subcontractid,rowno,pegno,pegmile,traheight,desheight,isbed,isvary,haveconsline) Values(?,?,?,?,?,?,?,?,?)",
-                 objSub.SubContractId, i + 1, "K0+0" & (i * 20).ToString("00"), i * 20.0, 100.0 + i, 98.0, True, i = 1, True)
+                 objSub.SubContractId, i + 1, "K0+0" & (i * 20).ToString("00"), i * 20.0, 100.0 + i, 98.0, True, i = pVaryIndex, True)
         Next
         Dim objReader As OleDbDataReader = gobjDB.SelectDB("Select pegid From peg Where subcontractid=" & objSub.SubContractId & " Order by rowno")
         Dim lngIds As New List(Of Long)
@@ -154,6 +155,17 @@ Public Class OutputTests
     End Sub
 
     <Fact>
+    Public Sub RailFillReportTakesTheDesignLineAreas()
+        Dim objOutput As COutput_Frm = OpenModule(1, True)
+        Exec("Update line set fillareabeforevary=? Where lineno=220", 4.0)
+        PickStationsForReports(objOutput)
+        Dim objFill As ucDataReport = ShowReport(objOutput, 1).UcDataReport1
+        ' Average end areas of the design line: (4 + 4) / 2 * 20.
+        Assert.Equal(80.0, CDbl(objFill.FillReportDatas(0).sngDesignAmount), 3)
+        CloseOutputs()
+    End Sub
+
+    <Fact>
     Public Sub ReportByDateTakesOnlyTheLinesBuiltBeforeTheEndDate()
         Dim objOutput As COutput_Frm = OpenModule()
         PickStationsForReports(objOutput)
@@ -197,6 +209,16 @@ Public Class OutputTests
         Dim objClear As frmReport = ShowReport(objOutput, 6)
         Assert.Equal({"K0+000", "K0+020", "K0+040"}, objClear.UcDataReport1.ClearSurAmount.Select(Function(r) r.strPegNo).ToArray())
         Assert.False(objClear.UcDataReport1.PrintingSet.LandScape)
+        CloseOutputs()
+    End Sub
+
+    <Fact>
+    Public Sub ChangeReportKeepsAChangedLastStation()
+        ' Only the last station K0+040 is changed: it and the station before it are listed.
+        Dim objOutput As COutput_Frm = OpenModule(2)
+        PickStationsForReports(objOutput)
+        Dim objChange1 As ucDataReport = ShowReport(objOutput, 4).UcDataReport1
+        Assert.Equal({"K0+020", "K0+040"}, objChange1.ProChange1Datas.Select(Function(r) r.strPegNo).ToArray())
         CloseOutputs()
     End Sub
 

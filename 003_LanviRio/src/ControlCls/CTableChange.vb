@@ -64,7 +64,7 @@ Public Class CTableChange1
                 ' shoulder line, and all others take them from the design line. Each area is the
                 ' after-change value minus the before-change value, so a negative result is a
                 ' reduction.
-                If intCurrContractType = TProjectType.ROAD And Not CType(mobjTotalPegs(0).DesPara, CRoadDesignPara).StructureLayer.IfCalDustShoulder Then
+                If intCurrContractType = TProjectType.ROAD AndAlso Not CType(mobjTotalPegs(0).DesPara, CRoadDesignPara).StructureLayer.IfCalDustShoulder Then
                     Change1RecordList(0).BreakAreaFill = mobjTotalPegs(0).DesShoulderLine.FillAreaAfterVary - mobjTotalPegs(0).DesShoulderLine.FillAreaBeforeVary
                     Change1RecordList(0).BreakAreaDig = mobjTotalPegs(0).DesShoulderLine.DigAreaAfterVary - mobjTotalPegs(0).DesShoulderLine.DigAreaBeforeVary
                 Else
@@ -87,7 +87,7 @@ Public Class CTableChange1
                 Change1RecordList(i).PegNo = mobjTotalPegs(i).PegNo
                 Change1RecordList(i).DesignHeight = mobjTotalPegs(i).DesHeight
                 If Not mobjTotalPegs(i).DesLine.DesPoints Is Nothing Then
-                    If intCurrContractType = TProjectType.ROAD And Not CType(mobjTotalPegs(i).DesPara, CRoadDesignPara).StructureLayer.IfCalDustShoulder Then
+                    If intCurrContractType = TProjectType.ROAD AndAlso Not CType(mobjTotalPegs(i).DesPara, CRoadDesignPara).StructureLayer.IfCalDustShoulder Then
                         Change1RecordList(i).BreakAreaFill = mobjTotalPegs(i).DesShoulderLine.FillAreaAfterVary - mobjTotalPegs(i).DesShoulderLine.FillAreaBeforeVary
                         dblFillArea = mobjTotalPegs(i).DesShoulderLine.FillAreaAfterVary - mobjTotalPegs(i).DesShoulderLine.FillAreaBeforeVary
                         Change1RecordList(i).BreakAreaDig = mobjTotalPegs(i).DesShoulderLine.DigAreaAfterVary - mobjTotalPegs(i).DesShoulderLine.DigAreaBeforeVary
@@ -112,7 +112,7 @@ Public Class CTableChange1
                 End If
                 '下个设计点
                 If Not mobjTotalPegs(i + 1).DesLine.DesPoints Is Nothing Then
-                    If intCurrContractType = TProjectType.ROAD And Not CType(mobjTotalPegs(i + 1).DesPara, CRoadDesignPara).StructureLayer.IfCalDustShoulder Then
+                    If intCurrContractType = TProjectType.ROAD AndAlso Not CType(mobjTotalPegs(i + 1).DesPara, CRoadDesignPara).StructureLayer.IfCalDustShoulder Then
                         Change1RecordList(i + 1).BreakAreaFill = mobjTotalPegs(i + 1).DesShoulderLine.FillAreaAfterVary - mobjTotalPegs(i + 1).DesShoulderLine.FillAreaBeforeVary
                         dblFillArea2 = mobjTotalPegs(i + 1).DesShoulderLine.FillAreaAfterVary - mobjTotalPegs(i + 1).DesShoulderLine.FillAreaBeforeVary
                         Change1RecordList(i + 1).BreakAreaDig = mobjTotalPegs(i + 1).DesShoulderLine.DigAreaAfterVary - mobjTotalPegs(i + 1).DesShoulderLine.DigAreaBeforeVary
@@ -263,7 +263,7 @@ Public Class CTableChange1
                         End If
                     End If
                 ElseIf i = UBound(pTraPegs) And i > 0 Then
-                    If pTraPegs(i).Vary AndAlso Not typTraPegs_A Is Nothing Then
+                    If pTraPegs(i).Vary Then
                         traPegPre = pTraPegs(i - 1)
                         TraPegCur = pTraPegs(i)
                         If Not typTraPegs_A Is Nothing Then
@@ -509,6 +509,7 @@ Public Class CTableChange2
         If gobjProChange_Frm.gisReInitProChangeInReport Then
             '需要重新从设计库和竣工库中恢复数据
             mobjExistProChange = Nothing
+            mlngExistContractId = Nothing
             ReadDataBase()
             gobjProChange_Frm.gisReInitProChangeInReport = False
         Else
@@ -541,22 +542,11 @@ Public Class CTableChange2
     End Sub
     Private Sub ReadDataBase()
         Dim i, j, lngExistLast As Integer
-        Dim pdbReader As OleDb.OleDbDataReader
+        Dim pdbReader As OleDb.OleDbDataReader = Nothing
         Dim strSQL As String
         Dim set_Change2 As CProChange2()
         Dim lngChanage2Last As Integer
         Try
-            ' The id is recorded before the query runs, so a contract with no rows is not queried
-            ' again. Later calls take it from the cache and get Nothing.
-            If mlngExistContractId Is Nothing Then
-                ReDim mlngExistContractId(0)
-                mlngExistContractId(0) = lngContractId_A
-            Else
-                lngExistLast = UBound(mlngExistContractId)
-                lngExistLast = lngExistLast + 1
-                ReDim Preserve mlngExistContractId(lngExistLast)
-                mlngExistContractId(lngExistLast) = lngContractId_A
-            End If
             ' Rows come ordered by rowno, and that order is kept in both the list and the cache.
             strSQL = "Select * From prochange Where contractid=" & lngContractId_A & " Order by rowno ASC "
             pdbReader = gobjDB.SelectDB(strSQL)
@@ -613,8 +603,21 @@ Public Class CTableChange2
                     Next
                 End If
             End If
+            ' The id is recorded once the rows have been read, so a contract with no rows is not
+            ' queried again. Later calls take it from the cache and get Nothing.
+            If mlngExistContractId Is Nothing Then
+                ReDim mlngExistContractId(0)
+                mlngExistContractId(0) = lngContractId_A
+            Else
+                lngExistLast = UBound(mlngExistContractId)
+                lngExistLast = lngExistLast + 1
+                ReDim Preserve mlngExistContractId(lngExistLast)
+                mlngExistContractId(lngExistLast) = lngContractId_A
+            End If
         Catch ex As Exception
             MsgBox("CTableChange:ReadDataBase" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
+        Finally
+            If Not pdbReader Is Nothing Then pdbReader.Close()
         End Try
     End Sub
     ''' <summary>
