@@ -236,7 +236,7 @@ Namespace ControlCls
                     '计算左面积
                     If mobjTotalPegs(I + 1).DesLine.DesPoints Is Nothing = False Then
                         '路基设计考虑路肩加固的情况
-                        If intCurrContractType = TProjectType.ROAD And (CType(mobjTotalPegs(I + 1).DesPara, CRoadDesignPara)).StructureLayer.IfCalDustShoulder = False Then
+                        If intCurrContractType = TProjectType.ROAD AndAlso (CType(mobjTotalPegs(I + 1).DesPara, CRoadDesignPara)).StructureLayer.IfCalDustShoulder = False Then
 
                             ' Double.Equals is used because NaN = NaN is always false, while
                             ' NaN.Equals(NaN) is true. The area after variation is preferred, and
@@ -262,7 +262,7 @@ Namespace ControlCls
                     '计算右面积
                     If mobjTotalPegs(I).DesLine.DesPoints Is Nothing = False Then
                         '路基设计考虑路肩加固的情况
-                        If intCurrContractType = TProjectType.ROAD And (CType(mobjTotalPegs(I).DesPara, CRoadDesignPara)).StructureLayer.IfCalDustShoulder = False Then
+                        If intCurrContractType = TProjectType.ROAD AndAlso (CType(mobjTotalPegs(I).DesPara, CRoadDesignPara)).StructureLayer.IfCalDustShoulder = False Then
 
                             If mobjTotalPegs(I).DesShoulderLine.FillAreaAfterVary.Equals(Double.NaN) = False Then
                                 lngRightCubageArea = mobjTotalPegs(I).DesShoulderLine.FillAreaAfterVary
