@@ -306,7 +306,10 @@ Namespace ControlCls
                 Old1RecordList(i).strPegNo = mobjTotalPegs(i).PegNo
                 ' AndAlso stops before ConsLines(ConsLineNo) is read when ConsLines is Nothing.
                 ' ConsLineNo is used as an index into ConsLines of every stake.
-                If Not (mobjTotalPegs(i).ConsLines Is Nothing) AndAlso Not (mobjTotalPegs(i).ConsLines(ConsLineNo).ConsPoints Is Nothing) Then
+                Dim blnHasConsPoints As Boolean
+                blnHasConsPoints = False
+                blnHasConsPoints = Not (mobjTotalPegs(i).ConsLines Is Nothing) AndAlso Not (mobjTotalPegs(i).ConsLines(ConsLineNo).ConsPoints Is Nothing)
+                If blnHasConsPoints Then
                     'get upprt bound
                     intUbound = UBound(mobjTotalPegs(i).ConsLines(ConsLineNo).ConsPoints)
                     ' The centre index comes from the construction line itself, not from the
