@@ -144,7 +144,7 @@ Public Class CBreakPegList
                     ' Stake names must not go backwards from one stake to the next. The first one
                     ' that does stops the run with a message and leaves the later mileages as they
                     ' were.
-                    If Me.BreakPegs(lngIndex).FromNameToMile(Me.BreakPegs(lngIndex).PegNo) < Me.BreakPegs(lngIndex - 1).FromNameToMile(Me.BreakPegs(lngIndex - 1).PegNo) Then
+                    If Me.BreakPegs(lngIndex).FromNameToMile(Me.BreakPegs(lngIndex).PegNo) < Me.BreakPegs(lngIndex - 1).FromNameToMile(Me.BreakPegs(lngIndex - 1).BreakPegNo) Then
                         MsgBox("请检查断点" & Me.BreakPegs(lngIndex).BreakPegNo & "处的桩号!", MsgBoxStyle.Exclamation, "错误提示！")
                         Return False
                     Else
@@ -160,6 +160,7 @@ Public Class CBreakPegList
         End Try
     End Function
     Public Sub InitialList()
+        Dim objDR As System.Data.OleDb.OleDbDataReader = Nothing
         Try
             Dim strSQL As String
             Dim lngIndex As Long
@@ -167,7 +168,6 @@ Public Class CBreakPegList
             ' SubContractId must be set first, as it is placed in the query text. Ordering by
             ' rowno gives the array order that the mileage calculation depends on.
             strSQL = "Select * From peg Where subcontractid=" & Me.SubContractId & " and isbreakpeg=-1 Order by rowno"
-            Dim objDR As System.Data.OleDb.OleDbDataReader
             objDR = gobjDB.SelectDB(strSQL)
             While objDR.Read
                 ' The array grows by one element per row; when no rows come back, the array is
@@ -187,6 +187,9 @@ Public Class CBreakPegList
                 lngIndex = lngIndex + 1
             End While
         Catch ex As Exception
+            Throw
+        Finally
+            If Not objDR Is Nothing Then objDR.Close()
         End Try
 
     End Sub
