@@ -480,7 +480,7 @@ Public Class CConstructLine
 
             ' Clears the points in memory before reading, so repeated calls do not append to the
             ' old set.
-            DeleteAll()
+            If Count > 0 Then MyBase.DeleteAll()
 
             While rsPoint.Read
                 ReDim Preserve arrPoints(i)
@@ -768,7 +768,7 @@ Public Class CConstructLine
 
             strSql = "Select * From Line " & _
                         "Where pegid = " & Me.PegId & _
-                        "and lineno = " & Me.LineNo
+                        " and lineno = " & Me.LineNo
 
             rsLine = gobjDB.SelectDB(strSql)
 
