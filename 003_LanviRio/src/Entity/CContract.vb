@@ -265,7 +265,7 @@ Public Class CContract
    Public Sub InitialSubContracts()
         Dim tobjCmd As New OleDb.OleDbCommand
         Dim strSql As String
-        Dim objReader As OleDb.OleDbDataReader
+        Dim objReader As OleDb.OleDbDataReader = Nothing
         Try
             ' OleDb binds ? placeholders by position, not by name, so the parameter below fills
             ' contractid.
@@ -333,6 +333,10 @@ Public Class CContract
 
         Catch ex As Exception
 
+        Finally
+            If objReader IsNot Nothing Then
+                objReader.Close()
+            End If
         End Try
     End Sub
 
@@ -409,8 +413,8 @@ Public Class CContract
     Public Function GetNewSubContractId() As Long
         ' Returns the largest subcontractid in the whole table, not just this contract's sections.
         ' It therefore gives the new section's id only when called right after its insert.
+        Dim tobjReader As OleDb.OleDbDataReader = Nothing
         Try
-            Dim tobjReader As OleDb.OleDbDataReader
             Dim tstrSql As String
             Dim t_lngMaxId As Long
 
@@ -425,6 +429,10 @@ Public Class CContract
             Return t_lngMaxId
         Catch ex As Exception
 
+        Finally
+            If tobjReader IsNot Nothing Then
+                tobjReader.Close()
+            End If
         End Try
     End Function
 
@@ -446,6 +454,8 @@ Public Class CContract
                         '如果删除的是当前路段且为最后一个路段，则当前索引前移一位
                         If lngNowSubContractIndex = UBound(objSubContracts) And lngNowSubContractIndex = i Then
                             lngNowSubContractIndex = i - 1
+                        ElseIf lngNowSubContractIndex > i Then
+                            lngNowSubContractIndex = lngNowSubContractIndex - 1
                         End If
 
                         strSql = "Delete From subcontract Where subcontractid=?"
@@ -628,7 +638,9 @@ Public Class CContract
                             objSubContracts(CInt(j + 1)) = t_SubContric
                         End If
                     Next
+                Next
 
+                For i = 0 To UBound(objSubContracts)
                     If objSubContracts(CInt(i)).SubContractId = t_lngNowSubContractId Then
                         lngNowSubContractIndex = CInt(i)
                     End If
