@@ -74,7 +74,7 @@ Public Class CContractList
     ''' <remarks></remarks>
     Private Sub ReadContract(ByVal pSQL As String)
         Dim lngRecordCount As Long = 0
-        Dim rs As OleDbDataReader
+        Dim rs As OleDbDataReader = Nothing
 
         ' Exceptions are caught silently, so a failure partway through leaves the rows read so far
         ' in the list.
@@ -125,6 +125,8 @@ Public Class CContractList
         Catch ex As Exception
 
 
+        Finally
+            If (Not rs Is Nothing) Then rs.Close()
         End Try
     End Sub
 
@@ -255,7 +257,15 @@ Public Class CContractList
             End If
 
         Catch ex As Exception
-
+            '数据库更新失败时撤销已加入的对象
+            If ((pisUpdateDataBase = True) AndAlso (Not objContracts Is Nothing) AndAlso (UBound(objContracts) >= 0) AndAlso (objContracts(UBound(objContracts)) Is pContract)) Then
+                If (UBound(objContracts) = 0) Then
+                    objContracts = Nothing
+                    lngNowContractIndex = -1
+                Else
+                    ReDim Preserve objContracts(UBound(objContracts) - 1)
+                End If
+            End If
         End Try
     End Sub
 
@@ -264,7 +274,7 @@ Public Class CContractList
     ''' lngContractId keeps its default.
     ''' </summary>
     Public Function GetNewContractId() As Long
-        Dim rs As OleDb.OleDbDataReader
+        Dim rs As OleDb.OleDbDataReader = Nothing
         Dim strSQL As String
         Dim lngContractId As Long
 
@@ -279,6 +289,8 @@ Public Class CContractList
             Return (lngContractId)
         Catch ex As Exception
 
+        Finally
+            If (Not rs Is Nothing) Then rs.Close()
         End Try
     End Function
 
@@ -302,10 +314,13 @@ Public Class CContractList
                 For i = 0 To UBound(objContracts)
                     If (objContracts(i).ContractId = pContractId) Then
 
-                        ' Only when the current contract is the last one and is the one removed
-                        ' does the index step back, to -1 if it was the only one. Otherwise it
-                        ' stays and points at the item that slides into position i.
+                        ' When the current contract is the last one and is the one removed, or
+                        ' sits after the one removed, the index steps back, to -1 if it was the
+                        ' only one. Otherwise it stays and points at the item that slides into
+                        ' position i.
                         If ((lngNowContractIndex = UBound(objContracts)) And (lngNowContractIndex = i)) Then
+                            lngNowContractIndex = lngNowContractIndex - 1
+                        ElseIf (i < lngNowContractIndex) Then
                             lngNowContractIndex = lngNowContractIndex - 1
                         End If
                         '删除数据库数据
@@ -488,8 +503,10 @@ Public Class CContractList
                         objContracts(j + 1) = objSortContract
                     End If
                 Next
+            Next
 
-                '设置默认选择
+            '设置默认选择
+            For i = 0 To UBound(objContracts)
                 If (objContracts(i).ContractId = lngOldId) Then
                     lngNowContractIndex = i
                 End If
