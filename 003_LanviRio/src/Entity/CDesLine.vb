@@ -180,6 +180,7 @@ Namespace Entity
             Try
                 With mNewLine
                     .lngPegId_A = lngPegId_A
+                    .LineNo = LineNo
                     .dblFillAreaBeforeVary_A = dblFillAreaBeforeVary_A
                     .dblDigAreaBeforeVary_A = dblDigAreaBeforeVary_A
                     .dblFillAreaAfterVary_A = dblFillAreaAfterVary_A
@@ -238,6 +239,7 @@ Namespace Entity
                 mSQL = "Insert into Line (pegid,lineno) Values(" & mSQL & ")"
                 gobjDB.Insert(mSQL)
             End If
+            mRs.Close()
 
             Try
                 With pDesPoint
@@ -277,6 +279,9 @@ Namespace Entity
                     .DesPoints(i).HeightToPre = .DesPoints(i - 1).HeightToPre
                     .DesPoints(i).AbHeight = .DesPoints(i - 1).AbHeight
                     .DesPoints(i).HeightToZero = .DesPoints(i - 1).HeightToZero
+                    .DesPoints(i).DesParaType = .DesPoints(i - 1).DesParaType
+                    .DesPoints(i).IsCompart = .DesPoints(i - 1).IsCompart
+                    .DesPoints(i).Edge = .DesPoints(i - 1).Edge
                 Next
                 .DesPoints(pIndex).Pegid = pDesPoint.Pegid
                 .DesPoints(pIndex).LineNo = pDesPoint.LineNo
@@ -286,6 +291,9 @@ Namespace Entity
                 .DesPoints(pIndex).HeightToZero = pDesPoint.HeightToZero
                 .DesPoints(pIndex).WidthToPre = pDesPoint.WidthToPre
                 .DesPoints(pIndex).HeightToPre = pDesPoint.HeightToPre
+                .DesPoints(pIndex).DesParaType = pDesPoint.DesParaType
+                .DesPoints(pIndex).IsCompart = pDesPoint.IsCompart
+                .DesPoints(pIndex).Edge = pDesPoint.Edge
             End With
         End Sub
 
@@ -332,6 +340,7 @@ Namespace Entity
                     mSQL = "Insert into line (pegid,lineno) Values (" & mstrTemp & ")"
                     gobjDB.Insert(mSQL)
                 End If
+                mRs.Close()
                 ' UBound of a zero-length array is -1, so no points and no areas are written then.
                 For mintIndex = 0 To UBound(objDesPoints_A)
                     With objDesPoints_A(mintIndex)
@@ -365,6 +374,7 @@ Namespace Entity
                     mSQL = "Insert into line (pegid,lineno) Values (" & mstrTemp & ")"
                     gobjDB.Insert(mSQL)
                 End If
+                mRs.Close()
 
                 If pIsDelete Then
                     'delete原来的设计点
@@ -438,6 +448,7 @@ Namespace Entity
                     mSQL = "Insert into line (pegid,lineno) Values (" & mstrTemp & ")"
                     gobjDB.Insert(mSQL)
                 End If
+                mRs.Close()
 
                 If pIsDelete Then
                     'delete原来的设计点
@@ -479,8 +490,10 @@ Namespace Entity
                     dblGrassWidth_A = CDbl(GetNotNullStr(mRs("grasswidth")))
                     intFillDigType_A = CInt(GetNotNullStr(mRs("filldigtype"), False))
                 Else
+                    mRs.Close()
                     Return False
                 End If
+                mRs.Close()
                 ' Points that are already loaded are kept. Only the areas and the fill/cut type
                 ' are refreshed from the database.
                 If objDesPoints_A IsNot Nothing Then
@@ -511,6 +524,7 @@ Namespace Entity
                     End With
                     mintPointIndex += 1
                 Loop
+                mRs.Close()
                 Return True
             Catch ex As Exception
             End Try
@@ -555,15 +569,17 @@ Namespace Entity
                     objDesPoints_A(mintIndex) = New CDesPoint()
                     With objDesPoints_A(mintIndex)
                         .Pegid = PegId
-                        ' Every reloaded point gets line number 220, whatever this line's LineNo
-                        ' is.
-                        .LineNo = 220
+                        ' Every reloaded point takes its line number from its Point row.
+                        .LineNo = CInt(GetNotNullStr(mRs("lineno")))
                         .PointNo = mRs("pointno")
                         .WidthToZero = mRs("widthtozero")
                         .AbHeight = mRs("abheight")
                         .HeightToZero = mRs("heighttozero")
                         .WidthToPre = mRs("widthtopre")
                         .HeightToPre = mRs("heighttopre")
+                        .IsCompart = CBool(mRs("iscompart"))
+                        .Edge = CBool(GetNotNullStr(mRs("isdesedge")))
+                        .DesParaType = CInt(GetNotNullStr(mRs("desparatype")))
                     End With
                     mintIndex = mintIndex + 1
                 Loop
