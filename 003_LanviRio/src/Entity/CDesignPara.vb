@@ -10,8 +10,8 @@ Namespace Entity
 ''' Holds the design parameters of one survey station, selected by PegId, for drains, side ditches,
 ''' side slopes, catch wells and barrier walls. Each part has an Initial, a Save and a Del method.
 ''' Each method works on one table keyed by pegid. Save and Del also keep that part's have* flag in
-''' the peg table in step. Every method swallows its own exceptions, so callers get no sign that a
-''' read or write failed.
+''' the peg table in step. SaveDrain, SaveSideChimb and SaveKeepOutDustWall rethrow their
+''' exceptions; every other method swallows its own, so callers get no sign that it failed.
 ''' </summary>
 Public Class CDesignPara
 
@@ -170,7 +170,7 @@ Public Class CDesignPara
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub InitialDrain()
-        Dim drdDrain As OleDb.OleDbDataReader
+        Dim drdDrain As OleDb.OleDbDataReader = Nothing
         Dim strSQL As String
         Try
 
@@ -237,6 +237,8 @@ Public Class CDesignPara
         Catch ex As Exception
             ''操作失败
             Err.Clear()
+        Finally
+            If drdDrain IsNot Nothing Then drdDrain.Close()
         End Try
     End Sub
 
@@ -250,9 +252,11 @@ Public Class CDesignPara
         Try
             strSQL = "Select * From Drain Where pegid=" & PegId.ToString
             drDrain = gobjDB.SelectDB(strSQL)
+            Dim isRowFound As Boolean = drDrain.Read
+            drDrain.Close()
             ' The Update below only changes an existing row. So when none exists, a bare row
             ' holding just the pegid is inserted first.
-            If Not drDrain.Read Then
+            If Not isRowFound Then
                 strSQL = "Insert into drain (pegid) Values (" & PegId.ToString & ")"
                 gobjDB.Insert(strSQL)
                 ' -1 is the value VB uses for True, and DelDrain writes 0. The flag is raised only
@@ -296,7 +300,7 @@ Public Class CDesignPara
             gobjDB.Update(strSQL)
         Catch ex As Exception
             ''操作失败
-            Err.Clear()
+            Throw
         End Try
     End Sub
 
@@ -328,7 +332,7 @@ Public Class CDesignPara
     ''' <remarks>
     ''' </remarks>
     Public Sub InitialSideChimb()
-        Dim drdSideChimb As OleDb.OleDbDataReader
+        Dim drdSideChimb As OleDb.OleDbDataReader = Nothing
         Dim strSQL As String
         Try
             strSQL = "Select * From sidechimb Where pegid=" & PegId.ToString
@@ -366,6 +370,8 @@ Public Class CDesignPara
         Catch ex As Exception
             ''操作失败
             Err.Clear()
+        Finally
+            If drdSideChimb IsNot Nothing Then drdSideChimb.Close()
         End Try
     End Sub
 
@@ -379,9 +385,11 @@ Public Class CDesignPara
         Try
             strSQL = "Select * From sidechimb Where pegid=" & PegId.ToString
             drSideChimb = gobjDB.SelectDB(strSQL)
+            Dim isRowFound As Boolean = drSideChimb.Read
+            drSideChimb.Close()
             ' As in SaveDrain, a bare row is inserted so the Update below has a row to change.
             ' havesidechimb is raised only at that moment.
-            If Not drSideChimb.Read Then
+            If Not isRowFound Then
                 strSQL = "Insert into sidechimb (pegid) Values (" & PegId.ToString & ")"
                 gobjDB.Insert(strSQL)
                 strSQL = "Update peg set havesidechimb=-1 where pegid=" & PegId.ToString
@@ -407,7 +415,7 @@ Public Class CDesignPara
             gobjDB.Update(strSQL)
         Catch ex As Exception
             ''操作失败
-            Err.Clear()
+            Throw
         End Try
     End Sub
 
@@ -436,7 +444,7 @@ Public Class CDesignPara
     '''初始化侧坡参数
     ''' </summary>
     Public Sub InitialSideSlope()
-        Dim drdSideSlped As OleDb.OleDbDataReader
+        Dim drdSideSlped As OleDb.OleDbDataReader = Nothing
         Dim strSQL As String
         Try
 
@@ -456,6 +464,8 @@ Public Class CDesignPara
         Catch ex As Exception
             '操作失败
             Err.Clear()
+        Finally
+            If drdSideSlped IsNot Nothing Then drdSideSlped.Close()
         End Try
     End Sub
 
@@ -469,9 +479,11 @@ Public Class CDesignPara
         Try
             strSQL = "Select * From sideslope Where pegid =" & PegId.ToString
             drSideSlped = gobjDB.SelectDB(strSQL)
+            Dim isRowFound As Boolean = drSideSlped.Read
+            drSideSlped.Close()
             ' A bare row is inserted so the Update below has a row to change. havesideslope is
             ' raised only at that moment.
-            If Not drSideSlped.Read Then
+            If Not isRowFound Then
                 strSQL = "Insert into sideslope (pegid) Values (" & PegId.ToString & ")"
                 gobjDB.Insert(strSQL)
                 strSQL = "Update peg set havesideslope =-1 Where pegid=" & PegId.ToString
@@ -519,7 +531,7 @@ Public Class CDesignPara
     ''' 初始化集水井的参数
     ''' </summary>
     Public Sub InitialCatchWater()
-        Dim drdCatchWater As OleDb.OleDbDataReader
+        Dim drdCatchWater As OleDb.OleDbDataReader = Nothing
         Dim strSQL As String
         Try
             strSQL = "Select * From catchwater Where pegid=" & PegId.ToString
@@ -550,6 +562,8 @@ Public Class CDesignPara
         Catch ex As Exception
             ''操作失败
             Err.Clear()
+        Finally
+            If drdCatchWater IsNot Nothing Then drdCatchWater.Close()
         End Try
     End Sub
 
@@ -563,9 +577,11 @@ Public Class CDesignPara
         Try
             strSQL = "Select * From catchwater Where pegid=" & PegId.ToString
             drCatchWater = gobjDB.SelectDB(strSQL)
+            Dim isRowFound As Boolean = drCatchWater.Read
+            drCatchWater.Close()
             ' A bare row is inserted so the Update below has a row to change. havecatchwater is
             ' raised only at that moment.
-            If Not drCatchWater.Read Then
+            If Not isRowFound Then
                 strSQL = "Insert into catchwater (pegid) Values (" & PegId.ToString & ")"
                 gobjDB.Insert(strSQL)
                 strSQL = "Update peg set havecatchwater=-1 where pegid=" & PegId.ToString
@@ -622,7 +638,7 @@ Public Class CDesignPara
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub InitialKeepOutDustWall()
-        Dim drdKeepOutWall As OleDb.OleDbDataReader
+        Dim drdKeepOutWall As OleDb.OleDbDataReader = Nothing
         Dim strSQL As String
         Try
             strSQL = "Select * From keepoutwall Where pegid=" & PegId.ToString
@@ -662,6 +678,8 @@ Public Class CDesignPara
         Catch ex As Exception
             ''操作失败
             Err.Clear()
+        Finally
+            If drdKeepOutWall IsNot Nothing Then drdKeepOutWall.Close()
         End Try
     End Sub
 
@@ -675,9 +693,11 @@ Public Class CDesignPara
         Try
             strSQL = "Select * From keepoutwall Where pegid=" & PegId.ToString
             drKeepOutWall = gobjDB.SelectDB(strSQL)
+            Dim isRowFound As Boolean = drKeepOutWall.Read
+            drKeepOutWall.Close()
             ' The peg flag for this table is havewall, not a name built from keepoutwall.
             ' DelKeepOutDustWall clears the same column.
-            If Not drKeepOutWall.Read Then
+            If Not isRowFound Then
                 strSQL = "Insert into keepoutwall (pegid) values (" & PegId.ToString & ")"
                 gobjDB.Insert(strSQL)
                 strSQL = "Update peg set havewall=-1 where pegid=" & PegId.ToString
@@ -714,7 +734,7 @@ Public Class CDesignPara
             gobjDB.Update(strSQL)
         Catch ex As Exception
             ''操作失败
-            Err.Clear()
+            Throw
         End Try
     End Sub
 
