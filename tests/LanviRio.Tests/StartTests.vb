@@ -159,6 +159,7 @@ Public Class StartTests
         ' The new operator logs in and sees that contract and sub-contract only.
         gobjOperatorList.InitialList()
         Assert.Equal(2L, gobjOperatorList.Count)
+        Assert.False(New CFrmsLogin().Login(1, "PW"))
         Assert.True(New CFrmsLogin().Login(1, "pw"))
         Assert.Equal("李四", gobjOperator.OperatorName)
         Assert.Equal(1L, gobjOperator.PureContracts.Count)
@@ -169,5 +170,9 @@ Public Class StartTests
         CSystem_Frm.SetContractRight(objNew, objSub.ContractId, False)
         gobjOperator.InitialPureConList()
         Assert.Equal(0L, gobjOperator.PureContracts.Count)
+        ' The sub-contract right alone still shows its contract.
+        gobjOperator.InitialMixConList()
+        Assert.Equal(1L, gobjOperator.MixContracts.Count)
+        Assert.Equal("三标", gobjOperator.MixContracts.GetByIndex(0).ContractName)
     End Sub
 End Class

@@ -176,7 +176,7 @@ Namespace Entity
                 End With
                 gobjDB.Insert(objCmd)
             Catch ex As Exception
-
+                MsgBox("CCoperator:AddContract" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
             End Try
         End Sub
 
@@ -233,7 +233,7 @@ Namespace Entity
 
         Public Sub InitialSubConList()
             Dim lngCount As Long = 0
-            Dim objRs As OleDbDataReader
+            Dim objRs As OleDbDataReader = Nothing
             Dim strASql As String
 
             Try
@@ -278,7 +278,11 @@ Namespace Entity
                 Loop
 
             Catch ex As Exception
-
+                MsgBox("CCoperator:InitialSubConList" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
+            Finally
+                If objRs Is Nothing = False Then
+                    objRs.Close()
+                End If
             End Try
         End Sub
 
@@ -289,8 +293,8 @@ Namespace Entity
                 If isSysManager_A = True Then
                     strSql = "Select Distinct * From contract"
                 Else
-                    strSql = "Select Distinct contract.* From contract,subcontract,subconmanager,operator,conmanager  Where contract.contractid=subcontract.contractid and subcontract.subcontractid=subconmanager.subcontractid " & _
-                                    " and subconmanager.operatorid=" & lngOperatorId_A & " or conmanager.contractid=contract.contractid and conmanager.operatorid=" & lngOperatorId_A
+                    strSql = "Select Distinct contract.* From contract Where contract.contractid In (Select subcontract.contractid From subcontract,subconmanager Where subcontract.subcontractid=subconmanager.subcontractid " & _
+                                    " and subconmanager.operatorid=" & lngOperatorId_A & ") or contract.contractid In (Select conmanager.contractid From conmanager Where conmanager.operatorid=" & lngOperatorId_A & ")"
                 End If
                 objMixContracts_A.InitialList(strSql)
 
@@ -313,7 +317,7 @@ Namespace Entity
 
         Public Function JudgePassWord(ByVal pPassWord As String) As Boolean
             Try
-                If PassWord <> pPassWord Then '具体实现看属性 PassWord
+                If StrComp(PassWord, pPassWord, CompareMethod.Binary) <> 0 Then '具体实现看属性 PassWord
                     JudgePassWord = False
                     Exit Function
                 End If
@@ -350,7 +354,7 @@ Namespace Entity
                 End With
                 gobjDB.Update(objCmd)
             Catch ex As Exception
-
+                MsgBox("CCoperator:UpdateInfor" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
             End Try
         End Sub
     End Class
