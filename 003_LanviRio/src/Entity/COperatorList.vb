@@ -35,7 +35,11 @@ Namespace Entity
 
         Public ReadOnly Property Count() As Long
             Get
-                Count = objOperators_A.Length
+                If objOperators_A Is Nothing Then
+                    Count = 0
+                Else
+                    Count = objOperators_A.Length
+                End If
             End Get
         End Property
 
@@ -49,7 +53,7 @@ Namespace Entity
 
         Public Sub InitialList()
             Dim lngCount As Long = 0
-            Dim objRs As OleDbDataReader
+            Dim objRs As OleDbDataReader = Nothing
             Dim strASql As String
 
             Try
@@ -103,6 +107,10 @@ Namespace Entity
                 Loop
             Catch ex As Exception
 
+            Finally
+                If Not objRs Is Nothing Then
+                    objRs.Close()
+                End If
             End Try
         End Sub
 
@@ -162,6 +170,7 @@ Namespace Entity
                 If objGet.Read = True Then
                     lngJug = CType(objGet.Item("maxoperatorid"), Long)
                 End If
+                objGet.Close()
                 GetNewOperatorId = lngJug
             Catch ex As Exception
 
@@ -176,6 +185,8 @@ Namespace Entity
                     For lngCount = 0 To UBound(objOperators)
                         If objOperators(lngCount).OperatorId = pOperatorId Then
                             If lngNowOperatorIndex = UBound(objOperators) And lngNowOperatorIndex = lngCount Then
+                                lngNowOperatorIndex = lngNowOperatorIndex - 1
+                            ElseIf lngNowOperatorIndex > lngCount Then
                                 lngNowOperatorIndex = lngNowOperatorIndex - 1
                             End If
 
