@@ -75,13 +75,14 @@ Public MustInherit Class CPeg
             lngIndex = pPegNo.LastIndexOf("K")
             pPegNo = pPegNo.Substring(lngIndex + 1)
             ' A name with no "+" or with non-numeric parts ends in the Catch, and the function
-            ' then returns 0.
+            ' then returns NaN.
             lngLen = pPegNo.IndexOf("+")
             strK = pPegNo.Substring(0, lngLen)
             strCM = pPegNo.Substring(lngLen + 1)
             dblMileage = (CDbl(strK) * 1000) + CDbl(strCM)
             Return dblMileage
         Catch ex As Exception
+            Return Double.NaN
         End Try
     End Function
     ''' <summary>
@@ -94,6 +95,7 @@ Public MustInherit Class CPeg
         Dim strPegNo As String
         Try
 
+            pMileage = Math.Round(pMileage, 2)
             dblK = Math.Floor(pMileage / 1000)
             strK = CStr(CLng(dblK))
             ' IEEERemainder returns a value between -500 and 500. For 12678.9 it gives -321.1, and
