@@ -49,7 +49,7 @@ Public Class CRailDesignPara
             Exit Sub
 
         Catch ex As Exception
-            Err.Clear()
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -91,9 +91,9 @@ Public Class CRailDesignPara
         End Try
     End Sub
     Sub InitialRailSurface()
+        Dim dbReader As OleDb.OleDbDataReader = Nothing
         Try
             Dim strsql As String
-            Dim dbReader As OleDb.OleDbDataReader
             strsql = "Select * From twosurface Where pegid=" & PegId
             dbReader = gobjDB.SelectDB(strsql)
 
@@ -117,6 +117,8 @@ Public Class CRailDesignPara
             End While
         Catch ex As Exception
             Err.Clear()
+        Finally
+            If dbReader IsNot Nothing Then dbReader.Close()
         End Try
     End Sub
     Sub DelRailSurface()
@@ -136,9 +138,9 @@ Public Class CRailDesignPara
         End Try
     End Sub
     Sub InitialBaseInfor()
+        Dim dbReader As OleDb.OleDbDataReader = Nothing
         Try
             Dim strsql As String
-            Dim dbReader As OleDb.OleDbDataReader
             strsql = "Select havedespara,havesidechimb,havedrain,havesideslope,havewall,havecatchwater,havesurface From peg Where pegid=" & PegId.ToString
             dbReader = gobjDB.SelectDB(strsql)
             ' A peg with no row in table peg leaves every flag False.
@@ -169,6 +171,8 @@ Public Class CRailDesignPara
             Exit Sub
         Catch ex As Exception
             Err.Clear()
+        Finally
+            If dbReader IsNot Nothing Then dbReader.Close()
         End Try
     End Sub
 
