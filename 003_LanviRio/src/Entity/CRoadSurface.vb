@@ -66,9 +66,9 @@ Public Class CRoadSurface
                 If objReader.Read Then
                     .InputType = GetNotNullStr(objReader("inputtype"))
                     .ContractType = GetNotNullStr(objReader("contracttype"))
-                    ' This is the only column read without GetNotNullStr. A NULL value here raises
-                    ' an error that the catch absorbs, which leaves the remaining fields unread.
-                    .HalfSurface = objReader("ishalfsurface")
+                    ' This is the only column read without GetNotNullStr. A NULL value here leaves
+                    ' HalfSurface at its default.
+                    If Not IsDBNull(objReader("ishalfsurface")) Then .HalfSurface = objReader("ishalfsurface")
                     .LRigShGrade = GetNotNullStr(objReader("lrigshgrade"))
                     .LRigShWidth = GetNotNullStr(objReader("lrigshwidth"))
                     .LRigShX = GetNotNullStr(objReader("lrigshx"))
@@ -103,6 +103,7 @@ Public Class CRoadSurface
                     ' full surface, and soft shoulder widths taken from the base-edge columns. If
                     ' there is no structurelayer row, only ContractType is set.
                     strSql = "Select * From structurelayer where pegid=" & PegID.ToString
+                    objReader.Close()
                     objReader = gobjDB.SelectDB(strSql)
                     If objReader.Read Then
                         .InputType = TInputType.WIDTHANDGRADE
@@ -112,6 +113,7 @@ Public Class CRoadSurface
                     End If
                 End If
             End With
+            objReader.Close()
 
         Catch
             ' Errors are swallowed. The caller gets no signal, and the object may be only partly
@@ -158,6 +160,7 @@ Public Class CRoadSurface
                     .InputType = -1
                 End If
             End With
+            objReader.Close()
         Catch
             Err.Clear()
         End Try
@@ -203,6 +206,7 @@ Public Class CRoadSurface
                     .InputType = -1
                 End If
             End With
+            objReader.Close()
         Catch
             Err.Clear()
         End Try
@@ -214,23 +218,26 @@ Public Class CRoadSurface
             Dim strSql As String
             ' Removes any three- or four-part row first, so that a peg switched to a two-part
             ' layout does not keep data for both layouts.
+            If objTwoSurface_A Is Nothing Then Exit Sub
             strSql = "Delete From mutisurface Where pegid=" & PegID
             gobjDB.Delete(strSql)
 
             strSql = "Select * From twosurface Where pegid=" & PegID.ToString
             Dim objReader As OleDb.OleDbDataReader
             objReader = gobjDB.SelectDB(strSql)
+            Dim blnHasRow As Boolean = objReader.Read()
+            objReader.Close()
             ' When the row is missing, a row with only pegid is inserted, so the single update
             ' below can set every column for both new and existing rows.
-            If objReader.Read() = False Then
+            If blnHasRow = False Then
                 strSql = "Insert into twosurface (pegid) values (" & PegID.ToString & ")"
                 gobjDB.Insert(strSql)
                 strSql = "Update peg set havesurface=-1 where pegid=" & PegID.ToString
                 gobjDB.Update(strSql)
             End If
             ' objTwoSurface_A must already be set, through InitialTwoSurface or the TwoSurface
-            ' property. If it is Nothing, the error is absorbed after the mutisurface row has
-            ' already been deleted.
+            ' property. If it is Nothing, the save returns before the mutisurface row is
+            ' deleted.
             With objTwoSurface_A
                 ' Each GetStr result has to close one assignment so the next column name can
                 ' follow. The True form is used only on the last one, before the where clause.
@@ -294,7 +301,9 @@ Public Class CRoadSurface
             strSql = "Select * From mutisurface Where pegid=" & PegID.ToString
             Dim objReader As OleDb.OleDbDataReader
             objReader = gobjDB.SelectDB(strSql)
-            If objReader.Read() Then
+            Dim blnHasRow As Boolean = objReader.Read()
+            objReader.Close()
+            If blnHasRow Then
             Else
                 strSql = "Insert into mutisurface (pegid) values (" & PegID.ToString & ")"
                 gobjDB.Insert(strSql)
@@ -351,7 +360,9 @@ Public Class CRoadSurface
             strSql = "Select * From mutisurface Where pegid=" & PegID.ToString
             Dim objReader As OleDb.OleDbDataReader
             objReader = gobjDB.SelectDB(strSql)
-            If objReader.Read() Then
+            Dim blnHasRow As Boolean = objReader.Read()
+            objReader.Close()
+            If blnHasRow Then
             Else
                 strSql = "Insert into mutisurface (pegid) values (" & PegID.ToString & ")"
                 gobjDB.Insert(strSql)
