@@ -42,7 +42,7 @@ Public Class CSlopePegList
     End Property
     Public Function GetNext() As CSlopePeg
         Try
-            If Not TurnSlopePegs Is Nothing AndAlso (UBound(TurnSlopePegs) >= 1 And lngCurSlopePegIndex < UBound(TurnSlopePegs)) Then
+            If Not TurnSlopePegs Is Nothing AndAlso (UBound(TurnSlopePegs) >= 0 And lngCurSlopePegIndex < UBound(TurnSlopePegs)) Then
                 lngCurSlopePegIndex += 1
                 Return TurnSlopePegs(lngCurSlopePegIndex)
             Else
@@ -115,7 +115,7 @@ Public Class CSlopePegList
     End Function
     Public Sub InitialList()
         Dim lng As Long = 0
-        Dim objDataReader As OleDb.OleDbDataReader
+        Dim objDataReader As OleDb.OleDbDataReader = Nothing
         Dim strSql As String
         Try
             TurnSlopePegs = Nothing
@@ -166,6 +166,10 @@ Public Class CSlopePegList
             Loop
         Catch ex As Exception
 
+        Finally
+            If Not objDataReader Is Nothing Then
+                objDataReader.Close()
+            End If
         End Try
     End Sub
     Public Function CalSlopePegElement() As Boolean
@@ -173,6 +177,7 @@ Public Class CSlopePegList
             Dim lngResult As Integer = CheckIfExistNullPeg()
             If lngResult = -1 Then
                 CalSlopeMile()
+                SortListByMile()
                 lngResult = CheckIfExistSameMile()
                 If lngResult <> -1 Then
                     MsgBox("第" & lngResult & "个变坡点数据有误，请检查！", MsgBoxStyle.Exclamation, "错误提示！")
@@ -277,6 +282,7 @@ Public Class CSlopePegList
             breakpegs.SubContractId = SubContractId
             breakpegs.InitialList()
             breakpegs.CalBreakPegElement()
+            strInfo = gobjMain_Frm.sbCurInfo.Text
             If Count > 0 Then
                 gobjMain_Frm.ucProcess.Maximum = (Count - 1)
                 strInfo = gobjMain_Frm.sbCurInfo.Text
@@ -322,7 +328,7 @@ Public Class CSlopePegList
             Exit Sub
         End If
         Try
-            For llngi = 1 To Count() - 2
+            For llngi = 0 To Count() - 2
                 For llngj = llngi + 1 To Count() - 1
                     If TurnSlopePegs(llngi).Mileage > TurnSlopePegs(llngj).Mileage Then
                         obju = TurnSlopePegs(llngi)
