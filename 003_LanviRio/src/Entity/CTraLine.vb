@@ -140,6 +140,8 @@ Public Class CTraLine
                 i = i + 1
             Loop
         Catch ex As Exception
+        Finally
+            If Not objReader Is Nothing Then objReader.Close()
         End Try
     End Sub
 
@@ -154,8 +156,10 @@ Public Class CTraLine
             '若不是新生成可不执行此句
             strSql = "Select * From Line Where pegid=" & PegID & " and lineno=" & 0
             objReader = gobjDB.SelectDB(strSql)
+            Dim blnHasLine As Boolean = objReader.Read
+            objReader.Close()
             ' Creates the line row when it is missing, so the point rows have a line to belong to.
-            If Not objReader.Read Then
+            If Not blnHasLine Then
                 strSql = PegID & "," & 0
                 strSql = "Insert into Line (pegid,lineno) Values(" & strSql & ")"
                 gobjDB.Insert(strSql)
@@ -192,7 +196,9 @@ Public Class CTraLine
             Dim strSql As String
             strSql = "Select * From Line Where pegid=" & PegID & " and lineno=" & 0
             objReader = gobjDB.SelectDB(strSql)
-            If Not objReader.Read Then
+            Dim blnHasLine As Boolean = objReader.Read
+            objReader.Close()
+            If Not blnHasLine Then
                 strSql = PegID & "," & 0
                 strSql = "Insert into Line (pegid,lineno) Values(" & strSql & ")"
                 gobjDB.Insert(strSql)
@@ -250,7 +256,9 @@ Public Class CTraLine
 
             ' Returns False when there is no line row. A line row with no points returns True and
             ' leaves the array Nothing. An exception returns False.
-            If Not objReader.Read Then
+            Dim blnHasLine As Boolean = objReader.Read
+            objReader.Close()
+            If Not blnHasLine Then
                 Return False
             End If
 
@@ -282,6 +290,8 @@ Public Class CTraLine
             Loop
             Return True
         Catch ex As Exception
+        Finally
+            If Not objReader Is Nothing Then objReader.Close()
         End Try
     End Function
 
