@@ -141,6 +141,15 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
+    Public Sub WorkAreaGroundRunsToTheOuterCrossingOfEachSlope()
+        ' The ground rises to 103 at 7 under the right fill slope, crossing it at 6.75, 7.5 and 9.
+        Dim objPegs As CTraPeg() = MakeStations({-20, 100, 6, 100, 7, 103, 8, 100, 20, 100}, {-9, 100, -5, 104, 0, 104, 5, 104, 9, 100})
+        Dim objPoints As CTraPoint() = objPegs(0).GetCalcAreaTraPoints()
+        Assert.Equal(New Double() {-9, 6, 7, 8, 9}, objPoints.Select(Function(p) p.WidthToZero).ToArray())
+        Assert.Equal(New Double() {100, 100, 103, 100, 100}, objPoints.Select(Function(p) p.AbHeight).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub VerificationTrimsTheEndsToTheGroundDropsNearDuplicatesAndSaves()
         Dim objPegs As CTraPeg() = MakeStations()
         ' The ends hang below the ground; (0.0002, 102.0001) repeats (0, 102) to three decimals.

@@ -684,6 +684,7 @@ Public Class CTraPeg
                 res = CLineCalControl.JudgeIfExistInterPoint(DesLine.DesPoints(intMaxDes - 1), DesLine.DesPoints(intMaxDes), TraLine.TraPoints(intLoopTra), TraLine.TraPoints(intLoopTra - 1))
                 If res Then
                     lngLastDesIndex = intLoopTra - 1
+                    Exit For
                 End If
             Next
 
@@ -793,7 +794,7 @@ Public Class CTraPeg
                     If intMaxDes <= 1 OrElse intMaxTra <= 1 Then
                         objFirstInterPoint = objDesLine_A.DesPoints(0)
                     End If
-                    For intLoopDes = intMaxDes To 0 Step -1
+                    For intLoopDes = intMaxDes To 1 Step -1
                         For intLoopTra = 0 To intMaxTra - 1
                             objFirstInterPoint = CLineCalControl.GetInterPoint(tmpDesPoints(intLoopDes), tmpDesPoints(intLoopDes - 1), _
                                                                                              TraLine.TraPoints(intLoopTra), TraLine.TraPoints(intLoopTra + 1), 0.0001)
@@ -834,10 +835,10 @@ Public Class CTraPeg
 
                     intMaxDes = UBound(tmpDesPoints)
                     If intMaxDes <= 1 OrElse intMaxTra <= 1 Then
-                        objFirstInterPoint = objDesLine_A.DesPoints(0)
+                        objFirstInterPoint = objDesLine_A.DesPoints(objDesLine_A.DesPoints.GetUpperBound(0))
                     End If
 
-                    For intLoopDes = 0 To intMaxDes
+                    For intLoopDes = 0 To intMaxDes - 1
                         For intLoopTra = intMaxTra To 1 Step -1
                             objFirstInterPoint = CLineCalControl.GetInterPoint(tmpDesPoints(intLoopDes), tmpDesPoints(intLoopDes + 1), _
                                                                                              TraLine.TraPoints(intLoopTra), TraLine.TraPoints(intLoopTra - 1), 0.0001)
@@ -894,11 +895,10 @@ Public Class CTraPeg
                 .intContractType_A = intContractType_A
                 .strBreakPegNo_A = strBreakPegNo_A
                 ' Ground, design, construction and current construction lines are cloned. A
-                ' Nothing ground or design line raises here, and because the exception is
-                ' swallowed, Clone then returns Nothing.
-                .objTraLine_A = objTraLine_A.Clone
+                ' Nothing ground or design line stays Nothing in the copy.
+                If objTraLine_A IsNot Nothing Then .objTraLine_A = objTraLine_A.Clone
 
-                .objDesLine_A = objDesLine_A.Clone
+                If objDesLine_A IsNot Nothing Then .objDesLine_A = objDesLine_A.Clone
                 ' The shoulder line, the design parameters and the surface, wall, drain and
                 ' catch-water lines are shared by reference. Edits made through the clone reach
                 ' the original too.
@@ -976,7 +976,7 @@ Public Class CTraPeg
                     Return Nothing
                 End If
             End If
-            If pComparePeg Is Nothing Then Return Me
+            If pComparePeg Is Nothing OrElse pComparePeg.ConsLines Is Nothing Then Return Me
             ' Upper bounds are compared, so a tie returns pComparePeg.
             If ConsLines.GetUpperBound(0) > pComparePeg.ConsLines.GetUpperBound(0) Then
                 Return Me
@@ -1505,10 +1505,11 @@ Public Class CTraPeg
         strSql = "Select PegID from peg where PegNO ='" & Replace(PegNo, "'", "''") & "'"
         Try
             objDr = gobjDB.SelectDB(strSql)
-            If objDr Is Nothing Or Not objDr.HasRows Then
+            If objDr Is Nothing OrElse Not objDr.HasRows Then
                 Return False
             End If
         Catch ex As Exception
+            Return False
         Finally
             If objDr IsNot Nothing Then objDr.Close()
         End Try
@@ -1646,6 +1647,8 @@ Public Class CTraPeg
                 Vary = objDr("isvary")
             End If
         Catch ex As Exception
+        Finally
+            If objDr IsNot Nothing Then objDr.Close()
         End Try
     End Sub
     ''' <summary>
@@ -1664,6 +1667,8 @@ Public Class CTraPeg
                 DesDigArea = CDbl(GetNotNullStr(objDr("desdigarea")))    '设计数量:挖方
             End If
         Catch ex As Exception
+        Finally
+            If objDr IsNot Nothing Then objDr.Close()
         End Try
     End Sub
     ''' <summary>
@@ -2116,6 +2121,7 @@ Public Class CTraPeg
                     blnHaveData = True
                 End If
             End While
+            objDr.Close()
 
             '初始化所有的施工线:分别初始化所有的点
             If blnHaveData Then
@@ -2126,6 +2132,8 @@ Public Class CTraPeg
             End If
             Return blnHaveData
         Catch ex As Exception
+        Finally
+            If objDr IsNot Nothing Then objDr.Close()
         End Try
     End Function
 
@@ -2158,6 +2166,8 @@ Public Class CTraPeg
             End While
             Return blnHaveData
         Catch ex As Exception
+        Finally
+            If objDr IsNot Nothing Then objDr.Close()
         End Try
     End Function
 End Class
