@@ -79,8 +79,8 @@ Public Class CTraPegList
                 Return Nothing
             Else
                 ' The index starts at -1, so the first call returns element 0. A list of one peg
-                ' returns Nothing here, since UBound must be at least 1.
-                If UBound(objTraPegs) >= 1 And lngCurTraPegIndex < UBound(objTraPegs) Then
+                ' returns that peg on the first call.
+                If UBound(objTraPegs) >= 0 And lngCurTraPegIndex < UBound(objTraPegs) Then
                     '未超出最大索引值 Index +1 返回下一个Index的对象引用
                     lngCurTraPegIndex = lngCurTraPegIndex + 1
                     Return objTraPegs(lngCurTraPegIndex)
@@ -338,11 +338,12 @@ Public Class CTraPegList
                             MsgBox("桩号" & objTraPegs(j).PegNo & "的输入位置有误,请核对!", MsgBoxStyle.Exclamation, "错误")
                             lngErrRowNo = objTraPegs(j).PegRowNo
                             bolTureocc = True
-                            ' This leaves only the inner loop. Later break intervals are still
-                            ' checked, and a later failing row replaces lngErrRowNo.
+                            ' This leaves only the inner loop. The check after it ends the outer
+                            ' loop, so the first failing row is kept.
                             Exit For
                         End If
                     Next
+                    If bolTureocc Then Exit For
                 Next
             End If
 
@@ -392,7 +393,7 @@ Public Class CTraPegList
                 Next
             End If
             gobjMain_Frm.ucProcess.Value = 0
-            gobjMain_Frm.sbCurInfo.Text = strTitle
+            If strTitle IsNot Nothing Then gobjMain_Frm.sbCurInfo.Text = strTitle
         Catch ex As Exception
 
         End Try
@@ -437,7 +438,7 @@ Public Class CTraPegList
     '载入列表
     Public Sub InitialList()
         Dim i As Long = 0
-        Dim objDataReader As OleDb.OleDbDataReader
+        Dim objDataReader As OleDb.OleDbDataReader = Nothing
         Dim strSql As String
         Try
             ' The list is cleared first, so a query with no rows leaves it empty (Count 0) rather
@@ -490,13 +491,15 @@ Public Class CTraPegList
             Loop
         Catch ex As Exception
 
+        Finally
+            If objDataReader IsNot Nothing Then objDataReader.Close()
         End Try
     End Sub
 
     '载入列表
     Public Sub InitialPegChangeList()
         Dim i As Long = 0
-        Dim objDataReader As OleDb.OleDbDataReader
+        Dim objDataReader As OleDb.OleDbDataReader = Nothing
         Dim strSql As String
         Try
             ' This load reads only section, number, row, id and change flag. Chainage and heights
@@ -524,6 +527,8 @@ Public Class CTraPegList
             Loop
         Catch ex As Exception
 
+        Finally
+            If objDataReader IsNot Nothing Then objDataReader.Close()
         End Try
     End Sub
 
