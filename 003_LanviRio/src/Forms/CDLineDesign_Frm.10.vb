@@ -37,8 +37,8 @@ Partial Public Class CDLineDesign_Frm
                 Peg.InitialDesignPara()
 
                 For j = 0 To UBound(arrDesParaType)
-                    ' Each code goes through CInt. A non-numeric code throws, and the empty Catch
-                    ' then ends the run silently, leaving the later stations untouched.
+                    ' Each code goes through CInt. A non-numeric code throws, and the Catch
+                    ' then ends the run with a message, leaving the later stations untouched.
                     Peg.DelDesignPara(CInt(arrDesParaType(j)))
                     Call ClearDesPara(CInt(arrDesParaType(j)))
 
@@ -52,6 +52,7 @@ Partial Public Class CDLineDesign_Frm
             ' exception is caught.
             modMain.gobjMain_Frm.ucProcess.Value = 0
         Catch ex As Exception
+            MessageBox.Show("CDLineDesign_Frm:DeleteDesPara " & ex.Message)
         End Try
     End Sub
     ''' <summary>
