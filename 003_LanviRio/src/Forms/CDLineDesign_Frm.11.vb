@@ -198,7 +198,9 @@ Namespace Forms
                     ClearDesPara(intCurrDesParaType)
                 End If
                 Me.Cursor = Cursors.Default
-            Catch
+            Catch ex As Exception
+                Me.Cursor = Cursors.Default
+                MessageBox.Show(ex.Message)
             End Try
         End Sub
 #End Region
@@ -387,7 +389,7 @@ Namespace Forms
                             If lstPegs.GetSelected(I) Then
                                 ' Selecting the same station again only sets the flag, so
                                 ' InitialDesCalc does not reload and redraw it.
-                                If CType(lstPegs.Items(I), CTraPeg).PegID.Equals(objCurrPeg.PegID) Then
+                                If Not objCurrPeg Is Nothing AndAlso CType(lstPegs.Items(I), CTraPeg).PegID.Equals(objCurrPeg.PegID) Then
                                     isCurrPegNo = True
                                 Else
                                     isCurrPegNo = False
