@@ -192,14 +192,17 @@ Partial Public Class CDLineDesign_Frm
         Dim i As Integer
         Select Case pClickDgdType
             Case TClickDgdType.GPOINTS_DGD
-                ' With no ground line, the method exits before clearing, and dtbTra keeps the rows
-                ' it already had.
-                If objCurrPeg.TraLine Is Nothing Then Exit Sub
+                ' With no ground line, the method exits after clearing, and dtbTra is left with no
+                ' rows.
                 ' The table handlers are detached while rows are cleared and refilled, so the
                 ' rebuild does not fire them. They are attached again after the loop.
                 Call ReMoveDtbTraHandler()
                 Call ReMoveDtbTraHandler()
                 dtbTra.Rows.Clear()
+                If objCurrPeg.TraLine Is Nothing Then
+                    Call AddDtbTraHandler()
+                    Exit Sub
+                End If
                 ' 重填期间解除表格绑定(逐行通知时 Mono 的 DataGrid 会卡住当前单元格)
                 dgGLinePoints.DataSource = Nothing
 
@@ -220,10 +223,13 @@ Partial Public Class CDLineDesign_Frm
                 dgGLinePoints.DataSource = dtbTra
                 Call AddDtbTraHandler()
             Case TClickDgdType.DPOINTS_DGD
-                If objCurrPeg.DesLine Is Nothing Then Exit Sub
                 Call ReMoveDtbDesHandler()
                 Call ReMoveDtbDesHandler()
                 dtbDes.Rows.Clear()
+                If objCurrPeg.DesLine Is Nothing Then
+                    Call AddDtbDesHandler()
+                    Exit Sub
+                End If
                 ' 重填期间解除表格绑定(逐行通知时 Mono 的 DataGrid 会卡住当前单元格)
                 dgDLinePoints.DataSource = Nothing
                 With objCurrPeg.DesLine
@@ -277,6 +283,8 @@ Partial Public Class CDLineDesign_Frm
             ucWall.CurLineNo = 220
             ucWall.Refresh(True)
         Catch ex As Exception
+        Finally
+            visPen.Dispose()
         End Try
     End Sub
 
@@ -410,6 +418,10 @@ Partial Public Class CDLineDesign_Frm
             ucPaint.Refresh(pIsRefresh)
 
         Catch ex As Exception
+        Finally
+            graPen.Dispose()
+            visPen.Dispose()
+            invPen.Dispose()
         End Try
     End Sub
 #End Region
