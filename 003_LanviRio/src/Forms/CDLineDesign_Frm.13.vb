@@ -175,7 +175,8 @@ Partial Public Class CDLineDesign_Frm
             End If
             ' Cleared only when the update finishes; after an exception the flag stays set.
             isValueChanged = False
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "警告", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -320,6 +321,8 @@ Partial Public Class CDLineDesign_Frm
             Call BindPointToPalette(False)
             Cursor = Cursors.Default
         Catch
+            gobjMain_Frm.ucProcess.Value = 0
+            Cursor = Cursors.Default
         End Try
     End Sub
 
