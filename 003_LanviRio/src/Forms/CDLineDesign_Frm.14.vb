@@ -102,7 +102,7 @@ Partial Public Class CDLineDesign_Frm
         Try
             ' The file is opened only to size the progress bar to its length in bytes. It is
             ' closed at once, and the parser reads it again by name.
-            pStream = New FileStream(pDlg.FileName, FileMode.Open)
+            pStream = New FileStream(pDlg.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             gobjMain_Frm.ucProcess.Maximum = pStream.Length
         Catch ex As Exception
             MessageBox.Show("文件打不开，无法读取数据")
@@ -146,7 +146,10 @@ Partial Public Class CDLineDesign_Frm
 
             ' Forces the bar to full in case the last parse event did not reach the end.
             gobjMain_Frm.ucProcess.Value = gobjMain_Frm.ucProcess.Maximum
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("导入设计线数据失败：" & ex.Message)
+            gobjMain_Frm.ucProcess.Value = gobjMain_Frm.ucProcess.Minimum
+            Exit Sub
         End Try
         MessageBox.Show("导入设计线数据完成！")
 
@@ -439,13 +442,13 @@ Partial Public Class CDLineDesign_Frm
 
                 If Not Me.objCurrPeg.DesLine Is Nothing Then
                     If Not Me.objCurrPeg.DesLine.DesPoints Is Nothing Then
+                        blnIsEmpty = False
+                    Else
                         If blnIsEmpty Then
                             blnIsEmpty = True
                         Else
                             blnIsEmpty = False
                         End If
-                    Else
-                        blnIsEmpty = False
                     End If
                 Else
                     blnIsEmpty = False
@@ -595,7 +598,7 @@ Partial Public Class CDLineDesign_Frm
             objPegCalControl.CalcDesArea()
 
         Catch ex As Exception
-
+            MessageBox.Show("面积计算失败：" & ex.Message)
         Finally
             gobjMain_Frm.ucProcess.Value = 0
         End Try
@@ -665,7 +668,12 @@ Partial Public Class CDLineDesign_Frm
 
             InitDesArea(pTraPeg, pSuccess)
 
-        Catch
+        Catch ex As Exception
+            Try
+                InitDesArea(pTraPeg, False)
+            Catch
+            End Try
+            MessageBox.Show("设计计算失败：" & ex.Message)
         End Try
 
     End Sub
@@ -718,7 +726,12 @@ Partial Public Class CDLineDesign_Frm
             ucPaint.AutoBestScale = True
             ucPaint.Refresh()
 
-        Catch
+        Catch ex As Exception
+            Try
+                InitDesArea(pTraPeg, False)
+            Catch
+            End Try
+            MessageBox.Show("设计计算失败：" & ex.Message)
         End Try
 
     End Sub
@@ -741,6 +754,7 @@ Partial Public Class CDLineDesign_Frm
             ' grid's new-row line.
             If CurrentRowNum > dtbTra.Rows.Count - 1 Then
                 dgGLinePoints.CurrentCell = New DataGridCell(dtbTra.Rows.Count - 1, dgGLinePoints.CurrentCell.ColumnNumber)
+                CurrentRowNum = dtbTra.Rows.Count - 1
             End If
 
             intGRowNum = CurrentRowNum
