@@ -286,6 +286,10 @@ Partial Public Class CDLineDesign_Frm
                 Next
                 BindPointToPalette(myDesPoints)
             End If
+        Catch ex As InvalidCastException
+            ucWall.Visible = False
+            picWallTemplate.Visible = True
+            MsgBox(ex.Message)
         Catch
         End Try
     End Sub
@@ -326,6 +330,10 @@ Partial Public Class CDLineDesign_Frm
                 Next
                 BindPointToPalette(myDesPoints)
             End If
+        Catch ex As InvalidCastException
+            ucWall.Visible = False
+            picWallTemplate.Visible = True
+            MsgBox(ex.Message)
         Catch
         End Try
     End Sub
@@ -361,75 +369,81 @@ Partial Public Class CDLineDesign_Frm
                     ' Each picture is replaced only when its file exists. VB.Dir returns an empty
                     ' string for a missing file, and then the previous image stays.
                     If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\两块板铁路800.bmp") <> String.Empty Then
-                        picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\两块板铁路800.bmp")
+                        ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\两块板铁路800.bmp")
                     End If
                 Else
                     If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\两块板800.bmp") <> String.Empty Then
-                        picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\两块板800.bmp")
+                        ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\两块板800.bmp")
                     End If
                 End If
             ElseIf rdoR3.Checked = True Then
                 If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\三块板800.bmp") <> String.Empty Then
-                    picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\三块板800.bmp")
+                    ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\三块板800.bmp")
                 End If
             ElseIf rdoR4.Checked = True Then
                 If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\四块板800.bmp") <> String.Empty Then
-                    picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\四块板800.bmp")
+                    ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\四块板800.bmp")
                 End If
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\结构层800.bmp") <> String.Empty Then
-                picStruct.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\结构层800.bmp")
+                ReplaceImage(picStruct, Application.StartupPath & "\PICTURE\RoadTemplate\结构层800.bmp")
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\边沟800.bmp") <> String.Empty Then
-                picSideChimb.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\边沟800.bmp")
+                ReplaceImage(picSideChimb, Application.StartupPath & "\PICTURE\RoadTemplate\边沟800.bmp")
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\截水沟800.bmp") <> String.Empty Then
-                picCatchWater.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\截水沟800.bmp")
+                ReplaceImage(picCatchWater, Application.StartupPath & "\PICTURE\RoadTemplate\截水沟800.bmp")
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\排水沟800.bmp") <> String.Empty Then
-                picDrain.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\排水沟800.bmp")
+                ReplaceImage(picDrain, Application.StartupPath & "\PICTURE\RoadTemplate\排水沟800.bmp")
             End If
             ' This path is in upper case. Windows file names ignore case, so it finds the same
             ' file as the mixed-case paths.
             If VB.Dir(Application.StartupPath & "\PICTURE\ROADTEMPLATE\挡土墙800.BMP") <> String.Empty Then
-                picWallTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\ROADTEMPLATE\挡土墙800.BMP")
+                ReplaceImage(picWallTemplate, Application.StartupPath & "\PICTURE\ROADTEMPLATE\挡土墙800.BMP")
             End If
         Else
             If rdoR2.Checked = True Then
                 If intCurrContractType = TProjectType.RAILROAD Then
                     If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\两块板铁路1024.bmp") <> String.Empty Then
-                        picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\两块板铁路1024.bmp")
+                        ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\两块板铁路1024.bmp")
                     End If
                 Else
                     If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\两块板1024.bmp") <> String.Empty Then
-                        picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\两块板1024.bmp")
+                        ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\两块板1024.bmp")
                     End If
                 End If
             ElseIf rdoR3.Checked = True Then
                 If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\三块板1024.bmp") <> String.Empty Then
-                    picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\三块板1024.bmp")
+                    ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\三块板1024.bmp")
                 End If
             ElseIf rdoR4.Checked = True Then
                 If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\四块板1024.bmp") <> String.Empty Then
-                    picRoadTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\四块板1024.bmp")
+                    ReplaceImage(picRoadTemplate, Application.StartupPath & "\PICTURE\RoadTemplate\四块板1024.bmp")
                 End If
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\结构层1024.bmp") <> String.Empty Then
-                picStruct.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\结构层1024.bmp")
+                ReplaceImage(picStruct, Application.StartupPath & "\PICTURE\RoadTemplate\结构层1024.bmp")
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\边沟1024.bmp") <> String.Empty Then
-                picSideChimb.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\边沟1024.bmp")
+                ReplaceImage(picSideChimb, Application.StartupPath & "\PICTURE\RoadTemplate\边沟1024.bmp")
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\截水沟1024.bmp") <> String.Empty Then
-                picCatchWater.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\截水沟1024.bmp")
+                ReplaceImage(picCatchWater, Application.StartupPath & "\PICTURE\RoadTemplate\截水沟1024.bmp")
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\RoadTemplate\排水沟1024.bmp") <> String.Empty Then
-                picDrain.Image = FromFile(Application.StartupPath & "\PICTURE\RoadTemplate\排水沟1024.bmp")
+                ReplaceImage(picDrain, Application.StartupPath & "\PICTURE\RoadTemplate\排水沟1024.bmp")
             End If
             If VB.Dir(Application.StartupPath & "\PICTURE\ROADTEMPLATE\挡土墙1024.BMP") <> String.Empty Then
-                picWallTemplate.Image = FromFile(Application.StartupPath & "\PICTURE\ROADTEMPLATE\挡土墙1024.BMP")
+                ReplaceImage(picWallTemplate, Application.StartupPath & "\PICTURE\ROADTEMPLATE\挡土墙1024.BMP")
             End If
         End If
+    End Sub
+
+    Private Sub ReplaceImage(ByVal pPicture As System.Windows.Forms.PictureBox, ByVal pFileName As String)
+        Dim oldImage As System.Drawing.Image = pPicture.Image
+        pPicture.Image = FromFile(pFileName)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub cmnuiSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuiSelectAll.Click
