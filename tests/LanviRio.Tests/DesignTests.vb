@@ -366,4 +366,34 @@ Public Class DesignTests
         Assert.False(p.InitialDesLine())
         Assert.False(p.InitialDesShoulderLine())
     End Sub
+
+    <Fact>
+    Public Sub ADesignPointDoubleClickedLeftOfTheLineIsTheSelectedRow()
+        Import(WriteFile("g.csv", "K0+000,-20,0,20", ",100,100,100"), THeightMode.HEIGHT_AB, TFileFormat.CSV_FORMAT)
+        Dim ctl As New CTraDataFileControl
+        ctl.TraPegs = Pegs()
+        ctl.InputDesLineData(WriteFile("l.csv", "K0+000,-6.5,100,-5,101,5,101,6.5,100"), THeightMode.HEIGHT_AB, New DesDataFromFileByCSV, mList)
+        ' The panel opened on the sub-contract as the main form shows it, on its first station.
+        gobjOperator.isSysManager = True
+        gobjOperator.InitialMixConList()
+        gobjSubContract.InitialTraPegList()
+        Dim objHost As New Form With {.Size = New Size(1000, 700)}
+        gobjDesign_Frm.Dock = DockStyle.Fill
+        objHost.Controls.Add(gobjDesign_Frm)
+        objHost.Show()
+        gobjDesign_Frm.Initial()
+        Application.DoEvents()
+
+        ' The design grid is the active one; a double-click on the drawing left of the line.
+        Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(CDLineDesign_Frm).GetMethod("SetDLineDgdBK", Hidden).Invoke(gobjDesign_Frm, Nothing)
+        GetType(CDLineDesign_Frm).GetMethod("ucPaint_MouseDoubleClick", Hidden).Invoke(gobjDesign_Frm, New Object() {-9.0, 99.5})
+
+        Dim p As CTraPeg = Peg("K0+000")
+        p.InitialDesLine()
+        Assert.Equal(New Double() {-9, -6.5, -5, 5, 6.5}, p.DesLine.DesPoints.Select(Function(d) d.WidthToZero).ToArray())
+        Assert.Equal(0, gobjDesign_Frm.dgDLinePoints.CurrentRowIndex)
+        Assert.Equal(0, CInt(GetType(CDLineDesign_Frm).GetField("intDRowNum", Hidden).GetValue(gobjDesign_Frm)))
+        objHost.Close()
+    End Sub
 End Class

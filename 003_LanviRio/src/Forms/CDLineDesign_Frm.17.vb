@@ -281,11 +281,14 @@ Partial Public Class CDLineDesign_Frm
                     InitialPoints(Me.ClickDgdType)
 
                     BindPointToPalette(False)
-                    Me.dgDLinePoints.CurrentRowIndex = dtbDes.Rows.Count - 1
-                    Me.intDRowNum = dtbDes.Rows.Count - 1
+                    If dblWidthToZero >= 0 Then
+                        Me.dgDLinePoints.CurrentRowIndex = dtbDes.Rows.Count - 1
+                        Me.intDRowNum = dtbDes.Rows.Count - 1
+                    End If
 
             End Select
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Sub
 
