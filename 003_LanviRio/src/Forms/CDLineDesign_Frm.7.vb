@@ -140,10 +140,9 @@ Partial Public Class CDLineDesign_Frm
     End Sub
     Private Sub CopyDesLine(ByVal pSurDesLine As CDesLine, ByRef pDesDesLine As CDesLine)
 
-        ' A line with no points leaves the destination untouched, so the earlier clipboard content
-        ' stays. A null source line throws here, and the caller's Catch then skips every remaining
-        ' line.
-        If pSurDesLine.DesPoints Is Nothing Then Exit Sub
+        ' A line that is missing or has no points leaves the destination untouched, so the earlier
+        ' clipboard content stays, and the caller goes on to the remaining lines.
+        If pSurDesLine Is Nothing OrElse pSurDesLine.DesPoints Is Nothing Then Exit Sub
         pDesDesLine = New CDesLine
         CopyArray(pSurDesLine.DesPoints, pDesDesLine.DesPoints)
         pDesDesLine.LineNo = pSurDesLine.LineNo
