@@ -590,13 +590,6 @@ Partial Public Class CDLineDesign_Frm
                                     txtLFirstSlotWidth.Text = txtRFirstSlotWidth.Text
                                 End If
 
-                                With roadPara.StructureLayer
-
-                                    txtLSlotToLBaseEdge.Text = GetShowStr(.LSlotToLBaseEdge)
-                                    txtRSlotToRBaseEdge.Text = GetShowStr(.RSlotToRBaseEdge)
-
-                                End With
-
                         End Select
 
 
