@@ -383,7 +383,7 @@ Partial Public Class CDLineDesign_Frm
                                 objStructureLayer.LSecondSlotWidth = Double.NaN
                                 objStructureLayer.RSecondSlotWidth = Double.NaN
                                 objStructureLayer.IfCalDustShoulder = Me.chkCalcShoulder.Checked
-                            End If
+                            Else
                             objStructureLayer.LSlotToLBaseEdge = CDbl(GetNotEmptyStr(Me.txtLSlotToLBaseEdge.Text))
                             objStructureLayer.LFirstSlotWidth = CDbl(GetNotEmptyStr(Me.txtLFirstSlotWidth.Text))
                             objStructureLayer.LFirstSlotHeight = CDbl(GetNotEmptyStr(Me.txtLFirstSlotHeight.Text))
@@ -396,6 +396,7 @@ Partial Public Class CDLineDesign_Frm
                             objStructureLayer.RThirdSlotHeight = CDbl(GetNotEmptyStr(Me.txtRThirdSlotHeight.Text))
                             objStructureLayer.LSecondSlotWidth = CDbl(GetNotEmptyStr(Me.txtLSecondSlotWidth.Text))
                             objStructureLayer.RSecondSlotWidth = CDbl(GetNotEmptyStr(Me.txtRSecondSlotWidth.Text))
+                            End If
                             ' The shoulder checkbox is stored on every road peg whenever the
                             ' structure layer is listed.
                             objStructureLayer.IfCalDustShoulder = Me.chkCalcShoulder.Checked
