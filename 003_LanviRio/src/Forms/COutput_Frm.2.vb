@@ -33,10 +33,9 @@ Namespace Forms
             Dim objHeaderAndFooter As CDataType.THeaderAndFooter
             Dim objPrintingSet As New CDataType.TPrintSet(True)
             Dim objIsPrintSet As New CDataType.TPrintSet(True)
-            ' This covers the whole method. Any statement that raises an error is skipped and the
-            ' next one runs. A failed lookup, conversion or array access leaves that field or
-            ' array at whatever it already held, and the form is still shown.
-            On Error Resume Next
+            ' This covers the whole method. Any statement that raises an error stops it, the error
+            ' is reported, and the form is not shown.
+            On Error GoTo ErrHandler
 
             ' If gLockType is neither SENSE3 nor SENSE4, SaveEnable and PrintEnable are not set
             ' here and keep whatever value the report control starts with.
@@ -487,6 +486,10 @@ Namespace Forms
             ' form is shown even when nothing was filled, with saving and printing as set at the
             ' top.
             m_RepFrm.Show()
+            Exit Sub
+ErrHandler:
+            m_RepFrm.Dispose()
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         End Sub
 
 
