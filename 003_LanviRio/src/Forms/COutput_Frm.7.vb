@@ -155,6 +155,13 @@ Partial Public Class COutput_Frm
     End Sub
 
     ''' <summary>
+    ''' Construction line number shown at a position of the text report line boxes.
+    ''' </summary>
+    Private Function GetTableConsLineNumber(ByVal pIndex As Integer) As Integer
+        Return CInt(CStr(Me.CboTableBeginLine.Items(pIndex)).Substring(CONSLINENAME.Length))
+    End Function
+
+    ''' <summary>
     ''' The result is indexed like pSubContractIds: slot n holds the match for pSubContractIds(n).
     ''' An unmatched id leaves Nothing in its slot, or shortens the array when no later id matches.
     ''' Ids 5, 7, 9 with only 5 and 9 cached give three slots, with slot 1 Nothing. Returns Nothing
@@ -190,9 +197,9 @@ Partial Public Class COutput_Frm
     ''' operator. With no rows, both the cache and the id list are Nothing.
     ''' </summary>
     Private Sub GetTableSubContracts(ByVal pContractId As Long)
+        Dim objDataReader As OleDbDataReader = Nothing
         Try
             Dim strSQL As String
-            Dim objDataReader As OleDbDataReader
             Dim I As Integer
             Dim lngSubContractIds() As Long
 
@@ -218,6 +225,8 @@ Partial Public Class COutput_Frm
             mobjTableOperate.SubContractId = lngSubContractIds
         Catch ex As Exception
             MsgBox("frmOutput:GetTableSubContracts" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
+        Finally
+            If objDataReader IsNot Nothing Then objDataReader.Close()
         End Try
     End Sub
 
@@ -225,9 +234,9 @@ Partial Public Class COutput_Frm
     ''' Same as GetTableSubContracts, for the drawing operator and its own cache.
     ''' </summary>
     Private Sub GetPicSubContracts(ByVal pContractId As Long)
+        Dim objDataReader As OleDbDataReader = Nothing
         Try
             Dim strSQL As String
-            Dim objDataReader As OleDbDataReader
             Dim I As Integer
             Dim lngSubContractIds() As Long
 
@@ -252,6 +261,8 @@ Partial Public Class COutput_Frm
             mobjPicOperate.SubContractId = lngSubContractIds
         Catch ex As Exception
             MsgBox("frmOutput:GetPicSubContracts" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
+        Finally
+            If objDataReader IsNot Nothing Then objDataReader.Close()
         End Try
     End Sub
 
@@ -622,16 +633,16 @@ Partial Public Class COutput_Frm
 
                         If intBegin = 0 Then
                             If intEnd = 0 Then
-                                mobjTableOperate.SelectLineBeginIndex = 1
-                                mobjTableOperate.SelectLineEndIndex = 1
+                                mobjTableOperate.SelectLineBeginIndex = GetTableConsLineNumber(1)
+                                mobjTableOperate.SelectLineEndIndex = GetTableConsLineNumber(1)
                             Else
-                                mobjTableOperate.SelectLineBeginIndex = 1
-                                mobjTableOperate.SelectLineEndIndex = intEnd
+                                mobjTableOperate.SelectLineBeginIndex = GetTableConsLineNumber(1)
+                                mobjTableOperate.SelectLineEndIndex = GetTableConsLineNumber(intEnd)
                             End If
                             mobjTableOperate.SelectTraLine = True
                         Else
-                            mobjTableOperate.SelectLineBeginIndex = intBegin
-                            mobjTableOperate.SelectLineEndIndex = intEnd
+                            mobjTableOperate.SelectLineBeginIndex = GetTableConsLineNumber(intBegin)
+                            mobjTableOperate.SelectLineEndIndex = GetTableConsLineNumber(intEnd)
                             mobjTableOperate.SelectTraLine = False
                         End If
                     End If
