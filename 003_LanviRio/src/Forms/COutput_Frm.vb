@@ -278,8 +278,8 @@ Partial Public Class COutput_Frm
         Try
             DoEvents()
             ' Detach both handlers while the tree and tabs are rebuilt, so programmatic selection
-            ' changes below don't fire them. They are attached again only on the success path at
-            ' the end.
+            ' changes below don't fire them. They are attached again at the end, whether or not
+            ' the rebuild succeeds.
             RemoveHandler treProject.AfterSelect, AddressOf treProject_AfterSelect
             RemoveHandler tabOutType.SelectedIndexChanged, AddressOf tabOutType_SelectedIndexChanged
             ' A primary screen exactly 1024 wide gets the wider 300-pixel tree panel. Any other
@@ -310,12 +310,15 @@ Partial Public Class COutput_Frm
                 ClearTableSet()
             End If
             LoadReportIni()
-            AddHandler treProject.AfterSelect, AddressOf treProject_AfterSelect
-            AddHandler tabOutType.SelectedIndexChanged, AddressOf tabOutType_SelectedIndexChanged
             ' Set only after every step above finished without an exception.
             misPegInited = True
         Catch ex As Exception
             MsgBox("frmoOutPut:COutput_Frm_Validated:" & ex.Message)
+        Finally
+            RemoveHandler treProject.AfterSelect, AddressOf treProject_AfterSelect
+            RemoveHandler tabOutType.SelectedIndexChanged, AddressOf tabOutType_SelectedIndexChanged
+            AddHandler treProject.AfterSelect, AddressOf treProject_AfterSelect
+            AddHandler tabOutType.SelectedIndexChanged, AddressOf tabOutType_SelectedIndexChanged
         End Try
     End Sub
 
