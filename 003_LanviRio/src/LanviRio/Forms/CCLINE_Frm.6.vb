@@ -537,7 +537,7 @@ Partial Public Class CCLine_Frm
                     ucpTransect.DrawConArea = True
                     ucpTransect.DrawDesArea = False
                     objCurTraPeg.CurConsLine = objCurTraPeg.GetConsLine(lstLineList.SelectedValue)
-                    CurConsLineNo = lstConsLines.SelectedValue
+                    CurConsLineNo = lstLineList.SelectedValue
                 Else
                     ucpTransect.DrawConArea = False
                     ucpTransect.DrawDesArea = True
