@@ -321,6 +321,8 @@ Partial Public Class CCLine_Frm
 
         Catch ex As Exception
 
+        Finally
+            DrawPen.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -393,10 +395,10 @@ Partial Public Class CCLine_Frm
                     .Text = "设计高程:" & DesHeight
                 End With
 
-                ' The construction elevation is shown only when ConsLines exists and the selected
-                ' line value is above 0 and below 220. And does not short-circuit, so both sides
-                ' are always evaluated.
-                If Not objCurTraPeg.ConsLines Is Nothing And (lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < 220) Then
+                ' The construction elevation is shown only when ConsLines exists, the selected
+                ' line value is above 0 and below 220, and a current line is set. And does not
+                ' short-circuit, so both sides are always evaluated.
+                If Not objCurTraPeg.ConsLines Is Nothing And (lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < 220) AndAlso objCurTraPeg.CurConsLine IsNot Nothing Then
                     If objCurTraPeg.CurConsLine.ConsHeight.Equals(Single.NaN) Then
                         CurConsHeight = ""
                     Else
