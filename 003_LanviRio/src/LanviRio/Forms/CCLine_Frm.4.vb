@@ -138,6 +138,7 @@ Partial Public Class CCLine_Frm
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
@@ -231,6 +232,7 @@ Partial Public Class CCLine_Frm
             ' Both branches reach here only after showing their completion message.
             Return True
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
@@ -389,13 +391,13 @@ Partial Public Class CCLine_Frm
                         Select Case pHeightMode
                             Case THeightMode.HEIGHT_AB
                                 'Update the WidthToZero and AB settings for the point
-                                If dgLinePoints(intCurRowIndex, 1).ToString.Trim <> "" Then
-                                    ' Unlike the grid-driven branch, cells here are tested only
-                                    ' for being blank, not with IsNumeric.
+                                If dgLinePoints(intCurRowIndex, 1).ToString.Trim <> "" AndAlso IsNumeric(dgLinePoints(intCurRowIndex, 1).ToString) Then
+                                    ' As in the grid-driven branch, cells here are tested
+                                    ' for being blank and with IsNumeric.
                                     objCurTraPeg.CurConsLine.ConsPoints(intCurRowIndex).WidthToZero = dgLinePoints(intCurRowIndex, 1)
                                 End If
 
-                                If dgLinePoints(intCurRowIndex, 3).ToString.Trim <> "" Then
+                                If dgLinePoints(intCurRowIndex, 3).ToString.Trim <> "" AndAlso IsNumeric(dgLinePoints(intCurRowIndex, 3).ToString) Then
                                     objCurTraPeg.CurConsLine.ConsPoints(intCurRowIndex).AbHeight = dgLinePoints(intCurRowIndex, 3)
                                 End If
 
@@ -406,10 +408,10 @@ Partial Public Class CCLine_Frm
                                 End With
 
                             Case THeightMode.HEIGHT_TO_ZERO
-                                If dgLinePoints(intCurRowIndex, 1).ToString.Trim <> "" Then
+                                If dgLinePoints(intCurRowIndex, 1).ToString.Trim <> "" AndAlso IsNumeric(dgLinePoints(intCurRowIndex, 1).ToString) Then
                                     objCurTraPeg.CurConsLine.ConsPoints(intCurRowIndex).WidthToZero = dgLinePoints(intCurRowIndex, 1)
                                 End If
-                                If dgLinePoints(intCurRowIndex, 4).ToString.Trim <> "" Then
+                                If dgLinePoints(intCurRowIndex, 4).ToString.Trim <> "" AndAlso IsNumeric(dgLinePoints(intCurRowIndex, 4).ToString) Then
                                     objCurTraPeg.CurConsLine.ConsPoints(intCurRowIndex).HeightToZero = dgLinePoints(intCurRowIndex, 4)
                                 End If
 
@@ -420,10 +422,10 @@ Partial Public Class CCLine_Frm
                                 End With
 
                             Case THeightMode.HEIGHT_TO_PRE
-                                If dgLinePoints(intCurRowIndex, 2).ToString.Trim <> "" Then
+                                If dgLinePoints(intCurRowIndex, 2).ToString.Trim <> "" AndAlso IsNumeric(dgLinePoints(intCurRowIndex, 2).ToString) Then
                                     objCurTraPeg.CurConsLine.ConsPoints(intCurRowIndex).WidthToPre = dgLinePoints(intCurRowIndex, 2)
                                 End If
-                                If dgLinePoints(intCurRowIndex, 5).ToString.Trim <> "" Then
+                                If dgLinePoints(intCurRowIndex, 5).ToString.Trim <> "" AndAlso IsNumeric(dgLinePoints(intCurRowIndex, 5).ToString) Then
                                     objCurTraPeg.CurConsLine.ConsPoints(intCurRowIndex).HeightToPre = dgLinePoints(intCurRowIndex, 5)
                                 End If
 
@@ -460,7 +462,7 @@ Partial Public Class CCLine_Frm
             'Check if current line height is set
             If objCurTraPeg.CurConsLine.ConsHeight.Equals(Single.NaN) Then
                 'if the height of the curline is not set then set the line height first
-                If VerfyConsHeight(ucnTxtConsHeight.Text) = False Then
+                If ucnTxtConsHeight.Text.Trim.Equals(String.Empty) OrElse VerfyConsHeight(ucnTxtConsHeight.Text) = False Then
                     'Not a valid height then exit
                     ucnTxtConsHeight.Clear()
                     ' Focus goes back to the height box, and no point is added until a valid
@@ -528,7 +530,7 @@ Partial Public Class CCLine_Frm
             'Check if current line height is set
             If objCurTraPeg.CurConsLine.ConsHeight.Equals(Single.NaN) Then
                 'if the height of the curline is not set then set the line height first
-                If VerfyConsHeight(ucnTxtConsHeight.Text) = False Then
+                If ucnTxtConsHeight.Text.Trim.Equals(String.Empty) OrElse VerfyConsHeight(ucnTxtConsHeight.Text) = False Then
                     'Not a valid height then exit
                     ucnTxtConsHeight.Clear()
                     ucnTxtConsHeight.Focus()
