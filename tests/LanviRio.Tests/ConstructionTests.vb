@@ -266,6 +266,36 @@ Public Class ConstructionTests
         Assert.Equal(-0.5, objSaved.ConsPoints(2).HeightToZero, 3)
     End Sub
 
+    <Fact>
+    Public Sub AStationWith200ConstructionLinesTakesNoMore()
+        Dim objPegs As CTraPeg() = MakeStations()
+        For intNo As Integer = 1 To 200
+            objPegs(0).AddConsLine(New CConstructLine With {.PegId = objPegs(0).PegID, .LineNo = intNo, .LineName = "施工线" & intNo, .ConstructData = Today, .ConsHeight = Single.NaN})
+        Next
+        ' Read back from the database, as the module loads a station.
+        objPegs(0).InitialAllConsLine()
+        Dim objFrm As CCLine_Frm = OpenModule()
+        CType(objFrm.Controls.Find("tabCLine", True)(0), TabControl).SelectedIndex = 1
+
+        Assert.Contains(AnswerMessages(Sub() ClickButton(objFrm, "tbrConsLine", "Add"), "确定"), Function(s) s IsNot Nothing AndAlso s.Contains("最大限度"))
+        Assert.Equal(200, LineNos(objPegs(0)).Split(" "c).Length)
+    End Sub
+
+    <Fact>
+    Public Sub TheLineChosenInTheLineListIsTheOneSelectedOnTheConstructionTab()
+        Dim objPegs As CTraPeg() = MakeStations()
+        For intNo As Integer = 1 To 2
+            objPegs(0).AddConsLine(New CConstructLine With {.PegId = objPegs(0).PegID, .LineNo = intNo, .LineName = "施工线" & intNo, .ConstructData = Today, .ConsHeight = 100 + intNo})
+        Next
+        Dim objFrm As CCLine_Frm = OpenModule()
+        Dim lstLineList As ListBox = CType(objFrm.Controls.Find("lstLineList", True)(0), ListBox)
+        lstLineList.SelectedValue = 1
+        lstLineList.SelectedValue = 2
+
+        CType(objFrm.Controls.Find("tabCLine", True)(0), TabControl).SelectedIndex = 1
+        Assert.Equal(2, CInt(CType(objFrm.Controls.Find("lstConsLines", True)(0), ListBox).SelectedValue))
+    End Sub
+
     Private Shared Sub ClickButton(ByVal pFrm As CCLine_Frm, ByVal pToolBar As String, ByVal pTag As String)
         Dim objBar As ToolBar = CType(pFrm.Controls.Find(pToolBar, True)(0), ToolBar)
         Dim objButton As ToolBarButton = objBar.Buttons.Cast(Of ToolBarButton)().First(Function(b) CStr(b.Tag) = pTag)

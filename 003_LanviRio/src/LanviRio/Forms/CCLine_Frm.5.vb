@@ -94,6 +94,7 @@ Namespace LanviRio.Forms
                     BindButtonState()
                 End If
             Catch ex As Exception
+                MessageBox.Show("删除施工线点失败：" & ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Sub
 
@@ -276,7 +277,7 @@ Namespace LanviRio.Forms
         Private Sub AddNewConsLine()
             Try
                 '如果桩号已经有200条施工线的话!
-                If Not objCurTraPeg.ConsLines Is Nothing AndAlso objCurTraPeg.ConsLines.Length > 200 Then
+                If Not objCurTraPeg.ConsLines Is Nothing AndAlso objCurTraPeg.ConsLines.Length >= 200 Then
                     MessageBox.Show("施工线已到最大限度，不能够再增加", "提示", MessageBoxButtons.OK, _
                                 MessageBoxIcon.Information)
                     Return
@@ -553,7 +554,7 @@ Namespace LanviRio.Forms
 
                 '检测施工高程
                 If objCurTraPeg.CurConsLine.ConsHeight.Equals(Single.NaN) Then
-                    If Not VerfyConsHeight(ucnTxtConsHeight.Text) Then
+                    If ucnTxtConsHeight.Text.Trim.Equals(String.Empty) OrElse Not VerfyConsHeight(ucnTxtConsHeight.Text) Then
                         Me.ucnTxtConsHeight.Clear()
                         Me.ucnTxtConsHeight.Focus()
                         Return False
