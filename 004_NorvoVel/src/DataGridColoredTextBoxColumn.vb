@@ -25,9 +25,11 @@ Public Class DataGridColoredTextBoxColumn
    End Function
    Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal source As System.Windows.Forms.CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As System.Drawing.Brush, ByVal foreBrush As System.Drawing.Brush, ByVal alignToRight As Boolean)
       Dim I As Integer
+      Dim TextBrush As SolidBrush = Nothing
       Try
          Dim Text As String = GetText(Me.GetColumnValueAtRow(source, rowNum))
-         foreBrush = New SolidBrush(Me.TextBox.ForeColor)
+         TextBrush = New SolidBrush(Me.TextBox.ForeColor)
+         foreBrush = TextBrush
          ' The array is resized to match RowCollection on every paint and keeps existing colours.
          ' New entries are Color.Empty, so those rows keep the text box colour.
          ReDim Preserve ForeColor(RowCollection.Count - 1)
@@ -36,12 +38,14 @@ Public Class DataGridColoredTextBoxColumn
             ' once, the last non-empty colour wins.
             If rowNum = Val(RowCollection(I)) Then
                If Not ForeColor(I).IsEmpty Then
-                  foreBrush = New SolidBrush(ForeColor(I))
+                  TextBrush.Color = ForeColor(I)
                End If
             End If
          Next
          MyBase.PaintText(g, bounds, Text, backBrush, foreBrush, alignToRight)
       Catch ex As Exception
+      Finally
+         If Not TextBrush Is Nothing Then TextBrush.Dispose()
       End Try
    End Sub
 End Class
