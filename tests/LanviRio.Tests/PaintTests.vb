@@ -108,6 +108,27 @@ Public Class PaintTests
         End Using
     End Sub
 
+    ''' <summary>Sends a key down the way the focused spin box receives it.</summary>
+    Private Class KeyedSpinBox
+        Inherits UDNumTextBox
+        Public Function Press(ByVal key As Keys) As Boolean
+            Dim m As Message = Message.Create(IntPtr.Zero, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero)
+            Return ProcessCmdKey(m, key)
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub SpinBoxLetsTabEscapeAndAltKeysThrough()
+        ' As CDLineDesign_Frm's slope level boxes: letters are eaten, focus and form keys are not.
+        Using box As New KeyedSpinBox
+            Assert.True(box.Press(Keys.A))
+            Assert.False(box.Press(Keys.Tab))
+            Assert.False(box.Press(Keys.Tab Or Keys.Shift))
+            Assert.False(box.Press(Keys.Escape))
+            Assert.False(box.Press(Keys.F4 Or Keys.Alt))
+        End Using
+    End Sub
+
     ''' <summary>Types one character at the caret the way a key press does; True when the box takes it.</summary>
     Private Class TypedNumBox
         Inherits NumTextBox

@@ -33,10 +33,13 @@ Public Class UDNumTextBox
         If (cmdId >= 48 AndAlso cmdId <= 57 OrElse cmdId >= 96 AndAlso cmdId <= 105) Then
             Return MyBase.ProcessCmdKey(msg, keyData)
         End If
+        If (keyData And System.Windows.Forms.Keys.Alt) = System.Windows.Forms.Keys.Alt Then
+            Return MyBase.ProcessCmdKey(msg, keyData)
+        End If
         Select Case cmdId
-            ' Allowed keys are backspace, enter, left, right, end, home, delete, up and down;
+            ' Allowed keys are backspace, tab, enter, escape, left, right, end, home, delete, up and down;
             ' returning True marks any other key handled, so it is dropped.
-            Case 8, 13, 37, 39, 35, 36, 46, 38, 40
+            Case 8, 9, 13, 27, 37, 39, 35, 36, 46, 38, 40
                 Return MyBase.ProcessCmdKey(msg, keyData)
             Case Else
                 '' block all other keys
