@@ -616,6 +616,7 @@ Partial Public Class ucDataReport
             rectborder.Width = 1
         End If
         pGraphic.DrawRectangle(rectborder, rectangle.X, rectangle.Y, rectangle.Width, rectangle.Height)
+        rectborder.Dispose()
     End Sub
 
 
