@@ -21,6 +21,7 @@ Namespace LanviRioComponent
       Else
         mZoomScale = Me.CurZoomScale
       End If
+      Dim mCellFont As New Font("宋体", 10 * mZoomScale)
 
       '初始化表格
       Cols = 14
@@ -80,7 +81,7 @@ Namespace LanviRioComponent
           Cells(mIRow, mICol).StrFormat = mStrF
           ' Font size follows the zoom, 10 points at scale 1, so screen text grows with the drawn
           ' page.
-          Cells(mIRow, mICol).DrawFont = New Font("宋体", 10 * mZoomScale)
+          Cells(mIRow, mICol).DrawFont = mCellFont
           If pIsPrint Then
             Cells(mIRow, mICol).DrawPen.Width = 0.25
           Else
@@ -274,6 +275,7 @@ Namespace LanviRioComponent
       Else
         mZoomScale = Me.CurZoomScale
       End If
+      Dim mCellFont As New Font("宋体", 10 * mZoomScale)
 
       Cols = 12
       Rows = 59
@@ -318,7 +320,7 @@ Namespace LanviRioComponent
           mStrF.LineAlignment = StringAlignment.Center
           mStrF.Alignment = StringAlignment.Center
           Cells(mIRow, mICol).StrFormat = mStrF
-          Cells(mIRow, mICol).DrawFont = New Font("宋体", 10 * mZoomScale)
+          Cells(mIRow, mICol).DrawFont = mCellFont
           If pIsPrint Then
             Cells(mIRow, mICol).DrawPen.Width = 0.25
           Else
@@ -486,6 +488,7 @@ Namespace LanviRioComponent
       Else
         mZoomScale = Me.CurZoomScale
       End If
+      Dim mCellFont As New Font("宋体", 10 * mZoomScale)
 
       Cols = 13
       Rows = 59
@@ -533,7 +536,7 @@ Namespace LanviRioComponent
           mStrF.LineAlignment = StringAlignment.Center
           mStrF.Alignment = StringAlignment.Center
           Cells(mIRow, mICol).StrFormat = mStrF
-          Cells(mIRow, mICol).DrawFont = New Font("宋体", 10 * mZoomScale)
+          Cells(mIRow, mICol).DrawFont = mCellFont
           If pIsPrint Then
             Cells(mIRow, mICol).DrawPen.Width = 0.25
           Else
