@@ -147,6 +147,23 @@ Public Class NorvoVelTests
     End Sub
 
     <Fact>
+    Public Sub ClearingReportRowsStayInsideThePageFrame()
+        Dim uc As New ucDataReport
+        uc.PrintingSet = New CDataType.TPrintSet(True)
+        ReDim uc.ClearSurAmount(39)
+        uc.ReportStyle = CDataType.TReportStyle.ClearSurAmountReport
+        uc.InitialPagesAndCombox()
+        Dim t As Type = GetType(ucDataReport)
+        Using bmp As New Bitmap(200, 300), g As Graphics = Graphics.FromImage(bmp)
+            t.GetMethod("StartDrawing", Hidden).Invoke(uc, New Object() {g, 1, uc.ReportStyle, True})
+        End Using
+        Dim frame As RectangleF = CType(t.GetField("PageFrameRect", Hidden).GetValue(uc), RectangleF)
+        Dim cells(,) As Cell = CType(t.GetField("Cells", Hidden).GetValue(uc), Cell(,))
+        ' Row 89, the page number row, is the last row of the grid.
+        Assert.InRange(cells(89, 0).Top + cells(89, 0).Height, frame.Top, frame.Bottom + 0.01!)
+    End Sub
+
+    <Fact>
     Public Sub DrawingPrintsTheCurrentPageOncePerCopy()
         Dim uc As ucDrawingOutput = NewDrawing(7, False)
         Dim t As Type = GetType(ucDrawingOutput)

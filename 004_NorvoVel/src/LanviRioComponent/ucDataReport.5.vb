@@ -26,6 +26,7 @@ Namespace LanviRioComponent
             ' Fonts follow the preview zoom on screen. Pen widths below are fixed and do not
             ' scale.
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
+            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
             Cols = 11 : Rows = 58
             ReDim ColWidth(10)
             ReDim RowHeight(57)
@@ -77,7 +78,7 @@ Namespace LanviRioComponent
                     strFormat.LineAlignment = Drawing.StringAlignment.Center
                     strFormat.Alignment = Drawing.StringAlignment.Center
                     Cells(i, j).StrFormat = strFormat
-                    Cells(i, j).DrawFont = New Drawing.Font("宋体", 10 * PenWidthFactor)
+                    Cells(i, j).DrawFont = CellFont
                     ' A thinner pen is used for print than for screen preview.
                     If pIsPrint = True Then Cells(i, j).DrawPen.Width = 0.25 Else Cells(i, j).DrawPen.Width = 0.5
                     Cells(i, j).Draw()
@@ -242,6 +243,7 @@ Namespace LanviRioComponent
             On Error Resume Next
             DrawBaseStyle(pGraphic, pIsPrint)
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
+            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
             Cols = 7 : Rows = 35
             ReDim ColWidth(6)
             ReDim RowHeight(34)
@@ -281,7 +283,7 @@ Namespace LanviRioComponent
                     strFormat.LineAlignment = Drawing.StringAlignment.Center
                     strFormat.Alignment = Drawing.StringAlignment.Center
                     Cells(i, j).StrFormat = strFormat
-                    Cells(i, j).DrawFont = New Drawing.Font("宋体", 10 * PenWidthFactor)
+                    Cells(i, j).DrawFont = CellFont
                     If pIsPrint = True Then Cells(i, j).DrawPen.Width = 0.25 Else Cells(i, j).DrawPen.Width = 0.5
                     Cells(i, j).Draw()
                 Next
@@ -380,17 +382,18 @@ Namespace LanviRioComponent
             On Error Resume Next
             DrawBaseStyle(pGraphic, pIsPrint)
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
+            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
             Cols = 7 : Rows = 90
             ReDim ColWidth(6)
             ReDim RowHeight(89)
             ReDim Cells(89, 6)
             For i = 0 To 89
-                ' Rows 6 to 83 are half height (H/100) so they can be merged in pairs. The other
-                ' 12 rows are H/50.
+                ' Rows 6 to 83 are half height (H/102) so they can be merged in pairs. The other
+                ' 12 rows are H/51.
                 If i > 5 And i < 84 Then
-                    RowHeight(i) = PageFrameRect.Height / 100
+                    RowHeight(i) = PageFrameRect.Height / 102
                 Else
-                    RowHeight(i) = PageFrameRect.Height / 50
+                    RowHeight(i) = PageFrameRect.Height / 51
                 End If
             Next
             ' Seven equal columns, each W/7.
@@ -419,7 +422,7 @@ Namespace LanviRioComponent
                     strFormat.LineAlignment = Drawing.StringAlignment.Center
                     strFormat.Alignment = Drawing.StringAlignment.Center
                     Cells(i, j).StrFormat = strFormat
-                    Cells(i, j).DrawFont = New Drawing.Font("宋体", 10 * PenWidthFactor)
+                    Cells(i, j).DrawFont = CellFont
                     If pIsPrint = True Then Cells(i, j).DrawPen.Width = 0.25 Else Cells(i, j).DrawPen.Width = 0.5
                     Cells(i, j).Draw()
                 Next
@@ -565,6 +568,7 @@ Namespace LanviRioComponent
             On Error Resume Next
             DrawBaseStyle(pGraphic, pIsPrint)
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
+            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
             Cols = 17 : Rows = 35
             ReDim ColWidth(16)
             ReDim RowHeight(34)
@@ -605,7 +609,7 @@ Namespace LanviRioComponent
                     strFormat.LineAlignment = Drawing.StringAlignment.Center
                     strFormat.Alignment = Drawing.StringAlignment.Center
                     Cells(i, j).StrFormat = strFormat
-                    Cells(i, j).DrawFont = New Drawing.Font("宋体", 10 * PenWidthFactor)
+                    Cells(i, j).DrawFont = CellFont
 
                     If pIsPrint = True Then Cells(i, j).DrawPen.Width = 0.25 Else Cells(i, j).DrawPen.Width = 0.5
                     Cells(i, j).Draw()
