@@ -7,6 +7,7 @@ Partial Public Class ucDataReport
     '总页数
 
     '数据定义
+    Private mCellFonts As New System.Collections.Generic.List(Of Font)
 #End Region
 
 #Region "报表基础显示函数"
@@ -44,6 +45,7 @@ Partial Public Class ucDataReport
         Me.Rows = Rows
         ReDim ColWidth(Cols - 1)
         ReDim RowHeight(Rows - 1)
+        ReleaseCellFonts()
         ReDim Cells(Rows - 1, Cols - 1)
         '设置行高
         For curR = 0 To Rows - 1
@@ -93,7 +95,7 @@ Partial Public Class ucDataReport
                 sf.Alignment = StringAlignment.Center
                 Me.Cells(curR, i).StrFormat = sf
                 ' The font size follows the preview zoom. Printing uses ZoomScale 1.
-                Cells(curR, i).DrawFont = New Font("宋体", 10 * ZoomScale) '设置为缩小后的尺寸
+                Cells(curR, i).DrawFont = NewCellFont(New Font("宋体", 10 * ZoomScale)) '设置为缩小后的尺寸
                 If pIsPrint Then
                     ' Printing uses a thinner border (0.25) than the screen preview (0.5).
                     Cells(curR, i).DrawPen.Width = 0.25
@@ -169,7 +171,7 @@ Partial Public Class ucDataReport
 
 
         '//设置字体
-        Cells(0, 0).DrawFont = New Font("宋体", 18 * ZoomScale, FontStyle.Bold)
+        Cells(0, 0).DrawFont = NewCellFont(New Font("宋体", 18 * ZoomScale, FontStyle.Bold))
         '//设置内容
         Cells(0, 0).Text = Me.ReportName_A '标题
 
@@ -236,6 +238,7 @@ Partial Public Class ucDataReport
         Me.Rows = Rows
         ReDim ColWidth(Cols - 1)
         ReDim RowHeight(Rows - 1)
+        ReleaseCellFonts()
         ReDim Cells(Rows - 1, Cols - 1)
         '设置行高
         For curR = 0 To Rows - 1
@@ -277,7 +280,7 @@ Partial Public Class ucDataReport
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
                 Me.Cells(curR, i).StrFormat = sf
-                Cells(curR, i).DrawFont = New Font("宋体", 10 * ZoomScale) '设置为缩小后的尺寸
+                Cells(curR, i).DrawFont = NewCellFont(New Font("宋体", 10 * ZoomScale)) '设置为缩小后的尺寸
                 If pIsPrint Then
                     Cells(curR, i).DrawPen.Width = 0.25
                 Else
@@ -344,7 +347,7 @@ Partial Public Class ucDataReport
 
 
         '//设置字体
-        Cells(0, 0).DrawFont = New Font("宋体", 18 * ZoomScale, FontStyle.Bold)
+        Cells(0, 0).DrawFont = NewCellFont(New Font("宋体", 18 * ZoomScale, FontStyle.Bold))
         '//设置内容
         Cells(0, 0).Text = Me.ReportName_A '标题
 
@@ -742,6 +745,18 @@ Partial Public Class ucDataReport
             Next
             Cells(85, 5).Data = proAmountSumTotal
         End If
+    End Sub
+
+    Private Function NewCellFont(ByVal pFont As Font) As Font
+        mCellFonts.Add(pFont)
+        Return pFont
+    End Function
+
+    Private Sub ReleaseCellFonts()
+        For Each f As Font In mCellFonts
+            f.Dispose()
+        Next
+        mCellFonts.Clear()
     End Sub
 
 #End Region
