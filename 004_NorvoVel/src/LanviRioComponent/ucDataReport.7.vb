@@ -412,9 +412,9 @@ Public Class Cell
     Private Height_A As Single
 
     ''' <summary>
-    ''' DirectionRightToLeft lays out text starting from the right edge of the cell rectangle.
+    ''' Far alignment places text against the right edge of the cell rectangle.
     ''' </summary>
-    Private StrFormat_A As New StringFormat(StringFormatFlags.DirectionRightToLeft)
+    Private StrFormat_A As New StringFormat() With {.Alignment = StringAlignment.Far}
     Private DrawFont_A As New Font("宋体", 10)
     Private DrawPen_A As New Pen(Color.Black)
     Private DrawBrush_A As New SolidBrush(Color.Black)
