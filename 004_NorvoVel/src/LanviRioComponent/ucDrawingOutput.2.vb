@@ -115,6 +115,7 @@ Partial Public Class ucDrawingOutput
                 pdocDrawOutput.Print()
             End If
         Catch ex As Exception
+            MessageBox.Show("打印失败：" & ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
             pdocDrawOutput.Dispose()
         End Try
     End Sub
@@ -563,7 +564,7 @@ Partial Public Class ucDrawingOutput
                 If DesMaxXR < 118.11023712158203 Then '10m
                     DesMaxXR = 118.11023712158203  '10m
                 End If
-                If DesMaxXL < -118.11023712158203 Then  '10m
+                If DesMaxXL > -118.11023712158203 Then  '10m
                     DesMaxXL = -118.11023712158203  '10m
                 End If
                 .Height = TransectHeight + ExtendHTop + ExtendHDown
@@ -598,6 +599,7 @@ Partial Public Class ucDrawingOutput
                 IsHaveValue = False
             End If
             If IsHaveValue Then
+                IsHaveValue = False
                 For TransectCurNo = pTransects(pPageNo).Transects.GetUpperBound(0) To 0 Step -1
                     '只取只存在第二个表的最宽
                     If pTransects(pPageNo).Transects(TransectCurNo).OfPage = pPageNo AndAlso pTransects(pPageNo).Transects(TransectCurNo).OfCol = pColNo AndAlso pTransects(pPageNo).Transects(TransectCurNo).Border.Bound.Width > MaxWidth Then
