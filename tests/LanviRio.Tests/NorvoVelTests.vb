@@ -41,7 +41,7 @@ Public Class NorvoVelTests
         Return t
     End Function
 
-    Private Shared Function NewDrawing(ByVal n As Integer, ByVal withTable As Boolean) As ucDrawingOutput
+    Private Shared Function NewDrawing(ByVal n As Integer, ByVal withTable As Boolean, Optional ByVal t() As CDataType.TTransectOut = Nothing) As ucDrawingOutput
         Dim uc As New ucDrawingOutput
         Dim info As CDataType.TTableInfo
         info.ReportName = "横断面图" : info.ReportScale = "1:200" : info.ReportDate = Date.Now.Date
@@ -49,7 +49,7 @@ Public Class NorvoVelTests
         uc.HaveTransectTable = withTable
         uc.PrintingSet = New CDataType.TPrintSet(False)
         uc.DrawingScale = 200
-        uc.Transect = MakeTransects(n)
+        uc.Transect = If(t, MakeTransects(n))
         uc.TableInfo = info
         uc.DrawH1Text = True
         uc.DrawTWAreaText = True
@@ -116,6 +116,18 @@ Public Class NorvoVelTests
         Assert.Equal(uc.PageTotal, tp.Length)
         Assert.InRange(tp.Length, 2, 6)
         Assert.Equal(MakeTransects(7).Select(Function(t) t.PegName), names)
+
+        ' A first station wider and taller than a page (300 m each side, 100 m high) keeps its place.
+        Dim big() As CDataType.TTransectOut = MakeTransects(3)
+        For k As Integer = 0 To 4
+            big(0).Transects.TransectLines(0).Points(k).X *= 20
+        Next
+        big(0).Transects.TransectLines(0).Points(0).Y = 111.2
+        names.Clear()
+        For Each p As CDataType.TTransectPage In Pages(NewDrawing(3, False, big))
+            names.AddRange(p.Transects.Select(Function(x) x.PegName))
+        Next
+        Assert.Equal({"K0+000", "K0+020", "K0+040"}, names)
     End Sub
 
     <Fact>
@@ -166,6 +178,7 @@ Public Class NorvoVelTests
     <Fact>
     Public Sub DrawingPrintsTheCurrentPageOncePerCopy()
         Dim uc As ucDrawingOutput = NewDrawing(7, False)
+        uc.TraPrintWidth = 0.5 : uc.DesPrintWidth = 0.7
         Dim t As Type = GetType(ucDrawingOutput)
         t.GetField("PrintBeginNo", Hidden).SetValue(uc, -1)
         t.GetField("PrintEndNo", Hidden).SetValue(uc, -1)
@@ -175,6 +188,12 @@ Public Class NorvoVelTests
         doc.PrintController = preview
         doc.Print()
         Assert.Equal(3, preview.GetPreviewPageInfo().Length)
+        ' The screen keeps its own line widths after printing.
+        For Each tr As CDataType.TTransectOut In Pages(uc)(uc.PageCurNo).Transects
+            For Each ln As CDataType.TTransectLine In tr.Transects.TransectLines
+                Assert.All(ln.Points, Sub(pt) Assert.Equal(1.0F, pt.DrawPen.Width))
+            Next
+        Next
     End Sub
 
     <Fact>

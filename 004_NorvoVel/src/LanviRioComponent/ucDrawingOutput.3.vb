@@ -125,9 +125,10 @@ Partial Public Class ucDrawingOutput
                 Me.TransectPage(CurMaxRow).Transects(CurMaxCol).DrawZeroForDWG.Y = Me.CurPageBound.Height - TransectPage(CurMaxRow).Transects(CurMaxCol).DrawZero.Y
                 CurRow += 1
 
-                ' Overflowing in both directions resets the column state and the bound but keeps
-                ' the page index. The next transect is then tested as if the column were empty.
-                If NewBound.Bound.Width + Space > Me.ValidDrawBound.Width AndAlso NewBound.Bound.Height + VSpace > Me.ValidDrawBound.Height Then
+                ' Overflowing in both directions, with transects still to come, starts a new page
+                ' and resets the column state and the bound. The next transect then begins that page.
+                If i < Transects_A.GetUpperBound(0) AndAlso NewBound.Bound.Width + Space > Me.ValidDrawBound.Width AndAlso NewBound.Bound.Height + VSpace > Me.ValidDrawBound.Height Then
+                    CurMaxRow += 1
                     CurLookZero = 0
                     CurRow = 0
                     Col = 0
@@ -347,9 +348,11 @@ Partial Public Class ucDrawingOutput
         On Error Resume Next
 
         If Me.TransectPage IsNot Nothing Then
-            If Me.TransectPage.GetUpperBound(0) < pPageNo Then Exit Sub
-            If Me.TransectPage(pPageNo).Transects Is Nothing Then Exit Sub
+            If Me.TransectPage.GetUpperBound(0) < pPageNo Then CurPen.Dispose() : CurSolidBrush.Dispose() : Exit Sub
+            If Me.TransectPage(pPageNo).Transects Is Nothing Then CurPen.Dispose() : CurSolidBrush.Dispose() : Exit Sub
         Else
+            CurPen.Dispose()
+            CurSolidBrush.Dispose()
             Exit Sub
         End If
         ' On screen the zoom scale applies and the pen is 1 pixel. In print, 0.254 turns units
@@ -378,7 +381,7 @@ Partial Public Class ucDrawingOutput
                 CurPen.DashPattern = pattern
 
                 HeightTriangleHeight = 0 / Me.DrawingScale_A * 3.937008F
-                TextHeight = TextInfoExtend * 3.937008F
+                TextHeight = .Transects(i).TextInfoHeight
 
                 ' Dashed centre line at the drawing origin, from the bound's top down to where the
                 ' text band starts.
@@ -388,7 +391,7 @@ Partial Public Class ucDrawingOutput
                 If .Transects(i).Transects.TransectLines Is Nothing = False Then
                     For k = 0 To .Transects(i).Transects.TransectLines.GetUpperBound(0)
 
-                        Dim DwgX1 As Single, DwgY1 As Single, DwgX2 As Single, DwgY2 As Single
+                        Dim DwgX1 As Single, DwgY1 As Single, DwgX2 As Single, DwgY2 As Single, OldPenWidth As Single
                         If .Transects(i).Transects.TransectLines(k).Points Is Nothing = False Then
                             For j = 0 To .Transects(i).Transects.TransectLines(k).Points.GetUpperBound(0) - 1
                                 ' Only printing changes pen widths. Each segment is drawn with the
@@ -396,6 +399,7 @@ Partial Public Class ucDrawingOutput
                                 ' print width.
                                 If pIsPrint = False Then
                                 Else
+                                    OldPenWidth = Me.TransectPage(pPageNo).Transects(i).Transects.TransectLines(k).Points(j + 1).DrawPen.Width
                                     Select Case Me.TransectPage(pPageNo).Transects(i).Transects.TransectLines(k).LineID
                                         Case 0
                                             Me.TransectPage(pPageNo).Transects(i).Transects.TransectLines(k).Points(j + 1).DrawPen.Width = TraPrintWidth
@@ -420,6 +424,7 @@ Partial Public Class ucDrawingOutput
                                 DwgX2 = (CType(Me.TransectPage(pPageNo).Transects(i).Transects.TransectLines(k).Points(j + 1).X, Single) + .Transects(i).DrawZero.X) * Rate * k1 - Space
                                 DwgY2 = (-1 * CType(Me.TransectPage(pPageNo).Transects(i).Transects.TransectLines(k).Points(j + 1).Y, Single) + .Transects(i).DrawZero.Y) * Rate * k1 - Space
                                 pGraphic.DrawLine(Me.TransectPage(pPageNo).Transects(i).Transects.TransectLines(k).Points(j + 1).DrawPen, DwgX1, DwgY1, DwgX2, DwgY2)
+                                If pIsPrint Then Me.TransectPage(pPageNo).Transects(i).Transects.TransectLines(k).Points(j + 1).DrawPen.Width = OldPenWidth
 
                             Next
 
@@ -452,6 +457,8 @@ Partial Public Class ucDrawingOutput
             Next
 
         End With
+        CurPen.Dispose()
+        CurSolidBrush.Dispose()
 
     End Sub
 
@@ -654,6 +661,8 @@ Partial Public Class ucDrawingOutput
 
         Catch ex As Exception
 
+        Finally
+            If CurPen IsNot Nothing Then CurPen.Dispose()
         End Try
     End Sub
 
@@ -744,6 +753,10 @@ Partial Public Class ucDrawingOutput
 
         Catch ex As Exception
 
+        Finally
+            CurPen.Dispose()
+            SolidBrush.Dispose()
+            If TextFont IsNot Nothing Then TextFont.Dispose()
         End Try
     End Sub
 
