@@ -190,6 +190,9 @@ Partial Public Class ucDrawingOutput
             TextBound.Location = TextPtr
             pGraphic.DrawString(sText, MyFont, TmpBrush, TextBound, TmpAlignment)
         End If
+        If MyFont IsNot Nothing Then MyFont.Dispose()
+        TmpBrush.Dispose()
+        TmpAlignment.Dispose()
     End Sub
     ''' <summary>
     ''' This recomputes PageFrameRect in screen units and derives ValidDrawBound, the area left for
@@ -255,6 +258,7 @@ Partial Public Class ucDrawingOutput
         If pIfVisual = True Then
             pGraphic.DrawRectangle(Framepan, Me.PageFrameRect.X, Me.PageFrameRect.Y, Me.PageFrameRect.Width, Me.PageFrameRect.Height)
         End If
+        Framepan.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the frame and a 120 by 24 title block in the bottom right corner. There are three
@@ -426,6 +430,11 @@ Partial Public Class ucDrawingOutput
             t.Height = 24 * tmpx
             pGraphic.DrawString(tmpText, tmpMyFont, myBrush, t, TmpAlignment)
         Catch ex As Exception
+        Finally
+            Framepan.Dispose()
+            myBrush.Dispose()
+            TmpAlignment.Dispose()
+            If tmpMyFont IsNot Nothing Then tmpMyFont.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -614,7 +623,12 @@ Partial Public Class ucDrawingOutput
             If t.X >= Me.PageFrameRect.X Then
                 pGraphic.DrawString(Me.TableInfo.UnitName, tmpMyFont, myBrush, t, TmpAlignment)
             End If
+            tmpMyFont.Dispose()
         Catch ex As Exception
+        Finally
+            Framepan.Dispose()
+            myBrush.Dispose()
+            TmpAlignment.Dispose()
         End Try
     End Sub
 End Class
