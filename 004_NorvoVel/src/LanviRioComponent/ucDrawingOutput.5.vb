@@ -24,6 +24,7 @@ Partial Public Class ucDrawingOutput
     Protected Sub PageFrame3(ByVal pGraphic As Graphics, Optional ByVal pIsPrint As Boolean = False)
         Dim Pen1 As New Pen(Color.Black)
         Dim MyBrush As New SolidBrush(Color.Black)
+        Dim CurFont As Font = Nothing
         ' Any exception is swallowed, so a failure partway leaves the block partly drawn with no
         ' report.
         Try
@@ -37,7 +38,6 @@ Partial Public Class ucDrawingOutput
             Dim RectFrame As System.Drawing.RectangleF
             Dim TextRect As System.Drawing.RectangleF
             Dim Scale As Single
-            Dim CurFont As Font
             If Not pIsPrint Then
                 ' On screen, offsets are in millimetres and are scaled by 3.937008 per mm times
                 ' the zoom. At zoom 1 the block is 210 * 3.937008 = 826.77 units wide and 94.49
@@ -311,6 +311,10 @@ Partial Public Class ucDrawingOutput
             TextRect.Height = 8.0! * Scale
             pGraphic.DrawString(TextForDraw, CurFont, MyBrush, TextRect, frmat)
         Catch ex As Exception
+        Finally
+            If CurFont IsNot Nothing Then CurFont.Dispose()
+            MyBrush.Dispose()
+            Pen1.Dispose()
         End Try
     End Sub
 
