@@ -400,7 +400,7 @@ Partial Public Class ucDrawingOutput
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
