@@ -118,9 +118,9 @@ Partial Public Class ucDrawingOutput
 
         ''' <summary>
         ''' Builds a copy with new arrays at every level, so the division in TransectToDWG never
-        ''' changes the source pages. Returns Nothing when the source has no transects. The source's
-        ''' TransectLines must not be Nothing; otherwise the exception is swallowed and the result
-        ''' is Nothing too. Border is not copied, only the flipped Y limits derived from it.
+        ''' changes the source pages. Returns Nothing when the source has no transects. A source
+        ''' transect whose TransectLines is Nothing is copied without lines. Border is not copied,
+        ''' only the flipped Y limits derived from it.
         ''' </summary>
         Private Function CopyTransectPage(ByVal pSourcePage As CDataType.TTransectPage) As CDataType.TTransectPage
             Try
@@ -167,6 +167,7 @@ Partial Public Class ucDrawingOutput
                     mDestPage.Transects(I).Transects.Text = pSourcePage.Transects(I).Transects.Text
                     mDestPage.Transects(I).Transects.TraHeight = pSourcePage.Transects(I).Transects.TraHeight
 
+                    If Not pSourcePage.Transects(I).Transects.TransectLines Is Nothing Then
                     ReDim mDestPage.Transects(I).Transects.TransectLines(pSourcePage.Transects(I).Transects.TransectLines.GetUpperBound(0))
                     For J = 0 To mDestPage.Transects(I).Transects.TransectLines.GetUpperBound(0)
                         mDestPage.Transects(I).Transects.TransectLines(J).CenterHeight _
@@ -205,6 +206,7 @@ Partial Public Class ucDrawingOutput
                             Next
                         End If
                     Next
+                    End If
                 Next
                 CopyTransectPage = mDestPage
             Catch Ex As Exception
@@ -379,7 +381,8 @@ Partial Public Class ucDrawingOutput
                 mErrMessage = ""
                 Save = mErrMessage
             Catch Ex As Exception
-
+                If iPrg <> -1 AndAlso iPrg <> 65535 Then enddwg()
+                Save = mErrMessage & Ex.Message
             End Try
         End Function
 
@@ -426,16 +429,16 @@ Partial Public Class ucDrawingOutput
                         settextdqstyle(1)
 
                         With DWGFram.FramText(I)
-                            ' Styles 1 and 3 both write a three-digit page number, e.g. page index
-                            ' 4 becomes "005". Style 2 writes "第5页". Any other style keeps the
-                            ' stored text. The stored frame text is overwritten for every page.
+                            ' Style 1 writes a three-digit page number, e.g. page index
+                            ' 4 becomes "005". Style 2 writes "第5页". Style 3 and any other style
+                            ' keep the stored text. Styles 1 and 2 overwrite it for every page.
                             Select Case DWGFram.FramText(I).PageNoOfFramStyle
                                 Case 1  '显示三位数的页码
                                     DWGFram.FramText(I).Text = (pCurPageNo + 1).ToString("000")
                                 Case 2  '显示第几页格式
                                     DWGFram.FramText(I).Text = "第" & pCurPageNo + 1 & "页"
                                 Case 3  '原样显示文本
-                                    DWGFram.FramText(I).Text = (pCurPageNo + 1).ToString("000")
+                                    ' The stored text is kept.
                             End Select
 
                             tmptext = CStr(DWGFram.FramText(I).Text.Clone)
@@ -455,8 +458,8 @@ Partial Public Class ucDrawingOutput
                 Dim I, J, K As Integer
                 Dim mTmpPoint As PointF
 
-                ' Transects and TransectLines are not checked for Nothing. A page without them
-                ' throws, and the catch leaves that page with its frame only.
+                ' Transects is not checked for Nothing. A page without it throws, and the catch
+                ' leaves that page with its frame only.
                 For I = 0 To DWGTransectPage(pCurPageNo).Transects.GetUpperBound(0)
                     '以单元中的理论推出的中心点为坐标原点
                     setrbase(DWGTransectPage(pCurPageNo).Transects(I).DrawZeroForDWG.X _
@@ -465,6 +468,7 @@ Partial Public Class ucDrawingOutput
                     ' it at 7.
                     chgltype(0)
 
+                    If Not DWGTransectPage(pCurPageNo).Transects(I).Transects.TransectLines Is Nothing Then
                     For J = 0 To DWGTransectPage(pCurPageNo).Transects(I).Transects.TransectLines.GetUpperBound(0)
                         If Not DWGTransectPage(pCurPageNo).Transects(I).Transects.TransectLines(J).Points Is Nothing Then
                             ' LineID 0 draws in colour 3; 201 to 207 and 220 draw in colour 4.
@@ -489,10 +493,9 @@ Partial Public Class ucDrawingOutput
                                     chgcolor(4)
                                 Case Else
                                     ' A LineID not listed above takes its colour from the previous
-                                    ' line, so J must be above 0 here. If the first line has such
-                                    ' an ID, this reads index -1 and the exception stops drawing
-                                    ' the rest of this page.
-                                    If DWGTransectPage(pCurPageNo).Transects(I).Transects.TransectLines(J - 1).LineID > 0 Then
+                                    ' line. The first line has no previous line and takes
+                                    ' colour 2.
+                                    If J > 0 AndAlso DWGTransectPage(pCurPageNo).Transects(I).Transects.TransectLines(J - 1).LineID > 0 Then
                                         chgcolor(6)
                                     Else
                                         chgcolor(2)
@@ -534,6 +537,7 @@ Partial Public Class ucDrawingOutput
 
                         End If
                     Next
+                    End If
 
                     With DWGTransectPage(pCurPageNo).Transects(I)
                         ' Replaces the Y limits set in CopyTransectPage. The centre line then runs
