@@ -375,6 +375,12 @@ Namespace LanviRioComponent
                     pGraphic.DrawRectangle(TablePen, pRect.X, pRect.Y, pRect.Width, pRect.Height)
                 End Sub
 
+                Public Sub Dispose()
+                    Align.Dispose()
+                    Brush.Dispose()
+                    TablePen.Dispose()
+                End Sub
+
             End Class
 
             Private Class CItemCol
@@ -553,6 +559,8 @@ Namespace LanviRioComponent
                     itemCol.Items(1).Font = DefFont
 
                     itemCol.Create(pGraphic)
+                    itemCol.Items(0).Dispose()
+                    itemCol.Items(1).Dispose()
 
                 Next
                 Dim itemEmpty As New CItemCol
@@ -586,6 +594,8 @@ Namespace LanviRioComponent
                         itemEmpty.Items(1).Font = DefFont
 
                         itemEmpty.Create(pGraphic)
+                        itemEmpty.Items(0).Dispose()
+                        itemEmpty.Items(1).Dispose()
 
                     Next
 
@@ -596,6 +606,14 @@ Namespace LanviRioComponent
                 ' Height stays 0 until Create has run.
                 Height_A = nGroup * (itemCol.Height * 2)
 
+                itemColTransect.Items(0).Dispose()
+                itemColTransect.Items(1).Dispose()
+                itemColTransect.Dispose()
+                itemFirstCol.Dispose()
+                itemCol.Dispose()
+                itemEmpty.Dispose()
+                pItem.Dispose()
+                DefFont.Dispose()
             End Sub
 
         End Class
