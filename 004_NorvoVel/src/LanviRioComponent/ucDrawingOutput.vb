@@ -640,7 +640,7 @@ Partial Public Class ucDrawingOutput
     Private Sub mnuNextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNextPage.Click
         Try
             If TransectPage Is Nothing Then Exit Sub
-            If PageCurNo_A <= TransectPage.GetUpperBound(0) Then GoPage(PageCurNo_A + 1)
+            If PageCurNo_A < TransectPage.GetUpperBound(0) Then GoPage(PageCurNo_A + 1)
         Catch ex As Exception
 
         End Try
