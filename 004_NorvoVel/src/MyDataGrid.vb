@@ -94,6 +94,7 @@ Public Class MyDataGrid
                   Exit Sub
                End If
          End Select
+         MyBase.OnMouseMove(e)
       Catch ex As Exception
       End Try
    End Sub
@@ -173,7 +174,7 @@ Public Class MyDataGrid
          ' row reads 1.
          While (y < rows - rowHeight) And (row < Cm.Count)
             s = String.Format("{0}", row + 1)
-            e.Graphics.DrawString(s, Me.Font, New SolidBrush(Color.Black), 12, y)
+            e.Graphics.DrawString(s, Me.Font, Brushes.Black, 12, y)
 
             y += rowHeight
             row += 1
@@ -224,7 +225,7 @@ Public Class MyDataGrid
          dtb.DefaultView.AllowNew = True
 
          For row = 1 To pRows
-            ReDim drwTmp1(dtb.Columns.Count - 1)
+            ReDim Preserve drwTmp1(dtb.Columns.Count - 1)
             dtb.LoadDataRow(drwTmp1, True)
             drwTmp = dtb.NewRow
          Next
