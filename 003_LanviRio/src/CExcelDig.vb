@@ -397,7 +397,7 @@ Public Class CExcelDig
             If DigRecords Is Nothing Then Exit Sub
             ' One buffer row per record, with columns 0 to 13. The record index is also the buffer
             ' row, so records 0 to 23 are page 1, 24 to 47 are page 2, and so on.
-            ReDim Preserve gudtInterface.udtBodyCells(UBound(DigRecords), 13)
+            ReDim gudtInterface.udtBodyCells(UBound(DigRecords), 13)
 
             For i As Long = 0 To UBound(DigRecords)
                 '写入排序号
