@@ -32,7 +32,7 @@ Namespace Forms
         End Sub
 
         Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-            If txtNewPwd.Text <> txtConfirmPwd.Text Then
+            If StrComp(txtNewPwd.Text, txtConfirmPwd.Text, CompareMethod.Binary) <> 0 Then
                 MessageBox.Show("两次输入的新密码不一致！", "错误", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 txtConfirmPwd.Select()
                 Exit Sub
