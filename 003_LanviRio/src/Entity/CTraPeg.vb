@@ -2104,7 +2104,7 @@ Public Class CTraPeg
         Dim i As Integer
         Try
 
-            strSql = "Select lineno From line Where pegid = " & PegID & " And lineno >0 and lineno < 200  Order by lineno"
+            strSql = "Select lineno From line Where pegid = " & PegID & " And lineno >0 and lineno <= 200  Order by lineno"
             objDr = gobjDB.SelectDB(strSql)
             ' The array is reset first, so with no rows ConsLines ends up Nothing and False is
             ' returned.
@@ -2149,7 +2149,7 @@ Public Class CTraPeg
 
             ' Same as InitialAllConsLine, but each line gets only PegId and LineNo, and no points
             ' are loaded.
-            strSql = "Select lineno From line Where pegid = " & PegID & " And lineno >0 and lineno < 200  Order by lineno"
+            strSql = "Select lineno From line Where pegid = " & PegID & " And lineno >0 and lineno <= 200  Order by lineno"
             objDr = gobjDB.SelectDB(strSql)
             objConsLines_A = Nothing
             While objDr.Read
