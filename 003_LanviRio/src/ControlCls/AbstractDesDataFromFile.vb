@@ -110,7 +110,7 @@ Public Class AbstractDesDataFromFile
         End With
         ' PointNo is the position of the point in the array, counted from 0.
         pTraPoint.PointNo = Count
-        pTraPoint.LineNo = 220
+        pTraPoint.LineNo = Common.CLineNo.LINE_DES
         TraPeg.DesLine.DesPoints(Count) = pTraPoint
 
     End Sub

@@ -353,7 +353,7 @@ Partial Public Class CDesLineCalControl
                                     If objSurveyPoint Is Nothing Then
                                         blnKeep = False
                                         SetDesPoints(1, intFirstDesPoint, objDesPointArr, objLSideSlopeDesPointArr)
-                                        SetDesLine(201, objLKeepOutWallPointArr, Nothing, -1)
+                                        SetDesLine(CLineNo.LINE_LEFTWALL, objLKeepOutWallPointArr, Nothing, -1)
                                         If Not pIsBatch Then
                                             MessageBox.Show("左侧挡土墙数据有误,请修改设计参数！")
                                         End If
@@ -374,7 +374,7 @@ Partial Public Class CDesLineCalControl
                                         '没找到挡土墙与地面线的交点
                                         If objSurveyPoint Is Nothing Then
                                             blnKeep = False
-                                            SetDesLine(201, objLKeepOutWallPointArr, Nothing, -1)
+                                            SetDesLine(CLineNo.LINE_LEFTWALL, objLKeepOutWallPointArr, Nothing, -1)
                                             If Not pIsBatch Then
                                                 MessageBox.Show("左侧地面线和挡土墙无交点,请调整地面线数据!")
                                             End If
@@ -714,7 +714,7 @@ Partial Public Class CDesLineCalControl
                                     If objSurveyPoint Is Nothing Then
                                         blnKeep = False
                                         SetDesPoints(1, intFirstDesPoint, objDesPointArr, objLAvertSideSlopeDesPointArr)
-                                        SetDesLine(202, objRKeepOutWallPointArr, Nothing, -1)
+                                        SetDesLine(CLineNo.LINE_RIGHTWALL, objRKeepOutWallPointArr, Nothing, -1)
                                         If Not pIsBatch Then
                                             MessageBox.Show("右侧挡土墙数据有误,请修改设计参数！")
                                         End If
@@ -732,7 +732,7 @@ Partial Public Class CDesLineCalControl
                                         objSurveyPoint = GetWallCrossTraPoint(objRKeepOutWallPointArr, TLeftRightType.RIGHT, objRJGLeftDesPointArr, objRJGRightDesPointArr, pExtendType)
                                         If objSurveyPoint Is Nothing Then
                                             blnKeep = False
-                                            SetDesLine(202, Nothing, objRKeepOutWallPointArr, -1)
+                                            SetDesLine(CLineNo.LINE_RIGHTWALL, Nothing, objRKeepOutWallPointArr, -1)
                                             If Not pIsBatch Then
                                                 MessageBox.Show("右侧地面线和挡土墙无交点,请调整地面线数据!")
                                             End If
@@ -892,32 +892,32 @@ Partial Public Class CDesLineCalControl
             CutRepeatPoints(objAvertDesPointArr)
 
             '设置设计线
-            SetDesLine(objDesPointArr, 220, True)
-            SetDesLine(objAvertDesPointArr, 230, True)
+            SetDesLine(objDesPointArr, CLineNo.LINE_DES, True)
+            SetDesLine(objAvertDesPointArr, CLineNo.LINE_DES_SHOULDER, True)
             If objTraPeg_A.ContractType = TProjectType.RAILROAD Then
-                SetDesLine(207, objLStartDesPointArr, objLAvertStartDesPointArr, intHalfNum)
+                SetDesLine(CLineNo.LINE_SURFACE, objLStartDesPointArr, objLAvertStartDesPointArr, intHalfNum)
             Else
-                SetDesLine(207, objRSurfacePointArr, objAvertRSurfacePointArr, intHalfNum)
+                SetDesLine(CLineNo.LINE_SURFACE, objRSurfacePointArr, objAvertRSurfacePointArr, intHalfNum)
             End If
 
             If Not objLJGRightDesPointArr Is Nothing Then
-                SetDesLine(201, objLJGRightDesPointArr, Nothing, -1)
+                SetDesLine(CLineNo.LINE_LEFTWALL, objLJGRightDesPointArr, Nothing, -1)
             End If
             If Not objRJGRightDesPointArr Is Nothing Then
-                SetDesLine(202, Nothing, objRJGRightDesPointArr, -1)
+                SetDesLine(CLineNo.LINE_RIGHTWALL, Nothing, objRJGRightDesPointArr, -1)
             End If
 
             If Not objLDrainPointArr Is Nothing Then
-                SetDesLine(203, objLDrainPointArr, Nothing, -1)
+                SetDesLine(CLineNo.LINE_LEFTDRAIN, objLDrainPointArr, Nothing, -1)
             End If
             If Not objRDrainPointArr Is Nothing Then
-                SetDesLine(204, Nothing, objRDrainPointArr, -1)
+                SetDesLine(CLineNo.LINE_RIGHTDRAIN, Nothing, objRDrainPointArr, -1)
             End If
             If Not objBankDesPointArr Is Nothing Then
-                SetDesLine(205, objBankDesPointArr, Nothing, -1)
+                SetDesLine(CLineNo.LINE_LEFTCATCHWATER, objBankDesPointArr, Nothing, -1)
             End If
             If Not objAvertBankDesPointArr Is Nothing Then
-                SetDesLine(206, Nothing, objAvertBankDesPointArr, -1)
+                SetDesLine(CLineNo.LINE_RIGHTCATCHWATER, Nothing, objAvertBankDesPointArr, -1)
             End If
 
             ' When blnKeep is False, the previous FillDigType is left in place. The type is judged

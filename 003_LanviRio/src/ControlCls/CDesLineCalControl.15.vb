@@ -43,7 +43,7 @@ Partial Public Class CDesLineCalControl
             CutRepeatPoints(objTraPeg_A.DesLine.DesPoints)
             '设置所有的设计点的补偿点为false;
             SetCompartIsFalse(objTraPeg_A.DesLine.DesPoints)
-            SetDesLine(objTraPeg_A.DesLine.DesPoints, 220, False)
+            SetDesLine(objTraPeg_A.DesLine.DesPoints, CLineNo.LINE_DES, False)
             '判断该断面是填方为主，还是挖方为主
             '每一个断面都判断一次。
             objTraPeg_A.DesLine.FillDigType = JudgeFillDigType(objTraPeg_A.TraLine.TraPoints, objTraPeg_A.DesLine.DesPoints)

@@ -195,7 +195,7 @@ Namespace ControlCls
                     objConsStartPoint = objBeMakeConsLine.ConsPoints(0).Clone()
                     ' LineNo 220 and 0 mark which line the end touches and are read back below to
                     ' choose the source line.
-                    objConsStartPoint.LineNo = 220
+                    objConsStartPoint.LineNo = Common.CLineNo.LINE_DES
                     objConsStartPoint.PointNo = DesPointNo
                 End If
                 If objConsStartPoint Is Nothing Then  ''计算起点是否在地面线上
@@ -208,7 +208,7 @@ Namespace ControlCls
                     Return Nothing
                 End If
                 Dim objAreaLinePoints() As Entity.CSurveyPoint = Nothing
-                If objConsStartPoint.LineNo = 220 Then
+                If objConsStartPoint.LineNo = Common.CLineNo.LINE_DES Then
                     objAreaLinePoints = objBeMakeTraPeg.DesLine.DesPoints
                 ElseIf objConsStartPoint.LineNo = 0 Then
                     objAreaLinePoints = objBeMakeTraPeg.TraLine.TraPoints
@@ -237,7 +237,7 @@ Namespace ControlCls
                 If Not objConsEndPoint Is Nothing Then
                     Dim DesPointNo As Integer = objConsEndPoint.PointNo
                     objConsEndPoint = objBeMakeConsLine.ConsPoints(objBeMakeConsLine.ConsPoints.GetUpperBound(0)).Clone()
-                    objConsEndPoint.LineNo = 220
+                    objConsEndPoint.LineNo = Common.CLineNo.LINE_DES
                     objConsEndPoint.PointNo = DesPointNo
                 End If
                 If objConsEndPoint Is Nothing Then  ''计算终点是否在地面线上
@@ -251,7 +251,7 @@ Namespace ControlCls
                 End If
 
                 Dim objAreaLinePoints() As Entity.CSurveyPoint = Nothing
-                If objConsEndPoint.LineNo = 220 Then
+                If objConsEndPoint.LineNo = Common.CLineNo.LINE_DES Then
                     objAreaLinePoints = objBeMakeTraPeg.DesLine.DesPoints
                 ElseIf objConsEndPoint.LineNo = 0 Then
                     objAreaLinePoints = objBeMakeTraPeg.TraLine.TraPoints

@@ -39,7 +39,7 @@ Public Class DesDataFromFileByCSV
                     If Not peg Is Nothing Then
                         ' Each stored stake gets design line number 220, the same as in the text
                         ' reader.
-                        peg.DesLine.LineNo = 220
+                        peg.DesLine.LineNo = CLineNo.LINE_DES
                         m_SuccessTegs.Add(peg)
                         ' The stake goes to the success list and a clone of it goes to the
                         ' all-stakes list.

@@ -40,7 +40,7 @@ Public Class DesDataFromFileByTxt
                     If Not peg Is Nothing Then
                         ' Every stake that parses gets its design line number set to 220 before it
                         ' is stored.
-                        peg.DesLine.LineNo = 220
+                        peg.DesLine.LineNo = CLineNo.LINE_DES
                         m_SuccessTegs.Add(peg)
                         m_AllTegs.Add(peg.Clone())
                     End If

@@ -232,10 +232,10 @@ Namespace Entity
 
             ' The Line row checked and created here always uses line number 220. The Point row
             ' inserted below takes its line number from pDesPoint.
-            mSQL = "select * from Line where pegid=" & PegId & " and lineno=" & 220
+            mSQL = "select * from Line where pegid=" & PegId & " and lineno=" & CLineNo.LINE_DES
             mRs = gobjDB.SelectDB(mSQL)
             If Not mRs.Read Then
-                mSQL = PegId & "," & 220
+                mSQL = PegId & "," & CLineNo.LINE_DES
                 mSQL = "Insert into Line (pegid,lineno) Values(" & mSQL & ")"
                 gobjDB.Insert(mSQL)
             End If

@@ -1123,7 +1123,7 @@ Public Class CTraPeg
             gobjDB.Delete(strSql)
             ' The upper bound of 200 keeps the ground line (0) and the design lines (201 and
             ' above) out of the renumbering.
-            strSql = "Update Line Set lineno = lineno -1  Where pegid=" & lngPegid_A & " And (Lineno > " & pLineNo & " And Lineno <=" & 200 & ")"
+            strSql = "Update Line Set lineno = lineno -1  Where pegid=" & lngPegid_A & " And (Lineno > " & pLineNo & " And Lineno <=" & CLineNo.LINE_MAX_CONSLINE & ")"
             gobjDB.Update(strSql)
         Catch ex As Exception
 
@@ -1136,7 +1136,7 @@ Public Class CTraPeg
         Dim strSql As String
         Try
             strSql = "Delete From Line " & _
-                                            "Where pegid=" & PegID.ToString & " And LineNo>= " & 1 & " And LineNo <= " & 200
+                                            "Where pegid=" & PegID.ToString & " And LineNo>= " & CLineNo.LINE_MIN_CONSLINE & " And LineNo <= " & CLineNo.LINE_MAX_CONSLINE
             gobjDB.Delete(strSql)
             objConsLines_A = Nothing
             objConsLines_A = Nothing
@@ -1388,7 +1388,7 @@ Public Class CTraPeg
     Public Sub DeleteAllDesLine(Optional ByVal pIsDelete As Boolean = True)
         Dim strSql As String
         Try
-            strSql = "Delete From Line Where pegid=" & PegID.ToString & " and LineNo>=" & 201 & " and LineNo<=" & 230
+            strSql = "Delete From Line Where pegid=" & PegID.ToString & " and LineNo>=" & CLineNo.LINE_LEFTWALL & " and LineNo<=" & CLineNo.LINE_DES_SHOULDER
             gobjDB.Delete(strSql)
             '保留设计线,防止重复创建
             If pIsDelete Then ErasePoints(objDesLine_A)
@@ -1410,7 +1410,7 @@ Public Class CTraPeg
     Public Sub DeleteOtherDesLine()
         Dim strSql As String
         Try
-            strSql = "Delete From Line Where pegid=" & PegID.ToString & " and LineNo>=" & 201 & " and LineNo<=" & 230 & " and LineNo<>" & 220
+            strSql = "Delete From Line Where pegid=" & PegID.ToString & " and LineNo>=" & CLineNo.LINE_LEFTWALL & " and LineNo<=" & CLineNo.LINE_DES_SHOULDER & " and LineNo<>" & CLineNo.LINE_DES
             gobjDB.Delete(strSql)
             ErasePoints(objSurfaceLine_A)
             ErasePoints(objLeftWallLine_A)
@@ -1907,7 +1907,7 @@ Public Class CTraPeg
             ' Line numbers used by the delete ranges: 0 ground; 1 to 200 construction; 201 left
             ' wall; 202 right wall; 203 left drain; 204 right drain; 205 left catch water; 206
             ' right catch water; 207 surface; 220 design; 230 shoulder.
-            objDesLine_A.LineNo = 220
+            objDesLine_A.LineNo = CLineNo.LINE_DES
             objDesLine_A.LineName = "设计线"
             If objDesLine_A.InitialDesLine() Then
                 Return True
@@ -1927,7 +1927,7 @@ Public Class CTraPeg
             If objDesShoulderLine_A Is Nothing Then objDesShoulderLine_A = New CDesLine
 
             objDesShoulderLine_A.PegId = PegID
-            objDesShoulderLine_A.LineNo = 230
+            objDesShoulderLine_A.LineNo = CLineNo.LINE_DES_SHOULDER
 
             If objDesShoulderLine_A.InitialDesLine() Then
                 Return True
@@ -1946,7 +1946,7 @@ Public Class CTraPeg
             If objSurfaceLine_A Is Nothing Then objSurfaceLine_A = New CDesLine
             With objSurfaceLine_A
                 .PegId = PegID
-                .LineNo = 207
+                .LineNo = CLineNo.LINE_SURFACE
                 If .InitialDesLine() Then
                     Return True
                 Else
@@ -1966,7 +1966,7 @@ Public Class CTraPeg
             If objLeftWallLine_A Is Nothing Then objLeftWallLine_A = New CDesLine
             With objLeftWallLine_A
                 .PegId = PegID
-                .LineNo = 201
+                .LineNo = CLineNo.LINE_LEFTWALL
                 .InitialDesLine()
             End With
         Catch ex As Exception
@@ -1981,7 +1981,7 @@ Public Class CTraPeg
             If objRightWallLine_A Is Nothing Then objRightWallLine_A = New CDesLine
             With objRightWallLine_A
                 .PegId = PegID
-                .LineNo = 202
+                .LineNo = CLineNo.LINE_RIGHTWALL
                 .InitialDesLine()
             End With
         Catch ex As Exception
@@ -1997,7 +1997,7 @@ Public Class CTraPeg
             If objLeftDrainLine_A Is Nothing Then objLeftDrainLine_A = New CDesLine
             With objLeftDrainLine_A
                 .PegId = PegID
-                .LineNo = 203
+                .LineNo = CLineNo.LINE_LEFTDRAIN
                 .InitialDesLine()
             End With
         Catch ex As Exception
@@ -2012,7 +2012,7 @@ Public Class CTraPeg
             If objRightDrainLine_A Is Nothing Then objRightDrainLine_A = New CDesLine
             With objRightDrainLine_A
                 .PegId = PegID
-                .LineNo = 204
+                .LineNo = CLineNo.LINE_RIGHTDRAIN
                 .InitialDesLine()
             End With
         Catch ex As Exception
@@ -2028,7 +2028,7 @@ Public Class CTraPeg
             If objLeftCatchWaterLine_A Is Nothing Then objLeftCatchWaterLine_A = New CDesLine
             With objLeftCatchWaterLine_A
                 .PegId = PegID
-                .LineNo = 205
+                .LineNo = CLineNo.LINE_LEFTCATCHWATER
                 .InitialDesLine()
             End With
         Catch ex As Exception
@@ -2043,7 +2043,7 @@ Public Class CTraPeg
             If objRightCatchWaterLine_A Is Nothing Then objRightCatchWaterLine_A = New CDesLine
             With objRightCatchWaterLine_A
                 .PegId = PegID
-                .LineNo = 206
+                .LineNo = CLineNo.LINE_RIGHTCATCHWATER
                 .InitialDesLine()
             End With
         Catch ex As Exception

@@ -265,7 +265,7 @@ Partial Public Class CDLineDesign_Frm
             ucWall.TraHeight = 0.0
             ReDim Preserve paintLines(0)
             paintLines(0).OfPegID = objCurrPeg.PegID
-            paintLines(0).LineID = 220
+            paintLines(0).LineID = CLineNo.LINE_DES
             paintLines(0).Points = CCommon.PointsToPaint(pDesPoints, 0.0)
             paintLines(0).LineName = "挡土墙"
 
@@ -280,7 +280,7 @@ Partial Public Class CDLineDesign_Frm
             ucWall.TransectLines = paintLines
             ' This matches the LineID given to the wall line above, so the wall is the current
             ' line on ucWall.
-            ucWall.CurLineNo = 220
+            ucWall.CurLineNo = CLineNo.LINE_DES
             ucWall.Refresh(True)
         Catch ex As Exception
         Finally
@@ -338,7 +338,7 @@ Partial Public Class CDLineDesign_Frm
                 ReDim Preserve paintLines(n)
                 With paintLines(UBound(paintLines))
                     .OfPegID = objCurrPeg.PegID
-                    .LineID = 207
+                    .LineID = CLineNo.LINE_SURFACE
                     .LineName = "路拱"
                     .Points = CCommon.PointsToPaint(objCurrPeg.SurfaceLine.DesPoints, objCurrPeg.TraHeight)
                     For i = 0 To UBound(.Points)
@@ -359,7 +359,7 @@ Partial Public Class CDLineDesign_Frm
                 ReDim Preserve paintLines(n)
                 With paintLines(UBound(paintLines))
                     .OfPegID = objCurrPeg.PegID
-                    .LineID = 220
+                    .LineID = CLineNo.LINE_DES
                     .Points = CCommon.PointsToPaint(objCurrPeg.DesLine.DesPoints, objCurrPeg.TraHeight)
                     .LineName = "设计线"
                     For i = 0 To UBound(.Points)
@@ -385,7 +385,7 @@ Partial Public Class CDLineDesign_Frm
                 ReDim Preserve paintLines(UBound(paintLines) + 1)
                 With paintLines(UBound(paintLines))
                     .OfPegID = objCurrPeg.PegID
-                    .LineID = 201
+                    .LineID = CLineNo.LINE_LEFTWALL
                     .Points = CCommon.PointsToPaint(objCurrPeg.LeftWallLine.DesPoints, objCurrPeg.TraHeight)
                     .LineName = "左挡土墙"
                     For i = 0 To UBound(.Points)
@@ -400,7 +400,7 @@ Partial Public Class CDLineDesign_Frm
                 ReDim Preserve paintLines(UBound(paintLines) + 1)
                 With paintLines(UBound(paintLines))
                     .OfPegID = objCurrPeg.PegID
-                    .LineID = 202
+                    .LineID = CLineNo.LINE_RIGHTWALL
                     .Points = CCommon.PointsToPaint(objCurrPeg.RightWallLine.DesPoints, objCurrPeg.TraHeight)
                     .LineName = "右挡土墙"
                     For i = 0 To UBound(.Points)
@@ -414,7 +414,7 @@ Partial Public Class CDLineDesign_Frm
             ucPaint.TransectLines = paintLines
             ' 220 is the design line's LineID, so the design line is the one selected after each
             ' rebind.
-            ucPaint.CurLineNo = 220
+            ucPaint.CurLineNo = CLineNo.LINE_DES
             ucPaint.Refresh(pIsRefresh)
 
         Catch ex As Exception

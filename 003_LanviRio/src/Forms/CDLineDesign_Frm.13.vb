@@ -71,7 +71,7 @@ Partial Public Class CDLineDesign_Frm
                     ReDim Preserve .DesPoints(i)
                     .DesPoints(i) = New CDesPoint
                     .DesPoints(i).Pegid = objCurrPeg.PegID
-                    .DesPoints(i).LineNo = 220
+                    .DesPoints(i).LineNo = CLineNo.LINE_DES
                     .DesPoints(i).PointNo = i
                     If dtbDes.Rows.Count = 0 Then
                         .DesPoints(i).WidthToZero = 0
@@ -218,7 +218,7 @@ Partial Public Class CDLineDesign_Frm
 
                 With objCurrPeg.DesLine
                     objDesPoint.Pegid = objCurrPeg.PegID
-                    objDesPoint.LineNo = 220
+                    objDesPoint.LineNo = CLineNo.LINE_DES
                     objDesPoint.WidthToZero = CDbl(dtbDes.Rows(intRowIndex)("widthtozero"))
                     objDesPoint.AbHeight = CDbl(dtbDes.Rows(intRowIndex)("abheight"))
                     objDesPoint.HeightToZero = CDbl(dtbDes.Rows(intRowIndex)("heighttozero"))

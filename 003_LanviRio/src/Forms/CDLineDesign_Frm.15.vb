@@ -171,7 +171,7 @@ Partial Public Class CDLineDesign_Frm
                Me.UnSelectAll(Me.dgGLinePoints)
                Me.dgGLinePoints.Select(Point.PointID)
                ucPaint.CurLineNo = 0
-            Case 220
+            Case CLineNo.LINE_DES
                Call SetButtonState(objCurrPeg, TClickDgdType.DPOINTS_DGD)
                Call SetDLineDgdBK()
                Me.dgDLinePoints.CurrentRowIndex = Point.PointID
@@ -180,7 +180,7 @@ Partial Public Class CDLineDesign_Frm
                Me.UnSelectAll(Me.dgGLinePoints)
                Me.UnSelectAll(Me.dgDLinePoints)
                Me.dgDLinePoints.Select(Point.PointID)
-               ucPaint.CurLineNo = 220
+               ucPaint.CurLineNo = CLineNo.LINE_DES
 
          End Select
       Catch
@@ -196,18 +196,18 @@ Partial Public Class CDLineDesign_Frm
       Dim blnHasRaise As Boolean
       Try
          Select Case Point.OfLineID
-            Case 207
+            Case CLineNo.LINE_SURFACE
                '设置路基面宽度
                objCurrPeg.SurfaceLine.DesPoints(Point.PointID).WidthToZero = Point.X
                objCurrPeg.SurfaceLine.DesPoints(Point.PointID).AbHeight = Point.Y
                Call RefreshLinePoints(objCurrPeg.SurfaceLine.DesPoints, objCurrPeg.TraHeight, THeightMode.HEIGHT_AB, True)
                objCurrPeg.SurfaceLine.SaveDesLine()
-            Case 201
+            Case CLineNo.LINE_LEFTWALL
                objCurrPeg.LeftWallLine.DesPoints(Point.PointID).WidthToZero = Point.X
                objCurrPeg.LeftWallLine.DesPoints(Point.PointID).AbHeight = Point.Y
                Call RefreshLinePoints(objCurrPeg.LeftWallLine.DesPoints, objCurrPeg.TraHeight, THeightMode.HEIGHT_AB, True)
                objCurrPeg.LeftWallLine.SaveDesLine()
-            Case 202
+            Case CLineNo.LINE_RIGHTWALL
                objCurrPeg.RightWallLine.DesPoints(Point.PointID).WidthToZero = Point.X
                objCurrPeg.RightWallLine.DesPoints(Point.PointID).AbHeight = Point.Y
                Call RefreshLinePoints(objCurrPeg.RightWallLine.DesPoints, objCurrPeg.TraHeight, THeightMode.HEIGHT_AB, True)
@@ -273,7 +273,7 @@ Partial Public Class CDLineDesign_Frm
                   Me.dgGLinePoints.Select(Point.PointID)
                   ucPaint.CurLineNo = 0
                End If
-            Case 220
+            Case CLineNo.LINE_DES
                objCurrPeg.DesLine.DesPoints(Point.PointID).WidthToZero = Point.X
                objCurrPeg.DesLine.DesPoints(Point.PointID).AbHeight = Point.Y
                Call RefreshLinePoints(objCurrPeg.DesLine.DesPoints, objCurrPeg.DesHeight, THeightMode.HEIGHT_AB, True)
@@ -287,7 +287,7 @@ Partial Public Class CDLineDesign_Frm
                intDRowNum = Point.PointID
                Me.dgDLinePoints.CurrentRowIndex = Point.PointID
                Me.dgDLinePoints.Select(Point.PointID)
-               ucPaint.CurLineNo = 220
+               ucPaint.CurLineNo = CLineNo.LINE_DES
                If objCurrPeg.ExistDesPara And objCurrPeg.ValidDesPara Then
                   Call objCurrPeg.DeleteAllDesLine(True)
 
@@ -381,7 +381,7 @@ Partial Public Class CDLineDesign_Frm
          strRowNo = dtbDes.Rows(rowNum).Item("pointno")
          Me.dgDLinePoints.CurrentRowIndex = rowNum
          ' The drawing highlights the same design point as the grid.
-         ucPaint.SelectPoint(220, Me.dgDLinePoints.CurrentRowIndex)
+         ucPaint.SelectPoint(CLineNo.LINE_DES, Me.dgDLinePoints.CurrentRowIndex)
       Catch
       End Try
    End Sub

@@ -196,7 +196,7 @@ Partial Public Class CDLineDesign_Frm
                             tmpDesLine.DesPoints(rowNum) = New Entity.CDesPoint
 
                             tmpDesLine.DesPoints(rowNum).Pegid = objCurrPeg.PegID
-                            tmpDesLine.DesPoints(rowNum).LineNo = 220
+                            tmpDesLine.DesPoints(rowNum).LineNo = Common.CLineNo.LINE_DES
                             tmpDesLine.DesPoints(rowNum).PointNo = rowNum
                             tmpDesLine.DesPoints(rowNum).WidthToZero = 0
                             tmpDesLine.DesPoints(rowNum).AbHeight = dblAbHeight
@@ -215,7 +215,7 @@ Partial Public Class CDLineDesign_Frm
                             End If
                         Else
                             newDesPoint.Pegid = objCurrPeg.PegID
-                            newDesPoint.LineNo = 220
+                            newDesPoint.LineNo = Common.CLineNo.LINE_DES
                             newDesPoint.WidthToZero = dblWidthToZero
                             newDesPoint.AbHeight = dblAbHeight
                             newDesPoint.HeightToZero = dblAbHeight - objCurrPeg.DesHeight
@@ -252,7 +252,7 @@ Partial Public Class CDLineDesign_Frm
                         tmpDesLine.DesPoints(rowNum) = New Entity.CDesPoint
 
                         tmpDesLine.DesPoints(rowNum).Pegid = objCurrPeg.PegID
-                        tmpDesLine.DesPoints(rowNum).LineNo = 220
+                        tmpDesLine.DesPoints(rowNum).LineNo = Common.CLineNo.LINE_DES
                         tmpDesLine.DesPoints(rowNum).PointNo = rowNum
                         If dtbDes.Rows.Count = 0 Then
                             tmpDesLine.DesPoints(rowNum).WidthToZero = 0

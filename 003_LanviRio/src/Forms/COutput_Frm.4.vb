@@ -360,7 +360,7 @@ Partial Public Class COutput_Frm
                         With larytotalTransects(lintcur).Transects.TransectLines(lintcurLine)
                             .CenterHeight = mobjPicOperate.AllPegs.Item(intTransectIndex).DesHeight
                             .Elevation = Format(mobjPicOperate.AllPegs.Item(intTransectIndex).DesHeight, "0.000")
-                            .LineID = 220
+                            .LineID = CLineNo.LINE_DES
                             If Not mobjPicOperate.AllPegs(intTransectIndex).DesLine Is Nothing AndAlso Not mobjPicOperate.AllPegs(intTransectIndex).DesLine.DesPoints Is Nothing Then
 
 

@@ -150,11 +150,11 @@ Partial Public Class CCLine_Frm
         Try
             If SelectLine.LineID >= 0 Then
                 Select Case SelectLine.LineID
-                    Case 220    '修正坡
+                    Case CLineNo.LINE_DES    '修正坡
                         lstLineList.SelectedIndex = lstLineList.Items.Count - 1
                     ' IDs 201 to 207 leave the list unchanged, 220 selects the last entry, and
                     ' every other ID is used directly as the list index.
-                    Case 207, 201, 202, 203, 204, 205, 206
+                    Case CLineNo.LINE_SURFACE, CLineNo.LINE_LEFTWALL, CLineNo.LINE_RIGHTWALL, CLineNo.LINE_LEFTDRAIN, CLineNo.LINE_RIGHTDRAIN, CLineNo.LINE_LEFTCATCHWATER, CLineNo.LINE_RIGHTCATCHWATER
                     Case Else
                         lstLineList.SelectedIndex = SelectLine.LineID
                 End Select
@@ -165,16 +165,16 @@ Partial Public Class CCLine_Frm
     End Sub
     Private Sub ucpTransect_PointSelected(ByVal Point As NorvoVel.LanviRioComponent.CDataType.TTransectPoint)
         Try
-            If Point.OfLineID = 207 OrElse Point.OfLineID = 201 _
-                 OrElse Point.OfLineID = 202 OrElse Point.OfLineID = 203 _
-                 OrElse Point.OfLineID = 204 OrElse Point.OfLineID = 205 _
-                 OrElse Point.OfLineID = 206 Then
+            If Point.OfLineID = CLineNo.LINE_SURFACE OrElse Point.OfLineID = CLineNo.LINE_LEFTWALL _
+                 OrElse Point.OfLineID = CLineNo.LINE_RIGHTWALL OrElse Point.OfLineID = CLineNo.LINE_LEFTDRAIN _
+                 OrElse Point.OfLineID = CLineNo.LINE_RIGHTDRAIN OrElse Point.OfLineID = CLineNo.LINE_LEFTCATCHWATER _
+                 OrElse Point.OfLineID = CLineNo.LINE_RIGHTCATCHWATER Then
                 Exit Sub
             End If
             Select Case Point.OfLineID
-                Case 220    '修正坡
+                Case CLineNo.LINE_DES    '修正坡
                     lstLineList.SelectedIndex = lstLineList.Items.Count - 1
-                Case 207
+                Case CLineNo.LINE_SURFACE
                 Case Else
                     lstLineList.SelectedIndex = Point.OfLineID
             End Select
@@ -453,7 +453,7 @@ Partial Public Class CCLine_Frm
         Try
             ' Only line values 1 to 200 have their grid edits written back; for other lines the
             ' grid just keeps its current row.
-            If (lstLineList.SelectedValue >= 1 And lstLineList.SelectedValue <= 200) Then
+            If (lstLineList.SelectedValue >= CLineNo.LINE_MIN_CONSLINE And lstLineList.SelectedValue <= CLineNo.LINE_MAX_CONSLINE) Then
                 CurRowIndex = dgLinePoints.CurrentCell.RowNumber
                 If isDataGridChanged Then
                     UpdateCurPoints(False, Common.THeightMode.HEIGHT_AB)
@@ -533,7 +533,7 @@ Partial Public Class CCLine_Frm
             If lstLineList.SelectedValue IsNot Nothing AndAlso objCurTraPeg IsNot Nothing Then
                 ' A value from 1 to 200 shows the construction area and makes that line current;
                 ' any other value shows the design area with no current construction line.
-                If lstLineList.SelectedValue >= 1 And lstLineList.SelectedValue <= 200 Then
+                If lstLineList.SelectedValue >= CLineNo.LINE_MIN_CONSLINE And lstLineList.SelectedValue <= CLineNo.LINE_MAX_CONSLINE Then
                     ucpTransect.DrawConArea = True
                     ucpTransect.DrawDesArea = False
                     objCurTraPeg.CurConsLine = objCurTraPeg.GetConsLine(lstLineList.SelectedValue)

@@ -161,7 +161,7 @@ Partial Public Class CCLine_Frm
                     Dim ik As Integer = UBound(TmpTransectLine)
                     ' Fixed IDs 201 to 207 identify the auxiliary lines drawn here; they do not
                     ' come from the peg data. Each of these lines takes its OfPegID from DesLine.
-                    TmpTransectLine(ik).LineID = 207
+                    TmpTransectLine(ik).LineID = CLineNo.LINE_SURFACE
                     TmpTransectLine(ik).LineName = "路拱"
                     TmpTransectLine(ik).OfPegID = objCurTraPeg.DesLine.PegId
                     TmpTransectLine(ik).Points = CCommon.PointsToPaint(objCurTraPeg.SurfaceLine.DesPoints, objCurTraPeg.TraHeight)
@@ -182,7 +182,7 @@ Partial Public Class CCLine_Frm
                     ReDim Preserve TmpTransectLine(UBound(TmpTransectLine) + 1)
 
                     Dim ik As Integer = UBound(TmpTransectLine)
-                    TmpTransectLine(ik).LineID = 201
+                    TmpTransectLine(ik).LineID = CLineNo.LINE_LEFTWALL
                     TmpTransectLine(ik).LineName = "左挡土墙"
                     TmpTransectLine(ik).OfPegID = objCurTraPeg.DesLine.PegId
                     TmpTransectLine(ik).Points = CCommon.PointsToPaint(objCurTraPeg.LeftWallLine.DesPoints, objCurTraPeg.TraHeight)
@@ -203,7 +203,7 @@ Partial Public Class CCLine_Frm
                     ReDim Preserve TmpTransectLine(UBound(TmpTransectLine) + 1)
 
                     Dim ik As Integer = UBound(TmpTransectLine)
-                    TmpTransectLine(ik).LineID = 202
+                    TmpTransectLine(ik).LineID = CLineNo.LINE_RIGHTWALL
                     TmpTransectLine(ik).LineName = "右挡土墙"
                     TmpTransectLine(ik).OfPegID = objCurTraPeg.DesLine.PegId
                     TmpTransectLine(ik).Points = CCommon.PointsToPaint(objCurTraPeg.RightWallLine.DesPoints, objCurTraPeg.TraHeight)
@@ -224,7 +224,7 @@ Partial Public Class CCLine_Frm
                     ReDim Preserve TmpTransectLine(UBound(TmpTransectLine) + 1)
 
                     Dim ik As Integer = UBound(TmpTransectLine)
-                    TmpTransectLine(ik).LineID = 203
+                    TmpTransectLine(ik).LineID = CLineNo.LINE_LEFTDRAIN
                     TmpTransectLine(ik).LineName = "左排水沟"
                     TmpTransectLine(ik).OfPegID = objCurTraPeg.DesLine.PegId
                     TmpTransectLine(ik).Points = CCommon.PointsToPaint(objCurTraPeg.LeftDrainLine.DesPoints, objCurTraPeg.TraHeight)
@@ -245,7 +245,7 @@ Partial Public Class CCLine_Frm
                     ReDim Preserve TmpTransectLine(UBound(TmpTransectLine) + 1)
 
                     Dim ik As Integer = UBound(TmpTransectLine)
-                    TmpTransectLine(ik).LineID = 204
+                    TmpTransectLine(ik).LineID = CLineNo.LINE_RIGHTDRAIN
                     TmpTransectLine(ik).LineName = "右排水沟"
                     TmpTransectLine(ik).OfPegID = objCurTraPeg.DesLine.PegId
                     TmpTransectLine(ik).Points = CCommon.PointsToPaint(objCurTraPeg.RightDrainLine.DesPoints, objCurTraPeg.TraHeight)
@@ -267,7 +267,7 @@ Partial Public Class CCLine_Frm
                     ReDim Preserve TmpTransectLine(UBound(TmpTransectLine) + 1)
 
                     Dim ik As Integer = UBound(TmpTransectLine)
-                    TmpTransectLine(ik).LineID = 205
+                    TmpTransectLine(ik).LineID = CLineNo.LINE_LEFTCATCHWATER
                     TmpTransectLine(ik).LineName = "左截水沟"
                     TmpTransectLine(ik).OfPegID = objCurTraPeg.DesLine.PegId
                     TmpTransectLine(ik).Points = CCommon.PointsToPaint(objCurTraPeg.LeftCatchWaterLine.DesPoints, objCurTraPeg.TraHeight)
@@ -288,7 +288,7 @@ Partial Public Class CCLine_Frm
                     ReDim Preserve TmpTransectLine(UBound(TmpTransectLine) + 1)
 
                     Dim ik As Integer = UBound(TmpTransectLine)
-                    TmpTransectLine(ik).LineID = 206
+                    TmpTransectLine(ik).LineID = CLineNo.LINE_RIGHTCATCHWATER
                     TmpTransectLine(ik).LineName = "右截水沟"
                     TmpTransectLine(ik).OfPegID = objCurTraPeg.DesLine.PegId
                     TmpTransectLine(ik).Points = CCommon.PointsToPaint(objCurTraPeg.RightCatchWaterLine.DesPoints, objCurTraPeg.TraHeight)
@@ -398,7 +398,7 @@ Partial Public Class CCLine_Frm
                 ' The construction elevation is shown only when ConsLines exists, the selected
                 ' line value is above 0 and below 220, and a current line is set. And does not
                 ' short-circuit, so both sides are always evaluated.
-                If Not objCurTraPeg.ConsLines Is Nothing And (lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < 220) AndAlso objCurTraPeg.CurConsLine IsNot Nothing Then
+                If Not objCurTraPeg.ConsLines Is Nothing And (lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < CLineNo.LINE_DES) AndAlso objCurTraPeg.CurConsLine IsNot Nothing Then
                     If objCurTraPeg.CurConsLine.ConsHeight.Equals(Single.NaN) Then
                         CurConsHeight = ""
                     Else

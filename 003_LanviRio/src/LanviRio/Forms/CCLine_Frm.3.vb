@@ -46,7 +46,7 @@ Partial Public Class CCLine_Frm
 
                 ' Point editing is offered only for line values strictly between 0 and 220. Both 0
                 ' and 220 are excluded.
-                If (lstLineList.SelectedValue > 0) And (lstLineList.SelectedValue < 220) Then
+                If (lstLineList.SelectedValue > 0) And (lstLineList.SelectedValue < CLineNo.LINE_DES) Then
                     tbrAddPoint.Enabled = True
                     tbrAutoMakeCLine.Enabled = True
                     Me.ucnTxtConsHeight.Visible = True
@@ -306,7 +306,7 @@ Partial Public Class CCLine_Frm
             ElseIf pCurrCol = pCol2 Then
                 ' On the last row the second editable cell appends a point instead of moving down.
                 ' This applies only when the line value is neither 0 nor 220.
-                If (pCurrRow = pDataGrid.DataSource.Rows.Count - 1) AndAlso (lstLineList.SelectedValue <> 220) AndAlso (lstLineList.SelectedValue <> 0) Then
+                If (pCurrRow = pDataGrid.DataSource.Rows.Count - 1) AndAlso (lstLineList.SelectedValue <> CLineNo.LINE_DES) AndAlso (lstLineList.SelectedValue <> 0) Then
                     pDataGrid.Select(pDataGrid.CurrentRowIndex)
                     UpdateCurPoints(False, THeightMode.HEIGHT_AB)
                     UpdateLinePoint()

@@ -303,7 +303,7 @@ Partial Public Class CCLine_Frm
     Private Sub UpdateLinePoint()
         ' Line points are updated only when the selected value lies strictly between 0 and 220.
         ' Outside that range nothing is written.
-        If lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < 220 Then
+        If lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < CLineNo.LINE_DES Then
             objCurTraPeg.CurConsLine.UpdateConsLinePoints()
         End If
     End Sub
@@ -323,7 +323,7 @@ Partial Public Class CCLine_Frm
         ' pSpecifyHeightMode False, the mode comes from tbrHeightMode.Tag, and pHeightMode is
         ' ignored.
         Try
-            If lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < 220 Then
+            If lstLineList.SelectedValue > 0 And lstLineList.SelectedValue < CLineNo.LINE_DES Then
                 If dtLinePoints.Rows.Count > 0 Then
                     If Not pSpecifyHeightMode Then
                         Select Case tbrHeightMode.Tag

@@ -277,7 +277,7 @@ Namespace LanviRio.Forms
         Private Sub AddNewConsLine()
             Try
                 '如果桩号已经有200条施工线的话!
-                If Not objCurTraPeg.ConsLines Is Nothing AndAlso objCurTraPeg.ConsLines.Length >= 200 Then
+                If Not objCurTraPeg.ConsLines Is Nothing AndAlso objCurTraPeg.ConsLines.Length >= CLineNo.LINE_MAX_CONSLINE Then
                     MessageBox.Show("施工线已到最大限度，不能够再增加", "提示", MessageBoxButtons.OK, _
                                 MessageBoxIcon.Information)
                     Return
@@ -546,7 +546,7 @@ Namespace LanviRio.Forms
         Private Function CanBuildConsLine() As Boolean
             ' Any exception falls through to the end, so the function returns False.
             Try
-                If lstLineList.SelectedValue = 220 _
+                If lstLineList.SelectedValue = CLineNo.LINE_DES _
                 OrElse lstLineList.SelectedValue = 0 _
                 OrElse objCurTraPeg Is Nothing Then
                     Return False

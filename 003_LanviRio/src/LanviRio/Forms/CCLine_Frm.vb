@@ -212,7 +212,7 @@ Namespace LanviRio.Forms
                             ' detached; going through -1 makes the selection below raise the event.
                             lstLineList.SelectedIndex = -1
                             For i = lstLineList.Items.Count - 1 To 0 Step -1
-                                If DirectCast(lstLineList.Items(i), CLine).LineNo >= 1 AndAlso DirectCast(lstLineList.Items(i), CLine).LineNo <= 200 Then
+                                If DirectCast(lstLineList.Items(i), CLine).LineNo >= CLineNo.LINE_MIN_CONSLINE AndAlso DirectCast(lstLineList.Items(i), CLine).LineNo <= CLineNo.LINE_MAX_CONSLINE Then
                                     lstLineList.SelectedIndex = i
                                     IsPosFlag = True
                                     Exit For
@@ -260,7 +260,7 @@ Namespace LanviRio.Forms
                 ' are read-only. Any other value lists the current construction line, and only
                 ' that grid can be edited.
                 Select Case Me.lstLineList.SelectedValue
-                    Case 220
+                    Case CLineNo.LINE_DES
                         CType(Me.dgLinePoints, DataGrid).ReadOnly = True
                         ' A line with no point array leaves the grid empty, and UBound is never
                         ' called on Nothing.
