@@ -21,7 +21,8 @@ Namespace LanviRioComponent
       Else
         mZoomScale = Me.CurZoomScale
       End If
-      Dim mCellFont As New Font("宋体", 10 * mZoomScale)
+      ReleaseCellFonts()
+      Dim mCellFont As Font = NewCellFont(New Font("宋体", 10 * mZoomScale))
 
       '初始化表格
       Cols = 14
@@ -275,7 +276,8 @@ Namespace LanviRioComponent
       Else
         mZoomScale = Me.CurZoomScale
       End If
-      Dim mCellFont As New Font("宋体", 10 * mZoomScale)
+      ReleaseCellFonts()
+      Dim mCellFont As Font = NewCellFont(New Font("宋体", 10 * mZoomScale))
 
       Cols = 12
       Rows = 59
@@ -488,7 +490,8 @@ Namespace LanviRioComponent
       Else
         mZoomScale = Me.CurZoomScale
       End If
-      Dim mCellFont As New Font("宋体", 10 * mZoomScale)
+      ReleaseCellFonts()
+      Dim mCellFont As Font = NewCellFont(New Font("宋体", 10 * mZoomScale))
 
       Cols = 13
       Rows = 59

@@ -26,7 +26,8 @@ Namespace LanviRioComponent
             ' Fonts follow the preview zoom on screen. Pen widths below are fixed and do not
             ' scale.
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
-            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
+            ReleaseCellFonts()
+            Dim CellFont As Drawing.Font = NewCellFont(New Drawing.Font("宋体", 10 * PenWidthFactor))
             Cols = 11 : Rows = 58
             ReDim ColWidth(10)
             ReDim RowHeight(57)
@@ -243,7 +244,8 @@ Namespace LanviRioComponent
             On Error Resume Next
             DrawBaseStyle(pGraphic, pIsPrint)
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
-            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
+            ReleaseCellFonts()
+            Dim CellFont As Drawing.Font = NewCellFont(New Drawing.Font("宋体", 10 * PenWidthFactor))
             Cols = 7 : Rows = 35
             ReDim ColWidth(6)
             ReDim RowHeight(34)
@@ -382,7 +384,8 @@ Namespace LanviRioComponent
             On Error Resume Next
             DrawBaseStyle(pGraphic, pIsPrint)
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
-            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
+            ReleaseCellFonts()
+            Dim CellFont As Drawing.Font = NewCellFont(New Drawing.Font("宋体", 10 * PenWidthFactor))
             Cols = 7 : Rows = 90
             ReDim ColWidth(6)
             ReDim RowHeight(89)
@@ -568,7 +571,8 @@ Namespace LanviRioComponent
             On Error Resume Next
             DrawBaseStyle(pGraphic, pIsPrint)
             If pIsPrint = False Then PenWidthFactor = Me.CurZoomScale Else PenWidthFactor = 1
-            Dim CellFont As New Drawing.Font("宋体", 10 * PenWidthFactor)
+            ReleaseCellFonts()
+            Dim CellFont As Drawing.Font = NewCellFont(New Drawing.Font("宋体", 10 * PenWidthFactor))
             Cols = 17 : Rows = 35
             ReDim ColWidth(16)
             ReDim RowHeight(34)
