@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Text;
 
@@ -58,6 +59,7 @@ namespace DataImportExport
             Verify(readfs);
             DoSpecialDeserialize(readfs);
             BinaryFormatter bf = new BinaryFormatter();
+            bf.Binder = new DataTypeBinder();
             try
             {
                 SerialData = bf.Deserialize(readfs);
@@ -65,6 +67,40 @@ namespace DataImportExport
             catch (System.Runtime.Serialization.SerializationException)
             {
                 throw new SourceBrokenException();
+            }
+        }
+
+        /// <summary>
+        /// Lets a data file name only the types a saved contract is made of: this library's
+        /// records, the generic lists and dictionaries holding them, plain values and nulls. Any
+        /// other type makes the file count as broken before an object of it is built.
+        /// </summary>
+        private sealed class DataTypeBinder : SerializationBinder
+        {
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                Type type = Type.GetType(typeName + ", " + assemblyName);
+                if (type == null || !IsDataType(type))
+                {
+                    throw new SerializationException(typeName);
+                }
+                return type;
+            }
+
+            private static bool IsDataType(Type type)
+            {
+                if (type.IsArray)
+                {
+                    return IsDataType(type.GetElementType());
+                }
+                if (type.Namespace == "System.Collections.Generic" && type.Assembly == typeof(object).Assembly)
+                {
+                    return Array.TrueForAll(type.GetGenericArguments(), IsDataType);
+                }
+                // DBNull is written through mscorlib's UnitySerializationHolder.
+                return type.Assembly == typeof(EMData).Assembly || type.IsPrimitive || type == typeof(string) || type == typeof(object)
+                    || type == typeof(decimal) || type == typeof(DateTime) || type == typeof(DBNull)
+                    || type.FullName == "System.UnitySerializationHolder" && type.Assembly == typeof(object).Assembly;
             }
         }
 

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Runtime.Serialization
+Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Text
 Imports DataImportExport
 Imports DataImportExport.BackupDataImport
@@ -159,6 +161,26 @@ Public Class BackupTests
         Assert.Throws(Of VersionImcompatibleException)(Sub() ImportFile(strOther))
 
         Assert.Throws(Of SourceFileNotFoundException)(Sub() ImportFile(Path.Combine(strDir, "missing.BDD")))
+
+        ' The right prefix over an object of a type that no backup holds: refused before that object is built.
+        Dim strForeign As String = Path.Combine(strDir, "foreign.BDD")
+        bytPrefix = Encoding.ASCII.GetBytes("EMBDD2.2.4.61")
+        Using fs As FileStream = File.Create(strForeign)
+            fs.WriteByte(CByte(bytPrefix.Length)) : fs.Write(bytPrefix, 0, bytPrefix.Length) : fs.Write(BitConverter.GetBytes(1), 0, 4)
+            Call New BinaryFormatter().Serialize(fs, New ForeignRecord)
+        End Using
+        ForeignRecord.Built = False
+        Assert.Throws(Of SourceBrokenException)(Sub() ImportFile(strForeign))
+        Assert.False(ForeignRecord.Built)
         Assert.Empty(Dump(gobjDB, "Select contractname From contract"))
     End Sub
+
+    <Serializable>
+    Public Class ForeignRecord
+        Public Shared Built As Boolean
+        <OnDeserialized>
+        Private Sub Deserialized(ByVal pContext As StreamingContext)
+            Built = True
+        End Sub
+    End Class
 End Class
