@@ -41,8 +41,9 @@ Public Class NorvoVelTests
         Return t
     End Function
 
-    Private Shared Function NewDrawing(ByVal n As Integer, ByVal withTable As Boolean, Optional ByVal t() As CDataType.TTransectOut = Nothing) As ucDrawingOutput
+    Private Shared Function NewDrawing(ByVal n As Integer, ByVal withTable As Boolean, Optional ByVal t() As CDataType.TTransectOut = Nothing, Optional ByVal overlap As Boolean = False) As ucDrawingOutput
         Dim uc As New ucDrawingOutput
+        uc.Overlap = overlap
         Dim info As CDataType.TTableInfo
         info.ReportName = "横断面图" : info.ReportScale = "1:200" : info.ReportDate = Date.Now.Date
         uc.CurPageFrameStyle = 1
@@ -116,6 +117,8 @@ Public Class NorvoVelTests
         Assert.Equal(uc.PageTotal, tp.Length)
         Assert.InRange(tp.Length, 2, 6)
         Assert.Equal(MakeTransects(7).Select(Function(t) t.PegName), names)
+        ' In overlap mode a station's box is sized by its design line (20 m), not its ground line (30 m).
+        Assert.InRange(Pages(NewDrawing(1, False, Nothing, True))(0).Transects(0).Border.Bound.Width, 236.3F, tp(0).Transects(0).Border.Bound.Width - 1)
 
         ' A first station wider and taller than a page (300 m each side, 100 m high) keeps its place.
         Dim big() As CDataType.TTransectOut = MakeTransects(3)

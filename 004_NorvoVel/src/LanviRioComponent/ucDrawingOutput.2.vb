@@ -542,6 +542,16 @@ Partial Public Class ucDrawingOutput
                         ElseIf pTransect.TransectLines(LineIndex).Points(PointIndex).Y < TransectMinY Then
                             TransectMinY = pTransect.TransectLines(LineIndex).Points(PointIndex).Y
                         End If
+                        ' The design line and its parts (the IDs that give the design extent when
+                        ' the transects are scaled) give the extents that overlap mode measures.
+                        Select Case pTransect.TransectLines(LineIndex).LineID
+                            Case 220, 207, 205, 206, 203, 204, 201, 202
+                                If pTransect.TransectLines(LineIndex).Points(PointIndex).X > DesMaxXR Then
+                                    DesMaxXR = pTransect.TransectLines(LineIndex).Points(PointIndex).X
+                                ElseIf pTransect.TransectLines(LineIndex).Points(PointIndex).X < DesMaxXL Then
+                                    DesMaxXL = pTransect.TransectLines(LineIndex).Points(PointIndex).X
+                                End If
+                        End Select
                     Next
                 End If
             Next
