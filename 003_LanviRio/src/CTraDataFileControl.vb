@@ -82,7 +82,7 @@ Public Class CTraDataFileControl
         ' first field is blank and which holds Y1,Y2,.... OutputTraData writes the second layout.
         Dim intTmp As Integer, aryStr() As String, strTmp As String, strTra() As String, strTra2() As String, i As Integer, j As Integer, k As Integer, intPoint As Integer
         Dim pTraPeg As CTraPeg, X As Double, Y As Double
-        ' Any exception ends the whole import without a message. Stakes saved before the failure
+        ' Any exception ends the whole import with its message. Stakes saved before the failure
         ' stay saved.
         Try
             Select Case pFileFormat
@@ -262,7 +262,8 @@ Public Class CTraDataFileControl
                 End If
             Next
             gobjMain_Frm.ucProcess.Value = 0
-        Catch
+        Catch e As Exception
+            MessageBox.Show(e.Message)
         End Try
     End Sub
 

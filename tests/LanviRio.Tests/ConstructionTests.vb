@@ -171,7 +171,7 @@ Public Class ConstructionTests
     ''' Answers the dialogs and message boxes a module action shows (the button captioned pAnswer,
     ''' else the accept button, else close) and returns their texts.
     ''' </summary>
-    Private Shared Function AnswerMessages(ByVal pAction As Action, Optional ByVal pAnswer As String = "") As List(Of String)
+    Friend Shared Function AnswerMessages(ByVal pAction As Action, Optional ByVal pAnswer As String = "") As List(Of String)
         Dim lstTexts As New List(Of String)
         Dim objTimer As New Timer With {.Interval = 100}
         AddHandler objTimer.Tick, Sub()

@@ -94,6 +94,10 @@ Public Class DesignTests
         Assert.Equal(New String() {"K0+000", "K0+040"}, Import(strFile, THeightMode.HEIGHT_TO_ZERO, TFileFormat.CSV_FORMAT))
         Assert.Equal(New String() {"-6.000/101.500/0.500", "0.000/101.000/0.000", "6.000/100.700/-0.300"}, GroundPoints("K0+020"))
         Assert.Empty(GroundPoints("K0+040"))
+
+        ' A height row shorter than its widths stops the import, and the import says so.
+        strFile = WriteFile("g2.txt", "K0+000" & vbTab & "-5" & vbTab & "0" & vbTab & "5", " " & vbTab & "99" & vbTab & "100")
+        Assert.NotEmpty(ConstructionTests.AnswerMessages(Sub() Import(strFile, THeightMode.HEIGHT_AB, TFileFormat.TXT_FORMAT)))
     End Sub
 
     <Fact>
@@ -226,6 +230,7 @@ Public Class DesignTests
         p.SaveAllDesLine()
         Dim pegs() As CTraPeg = {p}
         Assert.True(New CPegCalControl(pegs, gobjMain_Frm.ucProcess).CalcDesArea())
+        gobjMain_Frm.ucProcess.Value = 0 ' the form's area calculation resets the bar when it ends
         Dim q As CTraPeg = Peg(pPegNo)
         q.InitialDesLine()
         Return New Double() {q.DesLine.FillAreaBeforeVary, q.DesLine.DigAreaBeforeVary}
