@@ -477,7 +477,13 @@ Public Class CTraDataFileControl
                 pDesLine = pTraPeg.DesShoulderLine
             End If
             If pDesLine Is Nothing Then
-                pDesLine.InitialDesLine()
+                If gobjDesign_Frm.IsCalcShoulder(pTraPeg) Then
+                    pTraPeg.InitialDesLine()
+                    pDesLine = pTraPeg.DesLine
+                Else
+                    pTraPeg.InitialDesShoulderLine()
+                    pDesLine = pTraPeg.DesShoulderLine
+                End If
             Else
                 If pDesLine.DesPoints Is Nothing Then
                     pDesLine.InitialDesLine()
