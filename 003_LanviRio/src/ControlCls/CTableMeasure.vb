@@ -36,9 +36,9 @@ Namespace ControlCls
         '*******************方法***********************
         '初始化数据计算列表
         Public Sub InitList()
-            ' A failing statement is skipped and the next one runs, so an error leaves records
-            ' partly filled instead of stopping the build.
-            On Error Resume Next
+            ' A failing statement stops the build with a message; records not reached yet stay
+            ' as New left them.
+            On Error GoTo InitListError
 
             ' With no stations the record list keeps its previous value.
             If mobjTotalPegs Is Nothing Then
@@ -310,6 +310,9 @@ Namespace ControlCls
                 MeasureRecordList(intPegCount).DesignHeight = mobjTotalPegs(intPegCount).DesHeight
                 MeasureRecordList(intPegCount).TraHeight = mobjTotalPegs(intPegCount).TraHeight
             End If
+            Exit Sub
+InitListError:
+            MsgBox("CTableMeasure:InitList" & Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "错误提示！")
         End Sub
 
     End Class
