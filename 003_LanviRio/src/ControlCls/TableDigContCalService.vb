@@ -80,9 +80,9 @@ Partial Public Class CTableDig
         Dim sglLineBType3 As Double
         Dim sglLineBType4 As Double
 
-        ' With Resume Next, a statement that raises is skipped and execution carries on. A field
-        ' or running value it would have set keeps whatever it held before.
-        On Error Resume Next
+        ' A statement that raises stops the build with a message; records not reached yet stay
+        ' as New left them.
+        On Error GoTo InitListError
         ' Without pegs, DigRecordList keeps whatever it held before.
         If mobjTotalPegs Is Nothing Then Exit Sub
         intMAXIndex = UBound(mobjTotalPegs)
@@ -456,7 +456,9 @@ Partial Public Class CTableDig
             End If
 
         End If
-
+        Exit Sub
+InitListError:
+        MsgBox("CTableDig:InitList" & Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "错误提示！")
     End Sub
 
 End Class
