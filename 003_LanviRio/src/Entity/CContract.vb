@@ -7,8 +7,9 @@ Imports LanviRio.Main
 Namespace Entity
 ''' <summary>
 ''' Holds one contract's fields and its road sections in an array, with a current index that the
-''' navigation methods move. Every method swallows its own exceptions, so a failure shows up only as
-''' an unchanged list or a Nothing or 0 result.
+''' navigation methods move. AddSubContract shows a failed insert or id lookup in a message box, and
+''' GetNewSubContractId passes its errors on to it. Every other method swallows its own exceptions,
+''' so a failure shows up only as an unchanged list or a Nothing or 0 result.
 ''' </summary>
 Public Class CContract
     ''' <summary>
@@ -403,7 +404,7 @@ Public Class CContract
                 lngNowSubContractIndex = 0
             End If
         Catch ex As Exception
-
+            MsgBox("CContract:AddSubContract" & ex.Message, MsgBoxStyle.Exclamation, "错误提示！")
         End Try
     End Sub
 
@@ -421,14 +422,14 @@ Public Class CContract
             tstrSql = "Select Max(subcontractid) As maxsubcontractid From subcontract"
             tobjReader = gobjDB.SelectDB(tstrSql)
             If tobjReader.Read Then
-                ' If the table has no rows, Max returns a database null, CLng throws, and the
-                ' function returns 0.
+                ' If the table has no rows, Max returns a database null and CLng throws; the
+                ' error is passed on to the caller.
                 t_lngMaxId = CLng(tobjReader.Item("maxsubcontractid"))
             End If
 
             Return t_lngMaxId
         Catch ex As Exception
-
+            Throw
         Finally
             If tobjReader IsNot Nothing Then
                 tobjReader.Close()
