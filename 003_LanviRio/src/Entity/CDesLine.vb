@@ -426,7 +426,7 @@ Namespace Entity
                     SaveCalData()
                 Next
             Catch
-                Err.Clear()
+                Throw
             End Try
         End Sub
 

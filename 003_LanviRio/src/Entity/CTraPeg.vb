@@ -1463,7 +1463,7 @@ Public Class CTraPeg
             objDesLine_A.SaveInputDesLine(IsDele)
 
         Catch ex As Exception
-            Err.Clear()
+            Throw
         End Try
     End Sub
     ''' <summary>
