@@ -317,7 +317,7 @@ Public Class CRoadDesignPara
                 gobjDB.Update(strSQL)
             End With
             ' The structure layer is already written at this point; if RoadSurface is Nothing the
-            ' exception is swallowed and twosurface is left unchanged.
+            ' exception is passed on to the caller and twosurface is left unchanged.
             With RoadSurface.TwoSurface
                 ' The slot distances are written back to the two-layer surface as soft shoulder
                 ' widths and x values; the left x is the rigid x minus the distance, e.g. 5.0 -
@@ -333,6 +333,7 @@ Public Class CRoadDesignPara
                 gobjDB.Update(strSQL)
             End With
         Catch
+            Throw
         End Try
     End Sub
     Public Sub DelStructureLayer()

@@ -1763,7 +1763,7 @@ Public Class CTraPeg
                 objRD = Nothing
             End If
         Catch ex As Exception
-            Err.Clear()
+            Throw
         End Try
     End Sub
 
