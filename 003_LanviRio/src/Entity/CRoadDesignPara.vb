@@ -153,7 +153,7 @@ Public Class CRoadDesignPara
     End Sub
     ''' <summary>
     ''' Requires InitialRoadSurface to have created objRoadSurface_A; otherwise the exception is
-    ''' swallowed and nothing is saved.
+    ''' passed on to the caller and nothing is saved.
     ''' </summary>
     Public Sub SaveRoadSurface()
         Try
@@ -174,6 +174,7 @@ Public Class CRoadDesignPara
                 End Select
             End With
         Catch
+            Throw
         End Try
     End Sub
     Public Sub DelRoadSurface()
