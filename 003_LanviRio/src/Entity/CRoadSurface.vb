@@ -287,9 +287,8 @@ Public Class CRoadSurface
             strSql = "Update structurelayer set " & strSql
             gobjDB.Update(strSql)
         Catch
-            ' Errors are swallowed. Statements that already ran are not undone, and the caller is
-            ' not told.
-            Err.Clear()
+            ' Errors are passed on to the caller. Statements that already ran are not undone.
+            Throw
         End Try
     End Sub
 
@@ -343,9 +342,8 @@ Public Class CRoadSurface
             strSql = "Update peg set havesurface=-1 where pegid=" & PegID.ToString
             gobjDB.Update(strSql)
         Catch ex As Exception
-            ' Errors are swallowed. Statements that already ran are not undone, and the caller is
-            ' not told.
-            Err.Clear()
+            ' Errors are passed on to the caller. Statements that already ran are not undone.
+            Throw
         End Try
     End Sub
 
@@ -403,9 +401,8 @@ Public Class CRoadSurface
             strSql = "Update peg set havesurface=-1 where pegid=" & PegID.ToString
             gobjDB.Update(strSql)
         Catch ex As Exception
-            ' Errors are swallowed. Statements that already ran are not undone, and the caller is
-            ' not told.
-            Err.Clear()
+            ' Errors are passed on to the caller. Statements that already ran are not undone.
+            Throw
         End Try
     End Sub
 
