@@ -69,15 +69,15 @@ Public Class ConstructionTests
         Return gobjSubContract.TraPegs.TraPegs
     End Function
 
-    ''' <summary>Adds construction line 1 with its points as the date dialog and the point grid save it.</summary>
-    Private Shared Function AddConsLine(ByVal pPeg As CTraPeg, ByVal pHeight As Single, ByVal pXY As Double()) As CConstructLine
-        Dim objLine As New CConstructLine With {.PegId = pPeg.PegID, .LineNo = 1, .LineName = "施工线1", .ConstructData = Today, .ConsHeight = pHeight}
+    ''' <summary>Adds construction line pLineNo (1 unless given) with its points as the date dialog and the point grid save it.</summary>
+    Private Shared Function AddConsLine(ByVal pPeg As CTraPeg, ByVal pHeight As Single, ByVal pXY As Double(), Optional ByVal pLineNo As Integer = 1) As CConstructLine
+        Dim objLine As New CConstructLine With {.PegId = pPeg.PegID, .LineNo = pLineNo, .LineName = "施工线" & pLineNo, .ConstructData = Today, .ConsHeight = pHeight}
         pPeg.InitialAllConsLine()
         pPeg.AddConsLine(objLine)
-        objLine = pPeg.GetConsLine(1)
+        objLine = pPeg.GetConsLine(pLineNo)
         objLine.UpdateConsHeight()
         If pXY IsNot Nothing Then
-            objLine.ConsPoints = Pts(Of CSurveyPoint)(1, pXY)
+            objLine.ConsPoints = Pts(Of CSurveyPoint)(pLineNo, pXY)
             CCommon.RefreshLinePoints(objLine.ConsPoints, pHeight)
             objLine.SaveConsLinePoints()
         End If
@@ -138,6 +138,35 @@ Public Class ConstructionTests
             Assert.Equal(dblExpected(i, 1), objEnds(i).AbHeight, 3)
         Next
         Assert.Equal(101 - dblMeet / 4, objEnds(1).AbHeight, 3)
+    End Sub
+
+    ''' <summary>Builds the current line as the module does: on a copy whose ground is the part under the design line.</summary>
+    Private Shared Function Build(ByVal pPeg As CTraPeg) As CSurveyPoint()
+        Dim objCopy As CTraPeg = pPeg.Clone
+        objCopy.TraLine.TraPoints = objCopy.GetCalcAreaTraPoints
+        Dim objPoints As CSurveyPoint() = Nothing
+        Assert.Empty(AnswerMessages(Sub() objPoints = New CBuildConsLine(objCopy).Building()))
+        Return objPoints
+    End Function
+
+    <Fact>
+    Public Sub ALaterFillLayerOfACutLeftFillRightSectionIsLaidOnTheEarlierLine()
+        ' The ground falls 1:2 to the right and meets the design (crown 99) at 2: cut on the left, fill on the right.
+        Dim objPegs As CTraPeg() = MakeStations({-20, 110, 20, 90}, {-12, 106, -5, 99, 0, 99, 5, 99, 8, 96})
+        objPegs(0).DesLine.FillDigType = TFillDigType.LDIG_RFULL_INTERSECT_ON_PEGRIGHT
+        ' The first layer stands 0.6 m above the ground at 4; the second is level at 98 from the design slope.
+        AddConsLine(objPegs(0), 104, {-12, 106, 2, 99, 4, 98.6, 6.2, 97.8, 8, 96})
+        Dim objLine As CConstructLine = AddConsLine(objPegs(0), 104, Nothing, 2)
+        objLine.RightFillHeight = "98"
+        objLine.RightFillGrade = "0"
+
+        Dim objRight As CSurveyPoint() = Build(objPegs(0)).Where(Function(p) p.WidthToZero >= 2).ToArray()
+        Dim dblExpected As Double() = {2, 99, 4, 98.6, 5.65, 98, 6, 98}
+        Assert.Equal(4, objRight.Length)
+        For i As Integer = 0 To 3
+            Assert.Equal(dblExpected(2 * i), objRight(i).WidthToZero, 3)
+            Assert.Equal(dblExpected(2 * i + 1), objRight(i).AbHeight, 3)
+        Next
     End Sub
 
     <Fact>

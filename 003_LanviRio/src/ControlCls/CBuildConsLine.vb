@@ -1959,9 +1959,9 @@ Start:
                 Exit Function
             End If
 
-            ' The right terrain half serves as the previous line here, not GetPreLinePoints as in
-            ' the left-fill builder.
-            tmpPreLinePoints = pRightTraPoints
+            ' As in the left-fill builder, the fill is laid on the previous construction line, or
+            ' on the terrain line for the first layer.
+            tmpPreLinePoints = GetPreLinePoints
             tmpResultLine = pRightDesPoints
 
             '在设计线上组合一个填挖平平的点
@@ -2004,8 +2004,8 @@ Start:
 
             Dim tmpSource(1) As CSurveyPoint
             tmpSource(0) = New CSurveyPoint : tmpSource(1) = New CSurveyPoint
-            ' From the left end to the first built point every terrain point is kept. That piece
-            ' starts with the left end, so the insert below places it twice at the front.
+            ' From the left end to the first built point every previous-line point is kept. That
+            ' piece starts with the left end, so the insert below places it twice at the front.
             tmpSource(0) = tmpLeftFillTopPoint : tmpSource(1) = tmpResultLine(0)
             tmpHaveZeroAfterBottomSlopeLine = Me.InsertPreLineNeedPointsForAll(tmpSource, tmpPreLinePoints)
             tmpResultLine = CLineCalControl.CombinTwoLine(tmpHaveZeroAfterBottomSlopeLine, tmpResultLine, False, False)
