@@ -150,6 +150,22 @@ Public Class ConstructionTests
     End Function
 
     <Fact>
+    Public Sub ARightHalfCutWithItsRightSideFinishedTakesTheDesignLine()
+        ' A right half road in a cut: from the ground at the centre down to 96, then 1:1 up to the ground (rising 1:4) at 12.
+        Dim objPegs As CTraPeg() = MakeStations({-20, 100, 0, 100, 20, 105}, {0, 100, 0, 96, 5, 96, 12, 103})
+        objPegs(0).DesLine.FillDigType = TFillDigType.ALL_DIG
+        With CType(objPegs(0).DesPara, CRoadDesignPara)
+            .SurfaceType = TSurfaceType.TWO_SURFACE
+            .RoadSurface.TwoSurface.HalfSurface = THalfNum.RIGHT_SURFACE
+        End With
+        AddConsLine(objPegs(0), 102, Nothing).RightFinish = True
+
+        Dim objPoints As CSurveyPoint() = Build(objPegs(0))
+        Assert.Equal(New Double() {0, 0, 5, 12}, objPoints.Select(Function(p) p.WidthToZero).ToArray())
+        Assert.Equal(New Double() {100, 96, 96, 103}, objPoints.Select(Function(p) p.AbHeight).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ALaterFillLayerOfACutLeftFillRightSectionIsLaidOnTheEarlierLine()
         ' The ground falls 1:2 to the right and meets the design (crown 99) at 2: cut on the left, fill on the right.
         Dim objPegs As CTraPeg() = MakeStations({-20, 110, 20, 90}, {-12, 106, -5, 99, 0, 99, 5, 99, 8, 96})

@@ -1429,7 +1429,7 @@ Start:
             End If
 
             '如果是限制填方或限制挖方,所有线先不计算,所以用设计线代替
-            If Me.GetFinishFull Then
+            If Me.GetFinishFull OrElse Me.GetFinishRight Then
                 tmpResultLine = BuildFinishFull()
                 BuildRightHalfDig = tmpResultLine
                 Exit Function
