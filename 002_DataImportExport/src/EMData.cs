@@ -97,9 +97,9 @@ namespace DataImportExport
                 {
                     return Array.TrueForAll(type.GetGenericArguments(), IsDataType);
                 }
-                // DBNull is written through mscorlib's UnitySerializationHolder.
+                // A DBNull is written as mscorlib's UnitySerializationHolder, never under its own name.
                 return type.Assembly == typeof(EMData).Assembly || type.IsPrimitive || type == typeof(string) || type == typeof(object)
-                    || type == typeof(decimal) || type == typeof(DateTime) || type == typeof(DBNull)
+                    || type == typeof(decimal) || type == typeof(DateTime)
                     || type.FullName == "System.UnitySerializationHolder" && type.Assembly == typeof(object).Assembly;
             }
         }
